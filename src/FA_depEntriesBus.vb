@@ -1,0 +1,152 @@
+Imports Microsoft.VisualBasic
+Imports System.Data
+Imports System.Data.SqlClient
+Imports EntityTier
+Imports DataAccessTier
+''' <summary>
+''' Depreciation entries. In the hash they are keyed by ID, month and year together.
+''' </summary>
+Public Class FA_depEntriesBus
+    Private Shared et As FA_depEntriesEntity
+    Private Shared es As String = String.Empty
+
+    Public Shared Function GetListArr() As ArrayList
+        Dim arr As ArrayList = New ArrayList
+        es = "getAll"
+        Dim ds As DataSet
+        ds = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        If Not ds Is Nothing Then
+            Dim rw As DataRow
+            Dim it As FA_depEntriesEntity
+            For Each rw In ds.Tables(0).Rows
+                it = New FA_depEntriesEntity(rw)
+                arr.Add(it)
+            Next
+        End If
+        Return arr
+    End Function
+
+    Public Shared Function GetListTable() As DataTable
+        Dim d As New DataTable
+        es = "getAll"
+        Dim ds As DataSet
+        ds = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
+            d = ds.Tables(0)
+            d.TableName = "FA_depEntries"
+            Return d
+        End If
+        Return d
+    End Function
+
+
+    Public Shared Function GetListHash() As Hashtable
+        Dim h As New Hashtable
+        es = "getAll"
+        Dim ds As DataSet
+        ds = FA_depEntriesDataAccess.GetAction("getAll", Nothing)
+        If Not ds Is Nothing Then
+            Dim rw As DataRow
+            Dim it As FA_depEntriesEntity
+            For Each rw In ds.Tables(0).Rows
+                it = New FA_depEntriesEntity(rw)
+                ' The key is ID, month and year joined as text. For example, ID 7, month 3 and
+                ' year 2021 give "732021". isExist must build the key the same way.
+                h.Add(it.ID.ToString + it.Month.ToString + it.Year.ToString, it)
+            Next
+        End If
+        Return h
+    End Function
+
+    Public Shared Function GetItemByKey(ByVal ID As Integer, ByVal month As Integer, ByVal year As Integer) As FA_depEntriesEntity
+        et = New FA_depEntriesEntity
+
+        et.ID = CStr(ID)
+        Dim ds As DataSet
+        ds = FA_depEntriesDataAccess.GetAction("getItemByKey", et)
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New FA_depEntriesEntity(ds.Tables(0).Rows(0))
+        Else
+            Return Nothing
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Always returns 1, and the data access result is not inspected. Update, Save and Delete work
+    ''' the same way.
+    ''' </summary>
+    Public Shared Function AddNew(ByVal obj As FA_depEntriesEntity) As Integer
+        es = "addnew"
+        FA_depEntriesDataAccess.GetAction(es, obj)
+        Return 1
+    End Function
+
+    Public Shared Function Update(ByVal obj As FA_depEntriesEntity) As Integer
+        es = "update"
+        FA_depEntriesDataAccess.GetAction(es, obj)
+        Return 1
+    End Function
+
+    Public Shared Function Save(ByVal obj As FA_depEntriesEntity) As Integer
+        es = "save"
+        FA_depEntriesDataAccess.GetAction(es, obj)
+        Return 1
+    End Function
+
+    Public Shared Function Delete(ByVal obj As FA_depEntriesEntity) As Integer
+        es = "deleteEntity"
+        FA_depEntriesDataAccess.GetAction(es, obj)
+        Return 1
+    End Function
+
+    Public Shared Function isExist(ByVal ID As Integer, ByVal month As Integer, ByVal year As Integer) As Boolean
+        If GetListHash().ContainsKey(ID.ToString & month.ToString & year.ToString) Then
+            Return True
+        Else
+            Return False
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Returns -1 only when no data set comes back. Otherwise it returns the first cell of the
+    ''' first row, converted to Integer.
+    ''' </summary>
+    Public Shared Function GetMaxID() As Integer
+        es = "getMaxID"
+        Dim ds As DataSet = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        If Not ds Is Nothing Then
+            Return CType(ds.Tables(0).Rows(0)(0), Integer)
+        Else
+            Return -1
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Returns an empty table, not Nothing, when no data set or no table comes back.
+    ''' </summary>
+    Public Shared Function ListByMonth_Year(ByVal month As Integer, ByVal year As Integer) As DataTable
+        es = "listByMonth_Year"
+        Dim d As New DataTable
+        Dim arr As New ArrayList
+        arr.Add(New SqlParamValueEntity("@month", month))
+        arr.Add(New SqlParamValueEntity("@year", year))
+        Dim ds = FA_depEntriesDataAccess.GetActionByAr(es, arr)
+        If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
+            Return ds.Tables(0)
+        End If
+        Return d
+    End Function
+    ''' <summary>
+    ''' Asks the data access layer to remove the entries for the given month and year. Always
+    ''' returns 1, and the result is not read.
+    ''' </summary>
+    Public Shared Function DeleteByMonth_Year(ByVal month As Integer, ByVal year As Integer) As Integer
+        es = "deleteByMonth_Year"
+        Dim d As New DataTable
+        Dim arr As New ArrayList
+        arr.Add(New SqlParamValueEntity("@month", month))
+        arr.Add(New SqlParamValueEntity("@year", year))
+        Dim ds = FA_depEntriesDataAccess.GetActionByAr(es, arr)
+        Return 1
+    End Function
+End Class

@@ -1,0 +1,134 @@
+Imports EntityTier
+Imports DataAccessTier
+Imports System.Data
+
+''' <summary>
+''' Business access to work-in-progress rows keyed by store, product and year. Every call overwrites
+''' the shared item and mStrQuery fields.
+''' </summary>
+Public Class WipBus
+
+    Private Shared item As WipEntity
+    Private Shared mStrQuery As String = String.Empty
+    Public Shared Function GetListArr() As ArrayList
+        Dim ListItems As New ArrayList
+        mStrQuery = AppConstants.SELECT_ALL
+        Dim reader As DataSet = WipDataAccess.GetAction(mStrQuery, Nothing)
+
+        ' If GetAction returns Nothing the caller gets an empty list, never Nothing.
+        If reader Is Nothing = False Then
+            For Each row As DataRow In reader.Tables(0).Rows
+                item = New WipEntity(row)
+                ListItems.Add(item)
+
+            Next
+        End If
+
+        Return ListItems
+
+    End Function
+    Public Shared Function GetListTable() As DataTable
+        Dim datatable As DataTable = New DataTable()
+        mStrQuery = AppConstants.SELECT_ALL
+        Dim myData As DataSet = WipDataAccess.GetAction(mStrQuery, Nothing)
+        If myData IsNot Nothing Then
+            datatable = myData.Tables(0)
+            ' This renames the table held by the DataSet, and the returned object is that same
+            ' table.
+            datatable.TableName = AppConstants.DB_TABLE_WIP
+            Return datatable
+        Else
+            Return datatable
+        End If
+    End Function
+    Public Shared Function GetListHash() As Hashtable
+
+        Dim dictiory As New Hashtable
+        mStrQuery = AppConstants.SELECT_ALL
+        Dim reader As DataSet = WipDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+
+        If reader Is Nothing = False Then
+
+            For Each row As DataRow In reader.Tables(0).Rows
+                item = New WipEntity(row)
+                ' The key is store, product and year joined with no separator. For example, "S01"
+                ' + "P7" + 2023 gives "S01P72023". If two rows yield the same key, Hashtable.Add
+                ' throws ArgumentException.
+                dictiory.Add(item.StoreID + item.ProductID + item.Year.ToString, item)
+            Next
+        End If
+
+        Return dictiory
+
+    End Function
+    ''' <summary>
+    ''' Returns Nothing when no row matches. Only the first row is used.
+    ''' </summary>
+    Public Shared Function GetItemByKey(ByVal storeID As String, ByVal productID As String, ByVal year As Integer) As WipEntity
+
+        item = New WipEntity
+        item.StoreID = storeID
+        item.ProductID = productID
+        item.Year = year
+        Dim reader = WipDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
+            Return New WipEntity(reader.Tables(0).Rows(0))
+        End If
+
+
+    End Function
+    Public Shared Function AddNew(ByVal obj As WipEntity) As Integer
+
+        mStrQuery = AppConstants.INSERT_NEW
+        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        ' Returns 1 whatever happened, because the DataSet from GetAction is ignored.
+        Return 1
+
+    End Function
+
+    Public Shared Function Update(ByVal obj As WipEntity) As Integer
+        mStrQuery = AppConstants.UPDATE_BY_KEY
+        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        Return 1
+    End Function
+
+
+    Public Shared Function Save(ByVal obj As WipEntity) As Integer
+        mStrQuery = AppConstants.SAVE_INSERT_UPDATE
+        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        Return 1
+    End Function
+    Public Shared Function Delete(ByVal obj As WipEntity) As Integer
+        mStrQuery = AppConstants.DELETE_BY_KEY
+        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        Return 1
+    End Function
+    ''' <summary>
+    ''' Every call reloads all rows. The key must be built exactly as in GetListHash or it will
+    ''' never match.
+    ''' </summary>
+    Public Shared Function isExist(ByVal storeID As String, ByVal productID As String, ByVal year As Integer) As Boolean
+        Dim myHash = GetListHash()
+        If myHash.ContainsKey(storeID + productID + year.ToString) Then
+            Return True
+        Else
+            Return False
+        End If
+
+    End Function
+    Public Shared Function ListByMonth_Year(ByVal month As Integer, ByVal year As Integer) As DataTable
+        mStrQuery = AppConstants.SELECT_BY_MONTH_YEAR
+        Dim sqlParamList = New ArrayList
+        sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_MONTH, month))
+        sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_YEAR, year))
+        Dim reader = WipDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        ' With no DataSet or no tables, a new empty table is returned, never Nothing.
+        If reader IsNot Nothing AndAlso reader.Tables.Count > 0 Then
+            Return reader.Tables(0)
+        Else
+            Return New DataTable()
+        End If
+
+    End Function
+
+End Class
