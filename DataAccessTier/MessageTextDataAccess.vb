@@ -1,0 +1,10 @@
+''' <summary>
+''' Runs the procedures of MessageText.
+''' </summary>
+Public Class MessageTextDataAccess
+    Private Const TABLE As String = "MessageText"
+
+    Public Shared Function GetAction(ByVal action As String, ByVal entity As MessageTextEntity) As DataSet
+        Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)
+    End Function
+End Class

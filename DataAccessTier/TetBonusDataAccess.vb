@@ -1,0 +1,14 @@
+''' <summary>
+''' Runs the procedures of TetBonus.
+''' </summary>
+Public Class TetBonusDataAccess
+    Private Const TABLE As String = "TetBonus"
+
+    Public Shared Function GetAction(ByVal action As String, ByVal entity As TetBonusEntity) As DataSet
+        Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)
+    End Function
+
+    Public Shared Function GetActionByAr(ByVal action As String, ByVal list As IEnumerable) As DataSet
+        Return DbHelper.RunList(DbHelper.ProcName(TABLE, action), list)
+    End Function
+End Class

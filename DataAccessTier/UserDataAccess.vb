@@ -1,0 +1,10 @@
+''' <summary>
+''' Runs the procedures of User.
+''' </summary>
+Public Class UserDataAccess
+    Private Const TABLE As String = "User"
+
+    Public Shared Function GetAction(ByVal action As String, ByVal entity As UserEntity) As DataSet
+        Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)
+    End Function
+End Class

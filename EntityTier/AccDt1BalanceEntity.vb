@@ -1,0 +1,18 @@
+''' <summary>
+''' A row of AccDt1Balance.
+''' </summary>
+Public Class AccDt1BalanceEntity
+    Inherits RowEntity
+
+    Public Property AccountID As String
+    Public Property CurrencyID As String
+    Public Property Detail1ID As String
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

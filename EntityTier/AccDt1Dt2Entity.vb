@@ -1,0 +1,17 @@
+''' <summary>
+''' A row of AccDt1Dt2.
+''' </summary>
+Public Class AccDt1Dt2Entity
+    Inherits RowEntity
+
+    Public Property AccountID As String
+    Public Property Detail1ID As String
+    Public Property Detail2ID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,15 @@
+''' <summary>
+''' A row of ApportionType.
+''' </summary>
+Public Class ApportionTypeEntity
+    Inherits RowEntity
+
+    Public Property ID As Object
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

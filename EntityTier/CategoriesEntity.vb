@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of Categories.
+''' </summary>
+Public Class CategoriesEntity
+    Inherits RowEntity
+
+    Public Property ID As String
+    Public Property Name As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,15 @@
+''' <summary>
+''' A row of CompanyIncomeTax.
+''' </summary>
+Public Class CompanyIncomeTaxEntity
+    Inherits RowEntity
+
+    Public Property ID As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of CompanyIncomeTax_balance.
+''' </summary>
+Public Class CompanyIncomeTax_balanceEntity
+    Inherits RowEntity
+
+    Public Property ID As Integer
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,17 @@
+''' <summary>
+''' A row of DE_balance.
+''' </summary>
+Public Class DE_balanceEntity
+    Inherits RowEntity
+
+    Public Const TABLE_NAME As String = "DE_balance"
+    Public Property DEID As String
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of DeclareItem.
+''' </summary>
+Public Class DeclareItemEntity
+    Inherits RowEntity
+
+    Public Const TABLE_NAME As String = "DeclareItem"
+    Public Property ID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of FA_balance.
+''' </summary>
+Public Class FA_balanceEntity
+    Inherits RowEntity
+
+    Public Property FAID As String
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

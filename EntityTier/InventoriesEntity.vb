@@ -1,0 +1,17 @@
+''' <summary>
+''' A row of Inventories.
+''' </summary>
+Public Class InventoriesEntity
+    Inherits RowEntity
+
+    Public Property ProductID As String
+    Public Property StoreID As String
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

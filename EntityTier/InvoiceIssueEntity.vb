@@ -1,0 +1,15 @@
+''' <summary>
+''' A row of InvoiceIssue.
+''' </summary>
+Public Class InvoiceIssueEntity
+    Inherits RowEntity
+
+    Public Property ID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

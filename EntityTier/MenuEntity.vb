@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of Menu.
+''' </summary>
+Public Class MenuEntity
+    Inherits RowEntity
+
+    Public Property itemID As String
+    Public Property parentID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

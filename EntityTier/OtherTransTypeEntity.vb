@@ -1,0 +1,16 @@
+''' <summary>
+''' A row of OtherTransType.
+''' </summary>
+Public Class OtherTransTypeEntity
+    Inherits RowEntity
+
+    Public Property ID As Object
+    Public Property Name As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

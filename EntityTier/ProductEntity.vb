@@ -1,0 +1,17 @@
+''' <summary>
+''' A row of Product.
+''' </summary>
+Public Class ProductEntity
+    Inherits RowEntity
+
+    Public Property CategoryID As String
+    Public Property ID As String
+    Public Property Name As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

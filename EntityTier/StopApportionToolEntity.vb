@@ -1,0 +1,15 @@
+''' <summary>
+''' A row of StopApportionTool.
+''' </summary>
+Public Class StopApportionToolEntity
+    Inherits RowEntity
+
+    Public Property ProductID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,17 @@
+''' <summary>
+''' A row of TaxDeclareReport_balance.
+''' </summary>
+Public Class TaxDeclareReport_balanceEntity
+    Inherits RowEntity
+
+    Public Property ID As Integer
+    Public Property Month As Integer
+    Public Property Year As Integer
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

@@ -1,0 +1,15 @@
+''' <summary>
+''' A row of Tool.
+''' </summary>
+Public Class ToolEntity
+    Inherits RowEntity
+
+    Public Property ID As String
+
+    Public Sub New()
+    End Sub
+
+    Public Sub New(ByVal row As DataRow)
+        MyBase.New(row)
+    End Sub
+End Class

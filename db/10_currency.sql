@@ -1,0 +1,28 @@
+-- Currencies. CurrencyBus runs the Status_* procedures.
+DROP TABLE IF EXISTS Currency;
+CREATE TABLE Currency (
+  ID VARCHAR(10) NOT NULL PRIMARY KEY,
+  Name VARCHAR(100) NULL
+);
+
+DROP PROCEDURE IF EXISTS Status_GetAll;
+DROP PROCEDURE IF EXISTS Status_GetByKey;
+DROP PROCEDURE IF EXISTS Status_Insert;
+DROP PROCEDURE IF EXISTS Status_Update;
+DROP PROCEDURE IF EXISTS Status_Save;
+DROP PROCEDURE IF EXISTS Status_Delete;
+DELIMITER //
+CREATE PROCEDURE Status_GetAll()
+  SELECT ID, Name FROM Currency ORDER BY ID //
+CREATE PROCEDURE Status_GetByKey(p_ID VARCHAR(10))
+  SELECT ID, Name FROM Currency WHERE ID = p_ID //
+CREATE PROCEDURE Status_Insert(p_ID VARCHAR(10), p_Name VARCHAR(100))
+  INSERT INTO Currency (ID, Name) VALUES (p_ID, p_Name) //
+CREATE PROCEDURE Status_Update(p_ID VARCHAR(10), p_Name VARCHAR(100))
+  UPDATE Currency SET Name = p_Name WHERE ID = p_ID //
+CREATE PROCEDURE Status_Save(p_ID VARCHAR(10), p_Name VARCHAR(100))
+  INSERT INTO Currency (ID, Name) VALUES (p_ID, p_Name)
+  ON DUPLICATE KEY UPDATE Name = p_Name //
+CREATE PROCEDURE Status_Delete(p_ID VARCHAR(10))
+  DELETE FROM Currency WHERE ID = p_ID //
+DELIMITER ;

@@ -1,0 +1,28 @@
+Imports MySqlConnector
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' Puts the test database in a known state: empties tables and adds rows that no Bus call makes.
+''' </summary>
+Public Module Database
+    Private Const ConnectionString As String = "Server=127.0.0.1;Port=3307;Database=accounting;User ID=accounting;Password=accounting"
+
+    Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
+        Using conn As New MySqlConnection(ConnectionString)
+            conn.Open()
+            Using cmd As New MySqlCommand(sql, conn)
+                For i As Integer = 0 To values.Length - 1
+                    cmd.Parameters.AddWithValue("@p" & i, values(i))
+                Next
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+    End Sub
+
+    Public Sub Empty(ByVal ParamArray tables() As String)
+        For Each table As String In tables
+            Execute("DELETE FROM " & table)
+        Next
+    End Sub
+End Module
