@@ -5,6 +5,9 @@ Public Class AuthoritiesEntity
     Inherits RowEntity
 
     Public Property userID As String
+    Public Property itemID As String
+    ' The value of the right given, as RightBus.getItemRightByValue takes it.
+    Public Property RightValue As Integer
 
     Public Sub New()
     End Sub

@@ -1,11 +1,12 @@
 ''' <summary>
-''' A row of User.
+''' A row of AppUser.
 ''' </summary>
 Public Class UserEntity
     Inherits RowEntity
 
-    Public Property passWord As String
     Public Property userID As String
+    Public Property userName As String
+    Public Property passWord As String
 
     Public Sub New()
     End Sub

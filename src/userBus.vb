@@ -53,16 +53,14 @@ Public Class UserBus
     Public Shared Function ListDataByKey(ByVal puserID As String) As DataSet
         item = New UserEntity
         item.userID = puserID
-        ' Runs the user-and-password query with only userID set on the entity.
-        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_PASS, item)
+        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
 
         Return myData
     End Function
     Public Shared Function ListDataByUserID(ByVal puserID As String) As DataSet
         item = New UserEntity
         item.userID = puserID
-        ' Same call as ListDataByKey.
-        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_PASS, item)
+        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
 
         Return myData
     End Function
