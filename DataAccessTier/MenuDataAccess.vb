@@ -17,8 +17,8 @@ Public Class MenuDataAccess
         Return DbHelper.RunList(DbHelper.ProcName(TABLE, action), list)
     End Function
 
-    Public Shared Function GetAction_(ByVal action As String, ByVal newItemID As Object, ByVal newParentID As Object) As DataSet
-        Return DbHelper.RunValues(DbHelper.ProcName(TABLE, action), newItemID, newParentID)
+    Public Shared Function GetAction_(ByVal action As String, ByVal itemID As Object, ByVal newItemID As Object, ByVal newParentID As Object) As DataSet
+        Return DbHelper.RunValues(DbHelper.ProcName(TABLE, action), itemID, newItemID, newParentID)
     End Function
 
     Public Shared Function GetAction_ParentID_UserID(ByVal action As String, ByVal parentID As Object, ByVal userID As Object) As DataSet

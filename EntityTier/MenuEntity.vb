@@ -6,6 +6,9 @@ Public Class MenuEntity
 
     Public Property itemID As String
     Public Property parentID As String
+    Public Property itemName As String
+    Public Property command As String
+    Public Property orderDisplay As Integer
 
     Public Sub New()
     End Sub

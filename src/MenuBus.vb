@@ -210,7 +210,7 @@ Public Class MenuBus
         Try
 
 
-            _functionName = "GetAction"
+            _functionName = "GetNewItemIDByParentID"
             _MenuEntity = New EntityTier.MenuEntity
             _MenuEntity.parentID = parentID
 
@@ -250,7 +250,7 @@ Public Class MenuBus
     ''' </summary>
     Public Shared Function GetNewOrderDisplayByParentID(ByVal parentID As String) As Integer
         Try
-            _functionName = "GetAction"
+            _functionName = "GetNewOrderDisplayByParentID"
 
             _MenuEntity = New EntityTier.MenuEntity
             _MenuEntity.parentID = parentID
@@ -281,7 +281,7 @@ Public Class MenuBus
         MenuDataAccess.GetAction("UpdateOrderDisplayForDecrease", oldOrder, newOrder, obj)
     End Sub
     Public Shared Sub UpdateByDrapDrop(ByVal _itemID As String, ByVal newItemID As String, ByVal newParentiD As String)
-        MenuDataAccess.GetAction_("UpdateByDrapDrop", newItemID, newParentiD)
+        MenuDataAccess.GetAction_("UpdateByDrapDrop", _itemID, newItemID, newParentiD)
     End Sub
 
 End Class
