@@ -1,8 +1,8 @@
 ''' <summary>
-''' Runs the procedures of MessageText.
+''' Runs the procedures of MessageTextDB.
 ''' </summary>
 Public Class MessageTextDataAccess
-    Private Const TABLE As String = "MessageText"
+    Private Const TABLE As String = "MessageTextDB"
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As MessageTextEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

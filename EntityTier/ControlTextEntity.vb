@@ -5,6 +5,7 @@ Public Class ControlTextEntity
     Inherits RowEntity
 
     Public Property Name As String
+    Public Property Text As String
 
     Public Sub New()
     End Sub

@@ -1,10 +1,11 @@
 ''' <summary>
-''' A row of MessageText.
+''' A row of MessageTextDB.
 ''' </summary>
 Public Class MessageTextEntity
     Inherits RowEntity
 
     Public Property MessageID As String
+    Public Property Text As String
 
     Public Sub New()
     End Sub

@@ -7,7 +7,7 @@ Public Class ConfigBus
     Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        sql = "[Status_GetAll]"
+        sql = "[Config_GetAll]"
         Dim ds As DataSet = ConfigDataAccess.GetAction(sql, Nothing)
         ' A DataSet of Nothing yields an empty list. A DataSet that is not Nothing must hold at
         ' least one table.
@@ -22,9 +22,9 @@ Public Class ConfigBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim hs As New Hashtable
-        sql = "[Status_GetAll]"
+        sql = "[Config_GetAll]"
         Dim ds As DataSet
-        ds = ConfigDataAccess.GetAction("[Status_GetAll]", Nothing)
+        ds = ConfigDataAccess.GetAction("[Config_GetAll]", Nothing)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New ConfigEntity(r)
@@ -37,7 +37,7 @@ Public Class ConfigBus
     End Function
     Public Shared Function GetListTable() As DataTable
         Dim tbl As New DataTable
-        sql = "[Status_GetAll]"
+        sql = "[Config_GetAll]"
         Dim ds As DataSet
         ds = ConfigDataAccess.GetAction(sql, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
@@ -52,7 +52,7 @@ Public Class ConfigBus
         ' The key sent to the procedure is the setting name, even though the parameter is called
         ' ID.
         da.Name = ID
-        Dim ds As DataSet = ConfigDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = ConfigDataAccess.GetAction("[Config_GetByKey]", da)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ConfigEntity(ds.Tables(0).Rows(0))
@@ -61,23 +61,23 @@ Public Class ConfigBus
     End Function
 
     Public Shared Function AddNew(ByVal obj As ConfigEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[Config_Insert]"
         ConfigDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As ConfigEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[Config_Update]"
         ConfigDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As ConfigEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[Config_Delete]"
         ConfigDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As ConfigEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[Config_Save]"
         ConfigDataAccess.GetAction(sql, obj)
         Return 1
     End Function

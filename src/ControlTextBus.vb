@@ -8,7 +8,7 @@ Public Class ControlTextBus
     Private Shared da As ControlTextEntity
 
     Public Shared Function GetListArr() As ArrayList
-        sql = "Status_GetAll"
+        sql = "ControlText_GetAll"
         Dim lst As New ArrayList
         Dim r As DataRow
         Dim ds As DataSet = ControlTextDataAccess.GetAction(sql, Nothing)
@@ -21,7 +21,7 @@ Public Class ControlTextBus
         Return lst
     End Function
     Public Shared Function GetListHash() As Hashtable
-        sql = "Status_GetAll"
+        sql = "ControlText_GetAll"
         Dim r As DataRow
         Dim ds As DataSet
         Dim ha As New Hashtable
@@ -35,7 +35,7 @@ Public Class ControlTextBus
         Return ha
     End Function
     Public Shared Function GetListTable() As DataTable
-        sql = "Status_GetAll"
+        sql = "ControlText_GetAll"
         Dim ds As DataSet
         Dim tblResult As New DataTable
         ds = ControlTextDataAccess.GetAction(sql, Nothing)
@@ -50,7 +50,7 @@ Public Class ControlTextBus
     Public Shared Function GetItemByKey(ByVal name As String) As ControlTextEntity
         da = New ControlTextEntity()
         da.Name = name
-        Dim ds As DataSet = ControlTextDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = ControlTextDataAccess.GetAction("[ControlText_GetByKey]", da)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ControlTextEntity(ds.Tables(0).Rows(0))
@@ -59,23 +59,23 @@ Public Class ControlTextBus
     End Function
 
     Public Shared Function AddNew(ByVal obj As ControlTextEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[ControlText_Insert]"
         ControlTextDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As ControlTextEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[ControlText_Update]"
         ControlTextDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As ControlTextEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[ControlText_Delete]"
         ControlTextDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As ControlTextEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[ControlText_Save]"
         ControlTextDataAccess.GetAction(sql, obj)
         Return 1
     End Function
