@@ -6,6 +6,12 @@ Public Class FACostAdjustmentEntity
 
     Public Property ID As String
     Public Property Number As String
+    Public Property DateAdjustment As Date
+    Public Property FAID As String
+    Public Property ReasonID As Integer
+    Public Property AmountIncreased As Double
+    Public Property AmountDecreased As Double
+    Public Property Description As String
 
     Public Sub New()
     End Sub

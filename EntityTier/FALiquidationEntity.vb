@@ -7,6 +7,8 @@ Public Class FALiquidationEntity
     Public Property FAID As String
     Public Property ID As String
     Public Property Number As String
+    Public Property LiquidationDate As Date
+    Public Property Description As String
 
     Public Sub New()
     End Sub

@@ -6,6 +6,8 @@ Public Class FA_balanceEntity
 
     Public Property FAID As String
     Public Property Year As Integer
+    Public Property OrgCost As Double
+    Public Property DepValue As Double
 
     Public Sub New()
     End Sub

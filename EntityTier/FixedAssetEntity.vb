@@ -7,6 +7,8 @@ Public Class FixedAssetEntity
     Public Property ID As String
     Public Property Name As String
     Public Property OrgCost As Double
+    Public Property UsedDate As Date
+    Public Property LifeMonths As Integer
 
     Public Sub New()
     End Sub
