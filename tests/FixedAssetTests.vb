@@ -162,8 +162,8 @@ Public Class FixedAssetTests
     Public Sub AnAssetIsNotLiquidatedTwice()
         FALiquidationBus.AddNew(New FALiquidationEntity With {.ID = "TL01", .Number = "TL/01", .FAID = "TS01", .LiquidationDate = #1/10/2026#})
         Assert.True(FALiquidationBus.isExistFAID("TS01"))
-        Assert.ThrowsAny(Of Exception)(Sub() FALiquidationBus.AddNew(New FALiquidationEntity With {.ID = "TL02", .Number = "TL/02", .FAID = "TS01", .LiquidationDate = #2/10/2026#}))
-        Assert.ThrowsAny(Of Exception)(Sub() FALiquidationBus.Save(New FALiquidationEntity With {.ID = "TL03", .Number = "TL/03", .FAID = "TS01", .LiquidationDate = #2/10/2026#}))
+        Assert.Throws(Of MySqlConnector.MySqlException)(Sub() FALiquidationBus.AddNew(New FALiquidationEntity With {.ID = "TL02", .Number = "TL/02", .FAID = "TS01", .LiquidationDate = #2/10/2026#}))
+        Assert.Throws(Of MySqlConnector.MySqlException)(Sub() FALiquidationBus.Save(New FALiquidationEntity With {.ID = "TL03", .Number = "TL/03", .FAID = "TS01", .LiquidationDate = #2/10/2026#}))
         FALiquidationBus.Save(New FALiquidationEntity With {.ID = "TL01", .Number = "TL/09", .FAID = "TS01", .LiquidationDate = #1/10/2026#})
         Assert.Equal({"TL/09"}, FALiquidationBus.GetListTable().Rows.Cast(Of DataRow)().Select(Function(r) CStr(r("Number"))).ToArray())
     End Sub
