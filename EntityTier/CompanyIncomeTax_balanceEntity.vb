@@ -6,6 +6,7 @@ Public Class CompanyIncomeTax_balanceEntity
 
     Public Property ID As Integer
     Public Property Year As Integer
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

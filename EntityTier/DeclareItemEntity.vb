@@ -5,7 +5,9 @@ Public Class DeclareItemEntity
     Inherits RowEntity
 
     Public Const TABLE_NAME As String = "DeclareItem"
-    Public Property ID As String
+    Public Property ID As Integer
+    Public Property Name As String
+    Public Property InvoiceTypeID As Integer
 
     Public Sub New()
     End Sub

@@ -5,6 +5,7 @@ Public Class TaxDeclareReportEntity
     Inherits RowEntity
 
     Public Property ID As Integer
+    Public Property Name As String
 
     Public Sub New()
     End Sub

@@ -7,6 +7,7 @@ Public Class TaxDeclareReport_balanceEntity
     Public Property ID As Integer
     Public Property Month As Integer
     Public Property Year As Integer
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub
