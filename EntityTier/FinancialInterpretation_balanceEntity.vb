@@ -6,6 +6,8 @@ Public Class FinancialInterpretation_balanceEntity
 
     Public Property ID As Integer
     Public Property Year As Integer
+    Public Property Content As String
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

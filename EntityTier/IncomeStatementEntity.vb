@@ -5,6 +5,7 @@ Public Class IncomeStatementEntity
     Inherits RowEntity
 
     Public Property ID As Integer
+    Public Property Name As String
 
     Public Sub New()
     End Sub
