@@ -1,6 +1,7 @@
 ''' <summary>
-''' Runs the procedures of CompanyIncomeTax. Its Bus names the Status_* procedures that Currency runs, so
-''' this class puts its table in front of every name: Status_GetAll runs CompanyIncomeTax_Status_GetAll.
+''' Runs the procedures of CompanyIncomeTax. Its Bus names the Status_* procedures that
+''' Currency runs, so this class puts its table in front of every name: Status_GetAll runs
+''' CompanyIncomeTax_Status_GetAll.
 ''' </summary>
 Public Class CompanyIncomeTaxDataAccess
     Private Const TABLE As String = "CompanyIncomeTax"
