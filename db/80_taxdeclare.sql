@@ -56,21 +56,21 @@ DROP PROCEDURE IF EXISTS DeclareItem_Update;
 DROP PROCEDURE IF EXISTS DeclareItem_Save;
 DROP PROCEDURE IF EXISTS DeclareItem_Delete;
 DROP PROCEDURE IF EXISTS EIP_ListDeclareItemByInvoiceType;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_GetAll;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_GetByKey;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_Insert;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_Update;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_Save;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_Delete;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_Status_UpdateID;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_GetAll;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_GetByKey;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_Insert;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_Update;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_Save;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_Delete;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_Get_By_Year;
-DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Status_UpdateID;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_GetAll;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_GetByKey;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_Insert;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_Update;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_Save;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_Delete;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_UpdateID;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_GetAll;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_GetByKey;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Insert;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Update;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Save;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Delete;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_Get_By_Year;
+DROP PROCEDURE IF EXISTS CompanyIncomeTax_balance_UpdateID;
 DELIMITER //
 CREATE PROCEDURE TaxDeclareReport_SelectAll()
   SELECT ID, Name FROM TaxDeclareReport ORDER BY ID //
@@ -133,41 +133,41 @@ CREATE PROCEDURE DeclareItem_Delete(p_ID INT)
 CREATE PROCEDURE EIP_ListDeclareItemByInvoiceType(p_InvoiceTypeID INT)
   SELECT ID, Name, InvoiceTypeID FROM DeclareItem WHERE InvoiceTypeID = p_InvoiceTypeID ORDER BY ID //
 
-CREATE PROCEDURE CompanyIncomeTax_Status_GetAll()
+CREATE PROCEDURE CompanyIncomeTax_GetAll()
   SELECT ID, Name FROM CompanyIncomeTax ORDER BY ID //
-CREATE PROCEDURE CompanyIncomeTax_Status_GetByKey(p_ID INT)
+CREATE PROCEDURE CompanyIncomeTax_GetByKey(p_ID INT)
   SELECT ID, Name FROM CompanyIncomeTax WHERE ID = p_ID //
-CREATE PROCEDURE CompanyIncomeTax_Status_Insert(p_ID INT, p_Name VARCHAR(255))
+CREATE PROCEDURE CompanyIncomeTax_Insert(p_ID INT, p_Name VARCHAR(255))
   INSERT INTO CompanyIncomeTax (ID, Name) VALUES (p_ID, p_Name) //
-CREATE PROCEDURE CompanyIncomeTax_Status_Update(p_ID INT, p_Name VARCHAR(255))
+CREATE PROCEDURE CompanyIncomeTax_Update(p_ID INT, p_Name VARCHAR(255))
   UPDATE CompanyIncomeTax SET Name = p_Name WHERE ID = p_ID //
-CREATE PROCEDURE CompanyIncomeTax_Status_Save(p_ID INT, p_Name VARCHAR(255))
+CREATE PROCEDURE CompanyIncomeTax_Save(p_ID INT, p_Name VARCHAR(255))
   INSERT INTO CompanyIncomeTax (ID, Name) VALUES (p_ID, p_Name)
   ON DUPLICATE KEY UPDATE Name = p_Name //
-CREATE PROCEDURE CompanyIncomeTax_Status_Delete(p_ID INT)
+CREATE PROCEDURE CompanyIncomeTax_Delete(p_ID INT)
   DELETE FROM CompanyIncomeTax WHERE ID = p_ID //
-CREATE PROCEDURE CompanyIncomeTax_Status_UpdateID(p_ID INT, p_newID INT)
+CREATE PROCEDURE CompanyIncomeTax_UpdateID(p_ID INT, p_newID INT)
   UPDATE CompanyIncomeTax SET ID = p_newID WHERE ID = p_ID //
 
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_GetAll()
+CREATE PROCEDURE CompanyIncomeTax_balance_GetAll()
   SELECT ID, Year, Amount FROM CompanyIncomeTax_balance ORDER BY Year, ID //
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_GetByKey(p_ID INT, p_Year INT)
+CREATE PROCEDURE CompanyIncomeTax_balance_GetByKey(p_ID INT, p_Year INT)
   SELECT ID, Year, Amount FROM CompanyIncomeTax_balance WHERE ID = p_ID AND Year = p_Year //
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_Insert(p_ID INT, p_Year INT, p_Amount DOUBLE)
+CREATE PROCEDURE CompanyIncomeTax_balance_Insert(p_ID INT, p_Year INT, p_Amount DOUBLE)
   INSERT INTO CompanyIncomeTax_balance (ID, Year, Amount) VALUES (p_ID, p_Year, p_Amount) //
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_Update(p_ID INT, p_Year INT, p_Amount DOUBLE)
+CREATE PROCEDURE CompanyIncomeTax_balance_Update(p_ID INT, p_Year INT, p_Amount DOUBLE)
   UPDATE CompanyIncomeTax_balance SET Amount = p_Amount WHERE ID = p_ID AND Year = p_Year //
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_Save(p_ID INT, p_Year INT, p_Amount DOUBLE)
+CREATE PROCEDURE CompanyIncomeTax_balance_Save(p_ID INT, p_Year INT, p_Amount DOUBLE)
   INSERT INTO CompanyIncomeTax_balance (ID, Year, Amount) VALUES (p_ID, p_Year, p_Amount)
   ON DUPLICATE KEY UPDATE Amount = p_Amount //
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_Delete(p_ID INT, p_Year INT)
+CREATE PROCEDURE CompanyIncomeTax_balance_Delete(p_ID INT, p_Year INT)
   DELETE FROM CompanyIncomeTax_balance WHERE ID = p_ID AND Year = p_Year //
 -- The amounts of one year, with the name of their line.
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_Get_By_Year(p_year INT)
+CREATE PROCEDURE CompanyIncomeTax_balance_Get_By_Year(p_year INT)
   SELECT b.ID, c.Name, b.Year, b.Amount
   FROM CompanyIncomeTax_balance b LEFT JOIN CompanyIncomeTax c ON c.ID = b.ID
   WHERE b.Year = p_year ORDER BY b.ID //
 -- Renumbers the line's amount of that year only.
-CREATE PROCEDURE CompanyIncomeTax_balance_Status_UpdateID(p_ID INT, p_newID INT, p_year INT)
+CREATE PROCEDURE CompanyIncomeTax_balance_UpdateID(p_ID INT, p_newID INT, p_year INT)
   UPDATE CompanyIncomeTax_balance SET ID = p_newID WHERE ID = p_ID AND Year = p_year //
 DELIMITER ;

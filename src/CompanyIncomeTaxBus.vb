@@ -10,7 +10,7 @@ Public Class CompanyIncomeTaxBus
     Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_GetAll]"
         Dim ds As DataSet = CompanyIncomeTaxDataAccess.GetAction(sql, Nothing)
         ' A DataSet of Nothing yields an empty list. A DataSet that is not Nothing must hold at
         ' least one table.
@@ -25,9 +25,9 @@ Public Class CompanyIncomeTaxBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim hs As New Hashtable
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_GetAll]"
         Dim ds As DataSet
-        ds = CompanyIncomeTaxDataAccess.GetAction("[Status_GetAll]", Nothing)
+        ds = CompanyIncomeTaxDataAccess.GetAction("[CompanyIncomeTax_GetAll]", Nothing)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CompanyIncomeTaxEntity(r)
@@ -40,7 +40,7 @@ Public Class CompanyIncomeTaxBus
 
     Public Shared Function GetListTable() As DataTable
         Dim tbl As New DataTable
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_GetAll]"
         Dim ds As DataSet
         ds = CompanyIncomeTaxDataAccess.GetAction(sql, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
@@ -54,7 +54,7 @@ Public Class CompanyIncomeTaxBus
     Public Shared Function GetItemByKey(ByVal ID As Integer) As CompanyIncomeTaxEntity
         da = New CompanyIncomeTaxEntity
         da.ID = ID
-        Dim ds As DataSet = CompanyIncomeTaxDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = CompanyIncomeTaxDataAccess.GetAction("[CompanyIncomeTax_GetByKey]", da)
         ' Only the first matching row is used. No DataSet or no rows gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CompanyIncomeTaxEntity(ds.Tables(0).Rows(0))
@@ -63,30 +63,30 @@ Public Class CompanyIncomeTaxBus
     End Function
 
     Public Shared Function AddNew(ByVal obj As CompanyIncomeTaxEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[CompanyIncomeTax_Insert]"
         CompanyIncomeTaxDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As CompanyIncomeTaxEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[CompanyIncomeTax_Update]"
         CompanyIncomeTaxDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As CompanyIncomeTaxEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[CompanyIncomeTax_Save]"
         CompanyIncomeTaxDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As CompanyIncomeTaxEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[CompanyIncomeTax_Delete]"
         CompanyIncomeTaxDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function UpdateID(ByVal ID As Integer, ByVal newID As Integer) As Integer
-        sql = "Status_UpdateID"
+        sql = "CompanyIncomeTax_UpdateID"
         Dim lst As New ArrayList
-        ' The names @ID and @newID must match the parameter names of Status_UpdateID.
+        ' The names @ID and @newID must match the parameter names of CompanyIncomeTax_UpdateID.
         lst.Add(New SqlParamValueEntity("@ID", ID))
         lst.Add(New SqlParamValueEntity("@newID", newID))
         CompanyIncomeTaxDataAccess.GetActionByAr(sql, lst)

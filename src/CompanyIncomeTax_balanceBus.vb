@@ -11,7 +11,7 @@ Public Class CompanyIncomeTax_balanceBus
     Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_balance_GetAll]"
         Dim ds As DataSet = CompanyIncomeTax_balanceDataAccess.GetAction(sql, Nothing)
         ' A DataSet of Nothing yields an empty list. A DataSet that is not Nothing must hold at
         ' least one table.
@@ -26,9 +26,9 @@ Public Class CompanyIncomeTax_balanceBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim hs As New Hashtable
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_balance_GetAll]"
         Dim ds As DataSet
-        ds = CompanyIncomeTax_balanceDataAccess.GetAction("[Status_GetAll]", Nothing)
+        ds = CompanyIncomeTax_balanceDataAccess.GetAction("[CompanyIncomeTax_balance_GetAll]", Nothing)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CompanyIncomeTax_balanceEntity(r)
@@ -42,7 +42,7 @@ Public Class CompanyIncomeTax_balanceBus
 
     Public Shared Function GetListTable() As DataTable
         Dim tbl As New DataTable
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_balance_GetAll]"
         Dim ds As DataSet
         ds = CompanyIncomeTax_balanceDataAccess.GetAction(sql, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
@@ -58,7 +58,7 @@ Public Class CompanyIncomeTax_balanceBus
         da = New CompanyIncomeTax_balanceEntity
         da.ID = ID
         da.Year = year
-        Dim ds As DataSet = CompanyIncomeTax_balanceDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = CompanyIncomeTax_balanceDataAccess.GetAction("[CompanyIncomeTax_balance_GetByKey]", da)
         ' Only the first row for the ID and year pair is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CompanyIncomeTax_balanceEntity(ds.Tables(0).Rows(0))
@@ -67,28 +67,28 @@ Public Class CompanyIncomeTax_balanceBus
     End Function
 
     Public Shared Function AddNew(ByVal obj As CompanyIncomeTax_balanceEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[CompanyIncomeTax_balance_Insert]"
         CompanyIncomeTax_balanceDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As CompanyIncomeTax_balanceEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[CompanyIncomeTax_balance_Update]"
         CompanyIncomeTax_balanceDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As CompanyIncomeTax_balanceEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[CompanyIncomeTax_balance_Save]"
         CompanyIncomeTax_balanceDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As CompanyIncomeTax_balanceEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[CompanyIncomeTax_balance_Delete]"
         CompanyIncomeTax_balanceDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function ListData() As DataTable
-        sql = "[Status_GetAll]"
+        sql = "[CompanyIncomeTax_balance_GetAll]"
         Dim ds As DataSet
         Dim tbl As New DataTable
         ds = CompanyIncomeTax_balanceDataAccess.GetAction(sql, Nothing)
@@ -100,9 +100,9 @@ Public Class CompanyIncomeTax_balanceBus
         Return New DataTable
     End Function
     Public Shared Function ListByYear(ByVal year As Integer) As DataTable
-        sql = "Status_Get_By_Year"
+        sql = "CompanyIncomeTax_balance_Get_By_Year"
         Dim lstPara As New ArrayList
-        ' @year must match the parameter name of Status_Get_By_Year.
+        ' @year must match the parameter name of CompanyIncomeTax_balance_Get_By_Year.
         lstPara.Add(New SqlParamValueEntity("@year", year))
         Dim ds As DataSet
         Dim tbl As New DataTable
@@ -113,7 +113,7 @@ Public Class CompanyIncomeTax_balanceBus
         Return New DataTable
     End Function
     Public Shared Function UpdateID(ByVal ID As Integer, ByVal newID As Integer, ByVal year As Integer) As Integer
-        sql = "Status_UpdateID"
+        sql = "CompanyIncomeTax_balance_UpdateID"
         Dim lst As New ArrayList
         lst.Add(New SqlParamValueEntity("@ID", ID))
         lst.Add(New SqlParamValueEntity("@newID", newID))
