@@ -54,6 +54,8 @@ Public Class DE_depEntriesBus
     Public Shared Function GetItemByKey(ByVal ID As String, ByVal month As Integer, ByVal year As Integer) As DE_depEntriesEntity
         keyItem = New DE_depEntriesEntity
         keyItem.ID = ID
+        keyItem.Month = month
+        keyItem.Year = year
         Dim ds As DataSet = DE_depEntriesDataAccess.GetAction(EIConstant.SELECTBYKEY, keyItem)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New DE_depEntriesEntity(ds.Tables(0).Rows(0))

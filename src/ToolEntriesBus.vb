@@ -70,6 +70,8 @@ Public Class ToolEntriesBus
 
         item = New ToolEntriesEntity
         item.ID = ID
+        item.Month = month
+        item.Year = year
         Dim reader = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
         If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
             Return New ToolEntriesEntity(reader.Tables(0).Rows(0))
