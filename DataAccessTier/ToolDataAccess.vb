@@ -1,8 +1,9 @@
 ''' <summary>
-''' Runs the procedures of Tool.
+''' Runs the procedures of Tool. ToolBus passes whole procedure names (ToolGetAll), so no table
+''' goes in front.
 ''' </summary>
 Public Class ToolDataAccess
-    Private Const TABLE As String = "Tool"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As ToolEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

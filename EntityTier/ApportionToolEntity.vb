@@ -5,6 +5,9 @@ Public Class ApportionToolEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property ProductID As String
+    Public Property AccountID As String
+    Public Property Rate As Double
 
     Public Sub New()
     End Sub

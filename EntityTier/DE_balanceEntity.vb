@@ -7,6 +7,9 @@ Public Class DE_balanceEntity
     Public Const TABLE_NAME As String = "DE_balance"
     Public Property DEID As String
     Public Property Year As Integer
+    Public Property Name As String
+    Public Property Amount As Double
+    Public Property ProgAppValue As Double
 
     Public Sub New()
     End Sub

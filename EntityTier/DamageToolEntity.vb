@@ -6,6 +6,8 @@ Public Class DamageToolEntity
 
     Public Const TABLE_NAME As String = "DamageTool"
     Public Property ProductID As String
+    Public Property DamageDate As Date
+    Public Property Description As String
 
     Public Sub New()
     End Sub

@@ -5,6 +5,8 @@ Public Class StopApportionToolEntity
     Inherits RowEntity
 
     Public Property ProductID As String
+    Public Property StopDate As Date
+    Public Property Description As String
 
     Public Sub New()
     End Sub

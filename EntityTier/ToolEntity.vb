@@ -5,6 +5,15 @@ Public Class ToolEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Name As String
+    Public Property ApportionTypeID As Integer
+    Public Property StartDate As Date
+    Public Property Amount As Double
+    Public Property Months As Integer
+    Public Property DebitAccountID As String
+    Public Property CreditAccountID As String
+    Public Property CurrencyID As String
+    Public Property HideYear As Integer
 
     Public Sub New()
     End Sub

@@ -6,6 +6,8 @@ Public Class Tool_balanceEntity
 
     Public Property ProductID As String
     Public Property Year As Integer
+    Public Property Amount As Double
+    Public Property ProgAppValue As Double
 
     Public Sub New()
     End Sub
