@@ -1,8 +1,8 @@
 ''' <summary>
-''' Runs the procedures of InnerImExport.
+''' Runs the procedures of InnerImExport. Its Bus passes whole procedure names.
 ''' </summary>
 Public Class InnerImExportDataAccess
-    Private Const TABLE As String = "InnerImExport"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As InnerImExportEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

@@ -5,6 +5,8 @@ Public Class InnerImExportTypeEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Name As String
+    Public Property IsImport As Boolean
 
     Public Sub New()
     End Sub

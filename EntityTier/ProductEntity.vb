@@ -4,9 +4,11 @@
 Public Class ProductEntity
     Inherits RowEntity
 
-    Public Property CategoryID As String
     Public Property ID As String
     Public Property Name As String
+    Public Property CategoryID As String
+    Public Property Type As Integer
+    Public Property OutsideTrack As Boolean
 
     Public Sub New()
     End Sub

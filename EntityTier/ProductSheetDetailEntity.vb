@@ -4,9 +4,13 @@
 Public Class ProductSheetDetailEntity
     Inherits RowEntity
 
-    Public Property EmployeeID As String
     Public Property ID As String
     Public Property ProductSheetID As String
+    Public Property EmployeeID As String
+    Public Property ProductID As String
+    Public Property Quantity As Double
+    Public Property Price As Double
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

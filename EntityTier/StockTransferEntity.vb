@@ -6,6 +6,11 @@ Public Class StockTransferEntity
 
     Public Property ID As String
     Public Property Number As String
+    Public Property [Date] As Date
+    Public Property FromStoreID As String
+    Public Property ToStoreID As String
+    Public Property ObjectName As String
+    Public Property Description As String
     Public Property Status As Object
 
     Public Sub New()

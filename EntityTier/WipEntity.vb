@@ -4,9 +4,12 @@
 Public Class WipEntity
     Inherits RowEntity
 
-    Public Property ProductID As String
     Public Property StoreID As String
+    Public Property ProductID As String
     Public Property Year As Integer
+    Public Property Month As Integer
+    Public Property Quantity As Double
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

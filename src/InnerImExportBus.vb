@@ -220,7 +220,7 @@ Public Class InnerImExportBus
                 ' the stored maximum is cut off here before parsing, so those four characters must
                 ' be digits.
                 MaxInnerImExportNumber = MaxInnerImExportNumber.Substring(0, 4)
-                MaxInnerImExportNumber = "XXXX" & CType(MaxInnerImExportNumber, Integer) + 1
+                MaxInnerImExportNumber = "0000" & CType(MaxInnerImExportNumber, Integer) + 1
                 MaxInnerImExportNumber = Right(MaxInnerImExportNumber, 4)
                 ' The suffix is a dot, a two-digit month and the last two digits of the year.
                 ' Month 3 and year 2024 give ".0324", and month 12 and year 2024 give ".1224".

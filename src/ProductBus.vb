@@ -235,6 +235,7 @@ Public Class ProductBus
     Public Shared Function ListTableByExcludeType_OutsideTrack(ByVal Type As Integer, ByVal outsideTrack As Boolean) As DataTable
         Dim _arr As New ArrayList
         _sql = SQL_Product_ListByExcludeType_OutsideTrack
+        _arr.Add(New SqlParamValueEntity("@Type", Type))
         _arr.Add(New SqlParamValueEntity("@OutsideTrack", outsideTrack))
         Dim ds As DataSet = ProductDataAccess.GetActionByAr(_sql, _arr)
 

@@ -243,7 +243,7 @@ Public Class StockTransferBus
                 End If
                 ' Reached when the maximum has fewer than four characters, including the empty
                 ' string from a DBNull maximum.
-                Return "CK" & IIf(isShowMonth, "CK" & Microsoft.VisualBasic.Right("00" & month.ToString(), 2) & Microsoft.VisualBasic.Right(year.ToString(), 2), String.Empty)
+                Return "0001" & IIf(isShowMonth, "CK" & Microsoft.VisualBasic.Right("00" & month.ToString(), 2) & Microsoft.VisualBasic.Right(year.ToString(), 2), String.Empty)
             End If
             Return String.Empty
         Catch ex As Exception
