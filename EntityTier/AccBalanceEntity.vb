@@ -7,6 +7,10 @@ Public Class AccBalanceEntity
     Public Property AccountID As String
     Public Property CurrencyID As String
     Public Property Year As Integer
+    Public Property OpenDebitVND As Double
+    Public Property OpenCreditVND As Double
+    Public Property OpenDebitCurrency As Double
+    Public Property OpenCreditCurrency As Double
 
     Public Sub New()
     End Sub

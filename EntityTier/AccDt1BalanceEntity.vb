@@ -8,6 +8,10 @@ Public Class AccDt1BalanceEntity
     Public Property CurrencyID As String
     Public Property Detail1ID As String
     Public Property Year As Integer
+    Public Property OpenDebitVND As Double
+    Public Property OpenCreditVND As Double
+    Public Property OpenDebitCurrency As Double
+    Public Property OpenCreditCurrency As Double
 
     Public Sub New()
     End Sub

@@ -5,6 +5,7 @@ Public Class CustomerTypeEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Name As String
 
     Public Sub New()
     End Sub

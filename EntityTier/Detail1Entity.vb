@@ -11,6 +11,8 @@ Public Class Detail1Entity
     Public Property ObjectGroupID As Integer
     Public Property TaxCode As String
     Public Property Tel As String
+    Public Property CustomerTypeID As String
+    Public Property VendorTypeID As String
 
     Public Sub New()
     End Sub

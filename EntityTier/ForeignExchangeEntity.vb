@@ -7,6 +7,7 @@ Public Class ForeignExchangeEntity
     Public Property CurrencyID As String
     Public Property Month As Integer
     Public Property Year As Integer
+    Public Property Rate As Double
 
     Public Sub New()
     End Sub

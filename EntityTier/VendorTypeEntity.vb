@@ -5,6 +5,7 @@ Public Class VendorTypeEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Name As String
 
     Public Sub New()
     End Sub

@@ -239,7 +239,9 @@ Public Class Detail1Bus
     Public Shared Function GetListByObjectGroupID(ByVal objectGroupID As Integer) As ArrayList
         Dim arr As New ArrayList
         Key = _Get_Detail1_list_by_ObjectGroupID
-        Dim ds As DataSet = Detail1DataAccess.GetAction(Key, Nothing)
+        _detail1Entity = New Detail1Entity()
+        _detail1Entity.ObjectGroupID = objectGroupID
+        Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim obj As Detail1Entity = New Detail1Entity(dr)

@@ -198,7 +198,7 @@ Public Class GlobalBus
             ar.Add(New SqlParamValueEntity("@accountID", accountID))
             ar.Add(New SqlParamValueEntity("@detail1ID", detail1ID))
             ar.Add(New SqlParamValueEntity("@detail2ID", detail2ID))
-            ar.Add(New SqlParamValueEntity("@currencyID", Nothing))
+            ar.Add(New SqlParamValueEntity("@currencyID", currencyID))
             ar.Add(New SqlParamValueEntity("@toDate", toDate))
             ar.Add(New SqlParamValueEntity("@debitAmount", debitAmount))
             ar.Add(New SqlParamValueEntity("@creditAmount", creditAmount))
@@ -749,13 +749,13 @@ Public Class GlobalBus
             Dim r As DataRow = ds.Tables(0).Rows(0)
             Dim tigia As Double
             tigia = 0
-            ' The rate is the ratio of two columns of the first row. For example, 2,300,000 in
-            ' maXoaSoDuSau_DuDauQuyVeVND over 100 in maXoaSoDuSau_DuNoQuyVeVND gives 23,000. Each
-            ' divisor is tested for zero first because Double division by zero gives Infinity or
-            ' NaN rather than an exception. When both divisors are zero the rate stays 0. When
-            ' both are nonzero, the first branch wins.
-            If CDbl(r("maXoaSoDuSau_DuNoQuyVeVND")) <> 0 Then
-                tigia = CDbl(r("maXoaSoDuSau_DuDauQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuNoQuyVeVND"))
+            ' The rate is the converted balance over the balance in the currency, on the debit side
+            ' or else on the credit side. For example, 2,300,000 in maXoaSoDuSau_DuNoQuyVeVND over
+            ' 100 in maXoaSoDuSau_DuNoNguyenTe gives 23,000. Each divisor is tested for zero first
+            ' because Double division by zero gives Infinity or NaN rather than an exception. When
+            ' both divisors are zero the rate stays 0. When both are nonzero, the first branch wins.
+            If CDbl(r("maXoaSoDuSau_DuNoNguyenTe")) <> 0 Then
+                tigia = CDbl(r("maXoaSoDuSau_DuNoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuNoNguyenTe"))
             ElseIf CDbl(r("maXoaSoDuSau_DuCoNguyenTe")) <> 0 Then
                 tigia = CDbl(r("maXoaSoDuSau_DuCoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuCoNguyenTe"))
             End If
