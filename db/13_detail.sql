@@ -77,12 +77,12 @@ DROP PROCEDURE IF EXISTS ObjectGroup_AddNew;
 DROP PROCEDURE IF EXISTS ObjectGroup_Update;
 DROP PROCEDURE IF EXISTS ObjectGroup_Save;
 DROP PROCEDURE IF EXISTS ObjectGroup_Delete;
-DROP PROCEDURE IF EXISTS CustomerType_Status_GetAll;
-DROP PROCEDURE IF EXISTS CustomerType_Status_GetByKey;
-DROP PROCEDURE IF EXISTS CustomerType_Status_Insert;
-DROP PROCEDURE IF EXISTS CustomerType_Status_Update;
-DROP PROCEDURE IF EXISTS CustomerType_Status_Save;
-DROP PROCEDURE IF EXISTS CustomerType_Status_Delete;
+DROP PROCEDURE IF EXISTS CustomerType_GetAll;
+DROP PROCEDURE IF EXISTS CustomerType_GetByKey;
+DROP PROCEDURE IF EXISTS CustomerType_Insert;
+DROP PROCEDURE IF EXISTS CustomerType_Update;
+DROP PROCEDURE IF EXISTS CustomerType_Save;
+DROP PROCEDURE IF EXISTS CustomerType_Delete;
 DROP PROCEDURE IF EXISTS VendorType_SelectAll;
 DROP PROCEDURE IF EXISTS VendorType_SelectByKey;
 DROP PROCEDURE IF EXISTS VendorType_InsertNew;
@@ -223,17 +223,17 @@ CREATE PROCEDURE ObjectGroup_Save(p_ID INT, p_Name VARCHAR(255))
 CREATE PROCEDURE ObjectGroup_Delete(p_ID INT)
   DELETE FROM ObjectGroup WHERE ID = p_ID //
 
-CREATE PROCEDURE CustomerType_Status_GetAll()
+CREATE PROCEDURE CustomerType_GetAll()
   SELECT * FROM CustomerType ORDER BY ID //
-CREATE PROCEDURE CustomerType_Status_GetByKey(p_ID VARCHAR(20))
+CREATE PROCEDURE CustomerType_GetByKey(p_ID VARCHAR(20))
   SELECT * FROM CustomerType WHERE ID = p_ID //
-CREATE PROCEDURE CustomerType_Status_Insert(p_ID VARCHAR(20), p_Name VARCHAR(255))
+CREATE PROCEDURE CustomerType_Insert(p_ID VARCHAR(20), p_Name VARCHAR(255))
   INSERT INTO CustomerType (ID, Name) VALUES (p_ID, p_Name) //
-CREATE PROCEDURE CustomerType_Status_Update(p_ID VARCHAR(20), p_Name VARCHAR(255))
+CREATE PROCEDURE CustomerType_Update(p_ID VARCHAR(20), p_Name VARCHAR(255))
   UPDATE CustomerType SET Name = p_Name WHERE ID = p_ID //
-CREATE PROCEDURE CustomerType_Status_Save(p_ID VARCHAR(20), p_Name VARCHAR(255))
+CREATE PROCEDURE CustomerType_Save(p_ID VARCHAR(20), p_Name VARCHAR(255))
   INSERT INTO CustomerType (ID, Name) VALUES (p_ID, p_Name) ON DUPLICATE KEY UPDATE Name = p_Name //
-CREATE PROCEDURE CustomerType_Status_Delete(p_ID VARCHAR(20))
+CREATE PROCEDURE CustomerType_Delete(p_ID VARCHAR(20))
   DELETE FROM CustomerType WHERE ID = p_ID //
 
 CREATE PROCEDURE VendorType_SelectAll()

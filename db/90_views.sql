@@ -2,21 +2,31 @@
 -- Detail1 and Detail2 objects on each side, the currency, the amount in it and the amount
 -- converted, and the voucher's date, number and description. Opening balances are not here:
 -- they stay in AccBalance, AccDt1Balance and AccDt1Dt2Balance.
--- The first SELECT only gives the columns their names and types and yields no row; each area
--- whose voucher tables post adds its SELECT below it with UNION ALL, in the same column order.
+-- Each area whose voucher tables post adds its SELECT with UNION ALL, in the same column order.
 DROP VIEW IF EXISTS GL_Entry;
 CREATE VIEW GL_Entry AS
-SELECT * FROM (
-  SELECT CAST(NULL AS DATE) AS `Date`,
-         CAST(NULL AS CHAR(30)) AS Number,
-         CAST(NULL AS CHAR(255)) AS Description,
-         CAST(NULL AS CHAR(20)) AS DebitAccountID,
-         CAST(NULL AS CHAR(50)) AS DebitDetail1ID,
-         CAST(NULL AS CHAR(50)) AS DebitDetail2ID,
-         CAST(NULL AS CHAR(20)) AS CreditAccountID,
-         CAST(NULL AS CHAR(50)) AS CreditDetail1ID,
-         CAST(NULL AS CHAR(50)) AS CreditDetail2ID,
-         CAST(NULL AS CHAR(10)) AS CurrencyID,
-         CAST(NULL AS DECIMAL(19,4)) AS Amount,
-         CAST(NULL AS DECIMAL(19,4)) AS ConvertedAmount
-) AS NoPosting WHERE FALSE;
+-- Depreciation posts on the last day of its month; assets and tools have no Detail1/Detail2.
+SELECT LAST_DAY(MAKEDATE(d.Year, 1) + INTERVAL (d.Month - 1) MONTH) AS `Date`, d.Number, d.Description,
+       d.DebitAccountID, NULL AS DebitDetail1ID, NULL AS DebitDetail2ID,
+       d.CreditAccountID, NULL AS CreditDetail1ID, NULL AS CreditDetail2ID,
+       d.CurrencyID, d.Amount, d.ConvertedAmount
+FROM FA_depEntries d
+UNION ALL
+SELECT e.`Date`, e.Number, e.Description, e.DebitAccountID, NULL, NULL, e.CreditAccountID, NULL, NULL,
+       e.CurrencyID, e.Amount, e.ConvertedAmount
+FROM ToolEntries e
+UNION ALL
+SELECT e.`Date`, e.Number, e.Description, e.DebitAccountID, NULL, NULL, e.CreditAccountID, NULL, NULL,
+       e.CurrencyID, e.Amount, e.ConvertedAmount
+FROM DE_depEntries e
+UNION ALL
+-- Stock transfers and inner receipts and issues post while active (Status 1).
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       d.CurrencyID, d.Amount, d.ConvertedAmount
+FROM StockTransferDetail d JOIN StockTransfer h ON h.ID = d.StockTransferID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       d.CurrencyID, d.Amount, d.ConvertedAmount
+FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1;

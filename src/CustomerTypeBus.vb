@@ -7,7 +7,7 @@ Public Class CustomerTypeBus
     Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        sql = "[Status_GetAll]"
+        sql = "[CustomerType_GetAll]"
         Dim ds As DataSet = CustomerTypeDataAccess.GetAction(sql, Nothing)
         ' A DataSet of Nothing yields an empty list. A DataSet that is not Nothing must hold at
         ' least one table.
@@ -21,7 +21,7 @@ Public Class CustomerTypeBus
     End Function
     Public Shared Function GetListTable() As DataTable
         Dim tbl As New DataTable
-        sql = "[Status_GetAll]"
+        sql = "[CustomerType_GetAll]"
         Dim ds As DataSet
         ds = CustomerTypeDataAccess.GetAction(sql, Nothing)
         ' With no DataSet or no tables, the new empty table is returned unnamed.
@@ -34,9 +34,9 @@ Public Class CustomerTypeBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim hs As New Hashtable
-        sql = "[Status_GetAll]"
+        sql = "[CustomerType_GetAll]"
         Dim ds As DataSet
-        ds = CustomerTypeDataAccess.GetAction("[Status_GetAll]", Nothing)
+        ds = CustomerTypeDataAccess.GetAction("[CustomerType_GetAll]", Nothing)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CustomerTypeEntity(r)
@@ -50,7 +50,7 @@ Public Class CustomerTypeBus
     Public Shared Function GetItemByKey(ByVal ID As String) As CustomerTypeEntity
         da = New CustomerTypeEntity
         da.ID = ID
-        Dim ds As DataSet = CustomerTypeDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = CustomerTypeDataAccess.GetAction("[CustomerType_GetByKey]", da)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CustomerTypeEntity(ds.Tables(0).Rows(0))
@@ -58,23 +58,23 @@ Public Class CustomerTypeBus
         Return Nothing
     End Function
     Public Shared Function AddNew(ByVal obj As CustomerTypeEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[CustomerType_Insert]"
         CustomerTypeDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As CustomerTypeEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[CustomerType_Update]"
         CustomerTypeDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As CustomerTypeEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[CustomerType_Save]"
         CustomerTypeDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As CustomerTypeEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[CustomerType_Delete]"
         CustomerTypeDataAccess.GetAction(sql, obj)
         Return 1
     End Function
