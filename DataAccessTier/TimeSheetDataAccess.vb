@@ -2,7 +2,7 @@
 ''' Runs the procedures of TimeSheet.
 ''' </summary>
 Public Class TimeSheetDataAccess
-    Private Const TABLE As String = "TimeSheet"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As TimeSheetEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

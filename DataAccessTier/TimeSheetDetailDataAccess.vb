@@ -2,7 +2,7 @@
 ''' Runs the procedures of TimeSheetDetail.
 ''' </summary>
 Public Class TimeSheetDetailDataAccess
-    Private Const TABLE As String = "TimeSheetDetail"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As TimeSheetDetailEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

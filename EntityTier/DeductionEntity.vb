@@ -7,6 +7,7 @@ Public Class DeductionEntity
     Public Const TABLE_NAME As String = "Deduction"
     Public Property ID As Integer
     Public Property Name As String
+    Public Property Rate As Double
 
     Public Sub New()
     End Sub

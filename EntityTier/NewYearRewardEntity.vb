@@ -5,7 +5,8 @@ Public Class NewYearRewardEntity
     Inherits RowEntity
 
     Public Property PositionID As String
-    Public Property SeniorityID As String
+    Public Property SeniorityID As Integer
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

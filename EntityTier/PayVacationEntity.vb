@@ -7,6 +7,10 @@ Public Class PayVacationEntity
     Public Property EmployeeID As String
     Public Property ID As String
     Public Property Year As Integer
+    Public Property SalaryTypeID As Integer
+    Public Property Days As Double
+    Public Property Amount As Double
+    Public Property Status As Integer
 
     Public Sub New()
     End Sub

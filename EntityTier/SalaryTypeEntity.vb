@@ -6,6 +6,7 @@ Public Class SalaryTypeEntity
 
     Public Property ID As Integer
     Public Property Name As String
+    Public Property WorkDays As Integer
 
     Public Sub New()
     End Sub

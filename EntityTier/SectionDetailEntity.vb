@@ -4,8 +4,9 @@
 Public Class SectionDetailEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Integer
     Public Property sectionID As String
+    Public Property Name As String
 
     Public Sub New()
     End Sub

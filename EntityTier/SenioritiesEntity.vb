@@ -4,8 +4,9 @@
 Public Class SenioritiesEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Integer
     Public Property Name As String
+    Public Property Years As Integer
 
     Public Sub New()
     End Sub

@@ -7,6 +7,9 @@ Public Class TetBonusEntity
     Public Property EmployeeID As String
     Public Property ID As String
     Public Property Year As Integer
+    Public Property SalaryTypeID As Integer
+    Public Property Amount As Double
+    Public Property Status As Integer
 
     Public Sub New()
     End Sub

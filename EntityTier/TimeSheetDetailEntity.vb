@@ -6,6 +6,9 @@ Public Class TimeSheetDetailEntity
 
     Public Property ID As String
     Public Property TimeSheetID As String
+    Public Property EmployeeID As String
+    Public Property WorkDays As Double
+    Public Property LeaveDays As Double
 
     Public Sub New()
     End Sub

@@ -9,6 +9,8 @@ Public Class TimeSheetEntity
     Public Property Number As String
     Public Property Sign As String
     Public Property Status As Integer
+    Public Property Description As String
+    Public Property UserID As String
 
     Public Sub New()
     End Sub
