@@ -8,7 +8,7 @@ Public Class TimeSheetEntity
     Public Property ID As String
     Public Property Number As String
     Public Property Sign As String
-    Public Property Status As Integer
+    Public Property Status As Object
     Public Property Description As String
     Public Property UserID As String
 

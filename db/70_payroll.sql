@@ -71,7 +71,7 @@ CREATE TABLE TimeSheet (
   `Date` DATE NULL,
   Sign VARCHAR(10) NULL,
   Description VARCHAR(255) NULL,
-  Status INT NOT NULL DEFAULT 0,
+  Status INT NULL,
   UserID VARCHAR(50) NULL
 );
 

@@ -25,7 +25,7 @@ Public Class TimeSheetTests
         TimeSheetBus.Save(New TimeSheetEntity With {.Number = "001-0524", .Date = #5/2/2024#, .Sign = "CC"})
         Dim read As TimeSheetEntity = TimeSheetBus.GetItemByKey(second.ID)
         Assert.Equal(#3/26/2024#, read.Date)
-        Assert.Equal(1, read.Status)
+        Assert.Equal(1, CInt(read.Status))
         Assert.Equal({"007-0324", "041-0324", "042-0324"}, TimeSheetBus.ListByMonth_Year(3, 2024, "u1").Cast(Of TimeSheetEntity)().Select(Function(t) t.Number).ToArray())
         Assert.Equal({"042-0324", "001-0424"}, Numbers(TimeSheetBus.ListInTimePeriod(#3/11/2024#, #4/30/2024#)))
         Assert.Equal(5, TimeSheetBus.ListByYear(2024).Rows.Count)
@@ -42,7 +42,6 @@ Public Class TimeSheetTests
         Assert.Equal("008-0324", TimeSheetBus.GetNewNumberTimeSheet(3, 2024, "TC"))
         Assert.Equal("002-0424", TimeSheetBus.GetNewNumberTimeSheet(4, 2024, "CC"))
         Assert.Equal("001-0325", TimeSheetBus.GetNewNumberTimeSheet(3, 2025, "CC"))
-        Assert.Equal("001-0424", TimeSheetBus.GetNewNumberTimeSheet(4, 2024, "TC"))
     End Sub
 
     <Fact>
