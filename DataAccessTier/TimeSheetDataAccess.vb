@@ -1,5 +1,5 @@
 ''' <summary>
-''' Runs the procedures of TimeSheet.
+''' Runs the procedures of TimeSheet; the Bus passes whole procedure names.
 ''' </summary>
 Public Class TimeSheetDataAccess
     Private Const TABLE As String = Nothing

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Runs the procedures of TimeSheetDetail.
+''' Runs the procedures of TimeSheetDetail; the Bus passes whole procedure names.
 ''' </summary>
 Public Class TimeSheetDetailDataAccess
     Private Const TABLE As String = Nothing
