@@ -1,8 +1,8 @@
 ''' <summary>
-''' Runs the procedures of TimeSheet.
+''' Runs the procedures of TimeSheet; the Bus passes whole procedure names.
 ''' </summary>
 Public Class TimeSheetDataAccess
-    Private Const TABLE As String = "TimeSheet"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As TimeSheetEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)

@@ -1,8 +1,8 @@
 ''' <summary>
-''' Runs the procedures of TimeSheetDetail.
+''' Runs the procedures of TimeSheetDetail; the Bus passes whole procedure names.
 ''' </summary>
 Public Class TimeSheetDetailDataAccess
-    Private Const TABLE As String = "TimeSheetDetail"
+    Private Const TABLE As String = Nothing
 
     Public Shared Function GetAction(ByVal action As String, ByVal entity As TimeSheetDetailEntity) As DataSet
         Return DbHelper.RunEntity(DbHelper.ProcName(TABLE, action), entity)
