@@ -6,6 +6,22 @@ Public Class OtherTransDetailEntity
 
     Public Property ID As String
     Public Property OtherTransID As String
+    Public Property Description As String
+    Public Property CurrencyID As String
+    Public Property Amount As Double
+    Public Property ConvertedAmount As Double
+    Public Property DebitAccount As String
+    Public Property DebitDetail1 As String
+    Public Property DebitDetail2 As String
+    Public Property CreditAccount As String
+    Public Property CreditDetail1 As String
+    Public Property CreditDetail2 As String
+    Public Property TaxAccount As String
+    Public Property TaxDetail1 As String
+    Public Property TaxDetail2 As String
+    Public Property TaxAmount As Double
+    Public Property TaxConvertedAmount As Double
+    Public Property RefID As String
 
     Public Sub New()
     End Sub

@@ -4,11 +4,15 @@
 Public Class OtherTransEntity
     Inherits RowEntity
 
-    Public Property AppVoucherID As String
     Public Property ID As String
-    Public Property Number As String
-    Public Property Status As Integer
     Public Property TransTypeID As Integer
+    Public Property Number As String
+    Public Property [Date] As Date
+    Public Property ObjectID As String
+    Public Property ObjectName As String
+    Public Property Description As String
+    Public Property AppVoucherID As String
+    Public Property Status As Object
 
     Public Sub New()
     End Sub
