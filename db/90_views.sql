@@ -29,4 +29,16 @@ UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
        d.CurrencyID, d.Amount, d.ConvertedAmount
-FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1;
+FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1
+UNION ALL
+-- Cash, bank and general vouchers post while active (Status 1): each line's amount, and its VAT
+-- from the line's credit account to its tax account.
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       d.CurrencyID, d.Amount, d.ConvertedAmount
+FROM OtherTransDetail d JOIN OtherTrans h ON h.ID = d.OtherTransID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.TaxAccount, d.TaxDetail1, d.TaxDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       d.CurrencyID, d.TaxAmount, d.TaxConvertedAmount
+FROM OtherTransDetail d JOIN OtherTrans h ON h.ID = d.OtherTransID WHERE h.Status = 1 AND d.TaxAmount <> 0;
