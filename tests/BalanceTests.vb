@@ -1,6 +1,7 @@
 Public Class BalanceTests
     Public Sub New()
-        Database.Empty("ForeignExchange", "AccBalance", "AccDt1Balance", "AccDt1Dt2Balance", "Account", "AccDt1", "AccDt1Dt2")
+        Database.Empty("ForeignExchange", "AccBalance", "AccDt1Balance", "AccDt1Dt2Balance", "Account", "AccDt1", "AccDt1Dt2",
+                       "OtherTrans", "OtherTransDetail")
         AccBalanceBus.AddNew(New AccBalanceEntity With {.AccountID = "131", .CurrencyID = "VND", .Year = 2025, .OpenDebitVND = 1000000, .OpenDebitCurrency = 1000000})
         AccBalanceBus.AddNew(New AccBalanceEntity With {.AccountID = "131", .CurrencyID = "USD", .Year = 2025, .OpenDebitVND = 2300000, .OpenDebitCurrency = 100})
         AccBalanceBus.AddNew(New AccBalanceEntity With {.AccountID = "331", .CurrencyID = "USD", .Year = 2025, .OpenCreditVND = 4800000, .OpenCreditCurrency = 200})
@@ -112,6 +113,21 @@ Public Class BalanceTests
         Assert.Equal("50.00", GlobalBus.getBalanceObjectByString("131", "C01", "P2", "USD", #6/30/2025#))
         Assert.Equal("-4800000.00", GlobalBus.getBalanceObjectByString("331", "V01", Nothing, Nothing, #1/1/2025#))
         Assert.Equal("0.00", GlobalBus.getBalanceObjectByString("131", "C01", Nothing, Nothing, #6/30/2026#))
+    End Sub
+
+    <Fact>
+    Public Sub BalanceAtADateTakesTheActiveVoucherPostings()
+        OtherTransBus.AddNew(New OtherTransEntity With {.ID = "X1", .TransTypeID = 1, .Number = "0001/0325", .[Date] = #3/10/2025#})
+        OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = "X1a", .OtherTransID = "X1", .CurrencyID = "USD", .Amount = 20,
+                                   .ConvertedAmount = 460000, .DebitAccount = "131", .DebitDetail1 = "C01", .CreditAccount = "511",
+                                   .TaxAccount = "1331", .TaxAmount = 2, .TaxConvertedAmount = 46000})
+        Assert.Equal("2760000.00", GlobalBus.getBalanceObjectByString("131", "C01", Nothing, Nothing, #6/30/2025#))
+        Assert.Equal("120.00", GlobalBus.getBalanceObjectByString("131", "C01", Nothing, "USD", #3/10/2025#))
+        Assert.Equal("2300000.00", GlobalBus.getBalanceObjectByString("131", "C01", Nothing, Nothing, #3/9/2025#))
+        Assert.Equal("-506000.00", GlobalBus.getBalanceObjectByString("511", Nothing, Nothing, Nothing, #6/30/2025#))
+        Assert.Equal("46000.00", GlobalBus.getBalanceObjectByString("1331", Nothing, Nothing, Nothing, #6/30/2025#))
+        OtherTransBus.UpdateStatus("X1", 0)
+        Assert.Equal("2300000.00", GlobalBus.getBalanceObjectByString("131", "C01", Nothing, Nothing, #6/30/2025#))
     End Sub
 
     <Fact>
