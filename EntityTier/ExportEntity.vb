@@ -1,5 +1,6 @@
 ''' <summary>
-''' A row of Export.
+''' A sale voucher (a row of A1_Export); ImportID is the purchase that a return or a
+''' consignment goes against.
 ''' </summary>
 Public Class ExportEntity
     Inherits RowEntity
@@ -7,6 +8,12 @@ Public Class ExportEntity
     Public Property ExportTypeID As String
     Public Property ID As String
     Public Property Number As String
+    Public Property [Date] As Date
+    Public Property ObjectID As String
+    Public Property ObjectName As String
+    Public Property Description As String
+    Public Property InvoiceID As String
+    Public Property ImportID As String
     Public Property Status As Integer
 
     Public Sub New()

@@ -1,10 +1,12 @@
 ''' <summary>
-''' A row of ExportType.
+''' A sale voucher type; StockKind is Export, ExportReturn or ExportConsignment.
 ''' </summary>
 Public Class ExportTypeEntity
     Inherits RowEntity
 
     Public Property ID As Object
+    Public Property Name As String
+    Public Property StockKind As String
 
     Public Sub New()
     End Sub

@@ -1,5 +1,5 @@
 ''' <summary>
-''' A row of Import.
+''' A purchase voucher (a row of Import).
 ''' </summary>
 Public Class ImportEntity
     Inherits RowEntity
@@ -7,6 +7,11 @@ Public Class ImportEntity
     Public Property ID As String
     Public Property ImportTypeID As Integer
     Public Property Number As String
+    Public Property [Date] As Date
+    Public Property ObjectID As String
+    Public Property ObjectName As String
+    Public Property Description As String
+    Public Property InvoiceID As String
     Public Property Status As Object
 
     Public Sub New()

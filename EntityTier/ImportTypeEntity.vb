@@ -1,10 +1,11 @@
 ''' <summary>
-''' A row of ImportType.
+''' A purchase voucher type.
 ''' </summary>
 Public Class ImportTypeEntity
     Inherits RowEntity
 
     Public Property ID As Object
+    Public Property Name As String
 
     Public Sub New()
     End Sub

@@ -29,4 +29,65 @@ UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
        d.CurrencyID, d.Amount, d.ConvertedAmount
-FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1;
+FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1
+UNION ALL
+-- Purchases post while active: each line into stock (or to a cost) and its tax, both owed to the
+-- vendor; each cost into stock and its tax, owed; each import tax as it stands.
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       COALESCE(d.StockAccount, d.CostAccount), IF(d.StockAccount IS NULL, d.CostDetail1, d.StockDetail1),
+       IF(d.StockAccount IS NULL, d.CostDetail2, d.StockDetail2), d.PayableAccount, d.PayableDetail1, d.PayableDetail2,
+       d.CurrencyID, d.Amount, d.Amount * d.ExchangeRate
+FROM ImportDetail d JOIN Import h ON h.ID = d.ImportID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.TaxAccount, d.TaxDetail1, d.TaxDetail2, d.PayableAccount, d.PayableDetail1, d.PayableDetail2,
+       d.CurrencyID, d.TaxAmount, d.TaxAmount * d.ExchangeRate
+FROM ImportDetail d JOIN Import h ON h.ID = d.ImportID WHERE h.Status = 1 AND d.TaxAmount <> 0
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(c.Description, h.Description),
+       c.StockAccount, c.StockDetail1, c.StockDetail2, c.PayableAccount, c.PayableDetail1, c.PayableDetail2,
+       c.CurrencyID, c.Amount, c.Amount * c.ExchangeRate
+FROM ImportCost c JOIN Import h ON h.ID = c.ImportID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(c.Description, h.Description),
+       c.TaxAccount, c.TaxDetail1, c.TaxDetail2, c.PayableAccount, c.PayableDetail1, c.PayableDetail2,
+       c.CurrencyID, c.TaxAmount, c.TaxAmount * c.ExchangeRate
+FROM ImportCost c JOIN Import h ON h.ID = c.ImportID WHERE h.Status = 1 AND c.TaxAmount <> 0
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(t.Description, h.Description),
+       t.DebitAccount, t.DebitDetail1, t.DebitDetail2, t.CreditAccount, t.CreditDetail1, t.CreditDetail2,
+       t.CurrencyID, t.Amount, t.Amount * t.ExchangeRate
+FROM ImportTax t JOIN Import h ON h.ID = t.ImportID WHERE h.Status = 1
+UNION ALL
+-- Sales post while active: the sale and its tax receivable, the cost of sales out of stock.
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.ReceivableAccount, d.ReceivableDetail1, d.ReceivableDetail2, d.SaleAccount, d.SaleDetail1, d.SaleDetail2,
+       d.CurrencyID, d.Amount, d.Amount * d.ExchangeRate
+FROM ExportDetail d JOIN A1_Export h ON h.ID = d.ExportID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.ReceivableAccount, d.ReceivableDetail1, d.ReceivableDetail2, d.TaxAccount, d.TaxDetail1, d.TaxDetail2,
+       d.CurrencyID, d.TaxAmount, d.TaxAmount * d.ExchangeRate
+FROM ExportDetail d JOIN A1_Export h ON h.ID = d.ExportID WHERE h.Status = 1 AND d.TaxAmount <> 0
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.CostAccount, d.CostDetail1, d.CostDetail2, d.StockAccount, d.StockDetail1, d.StockDetail2,
+       d.CurrencyID, d.CostAmount, d.CostAmount * d.ExchangeRate
+FROM ExportDetail d JOIN A1_Export h ON h.ID = d.ExportID WHERE h.Status = 1 AND d.CostAmount <> 0
+UNION ALL
+-- Sale returns post while active: the return and its tax owed to the customer, the cost back
+-- into stock.
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.SaleReturnAccount, d.SaleReturnDetail1, d.SaleReturnDetail2, d.PayableAccount, d.PayableDetail1, d.PayableDetail2,
+       d.CurrencyID, d.Amount, d.Amount * d.ExchangeRate
+FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.TaxAccount, d.TaxDetail1, d.TaxDetail2, d.PayableAccount, d.PayableDetail1, d.PayableDetail2,
+       d.CurrencyID, d.TaxAmount, d.TaxAmount * d.ExchangeRate
+FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.TaxAmount <> 0
+UNION ALL
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.StockAccount, d.StockDetail1, d.StockDetail2, d.CostAccount, d.CostDetail1, d.CostDetail2,
+       d.CurrencyID, d.CostAmount, d.CostAmount * d.ExchangeRate
+FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.CostAmount <> 0;

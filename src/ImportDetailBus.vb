@@ -44,7 +44,7 @@ Public Class ImportDetailBus
 
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportCost_Date"
+        resultMsg = "spt_ImportDetail_Date"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromdate", fromDate))
         arr.Add(New SqlParamValueEntity("@todate", toDate))
@@ -181,13 +181,13 @@ Public Class ImportDetailBus
     End Function
 
     ''' <summary>
-    ''' Runs the procedure named spt_ImportCost_SumTotalPayableAmount through
+    ''' Runs the procedure named spt_ImportDetail_SumTotalPayableAmount through
     ''' ImportDetailDataAccess. It returns 0 only when no rows come back; a DBNull sum makes
     ''' CDbl throw InvalidCastException.
     ''' </summary>
     Public Shared Function GetSumPayableAmount(ByVal ImportID As String, ByVal payableAccount As String, ByVal payableDetail1 As String, ByVal payableDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportCost_SumTotalPayableAmount"
+            resultMsg = "spt_ImportDetail_SumTotalPayableAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@PayableAccount", payableAccount))

@@ -42,7 +42,7 @@ Public Class ImportTaxBus
 
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportCost_Date"
+        resultMsg = "spt_ImportTax_Date"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromdate", fromDate))
         arr.Add(New SqlParamValueEntity("@todate", toDate))
@@ -77,7 +77,7 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function ListByimportID(ByVal importID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportCost_SelByImportID"
+        resultMsg = "spt_ImportTax_SelByImportID"
         objImportTax = New ImportTaxEntity
 
         objImportTax.ImportID = importID

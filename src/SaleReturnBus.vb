@@ -221,23 +221,22 @@ Public Class SaleReturnBus
                 End If
             End If
             ' Only the first four characters are read as the running counter, and the rest of
-            ' the stored number is ignored. Example: "1234R2324" gives 1234, then "SR1235",
-            ' and Right keeps "1235".
+            ' the stored number is ignored. Example: "0041R0324" gives 41, then "000042", and
+            ' Right keeps "0042".
             If val.Length >= 4 Then
                 val = val.Substring(0, 4)
-                val = "SR" & CStr(CInt(val) + 1)
+                val = "0000" & CStr(CInt(val) + 1)
 
                 val = Right(val, 4)
-                ' The month is prefixed with "2" and its last two characters are kept. Month 3
-                ' of 2024 gives "R2324", and month 11 gives "R1124". So "1235" becomes
-                ' "1235R2324".
-                NewNumberSaleReturn = val & IIf(isAddMonthYear, "R" & Right("2" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
+                ' The month is padded to two digits. Month 3 of 2024 gives "R0324", and month 11
+                ' gives "R1124". So "0042" becomes "0042R0324".
+                NewNumberSaleReturn = val & IIf(isAddMonthYear, "R" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
                 Return NewNumberSaleReturn
             Else
 
-                ' With no earlier number of four or more characters, the result is "SR" plus
-                ' the suffix, with no counter digits.
-                Return "SR" & IIf(isAddMonthYear, "R" & Right("2" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
+                ' With no earlier number of four or more characters, the counter starts at
+                ' "0001" with the same optional suffix.
+                Return "0001" & IIf(isAddMonthYear, "R" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
             End If
         Catch ex As Exception
             MsgBox(ex.ToString)
