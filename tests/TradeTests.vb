@@ -7,7 +7,9 @@ Public Class TradeTests
     Public Sub New()
         Database.Empty("Product", "Store", "ImportType", "Import", "ImportDetail", "ImportCost", "ImportTax",
                        "ExportType", "A1_Export", "ExportDetail", "Table_Sys_SaleReturn", "SaleReturnDetail")
-        Database.Execute("DELETE FROM Config WHERE Name IN ('ExpenditureNumberContainsMonth', 'allowNumberDuplicated', 'IsAddMonthYear')")
+        For Each name As String In {"ExpenditureNumberContainsMonth", "allowNumberDuplicated", "IsAddMonthYear"}
+            ConfigBus.Delete(New ConfigEntity With {.Name = name})
+        Next
         ProductBus.AddNew(New ProductEntity With {.ID = "G1", .Name = "Steel bar"})
         StoreBus.AddNew(New StoreEntity With {.ID = "W1", .Name = "Main store"})
         ImportTypeBus.AddNew(New ImportTypeEntity With {.ID = 1, .Name = "Purchase"})
@@ -24,8 +26,10 @@ Public Class TradeTests
                              .PayableAccount = "331", .PayableDetail1 = "T11", .TaxAccount = "1331", .Description = "Freight"})
         ImportCostBus.AddNew(New ImportCostEntity With {.ID = "C2", .ImportID = "I1", .Amount = 20, .StockAccount = "1562",
                              .PayableAccount = "331", .PayableDetail1 = "T12", .Description = "Handling"})
-        ImportTaxBus.AddNew(New ImportTaxEntity With {.ID = "X1", .ImportID = "I1", .Amount = 120, .DebitAccount = "1561", .CreditAccount = "3333"})
-        ImportTaxBus.AddNew(New ImportTaxEntity With {.ID = "X2", .ImportID = "I1", .Amount = 132, .DebitAccount = "1331", .CreditAccount = "33312"})
+        ImportTaxBus.AddNew(New ImportTaxEntity With {.ID = "X1", .ImportID = "I1", .Amount = 120, .DebitAccount = "1561",
+                            .CreditAccount = "3333"})
+        ImportTaxBus.AddNew(New ImportTaxEntity With {.ID = "X2", .ImportID = "I1", .Amount = 132, .DebitAccount = "1331",
+                            .CreditAccount = "33312"})
         ExportBus.AddNew(New ExportEntity With {.ID = "E1", .ExportTypeID = 1, .Number = "0007/0323", .[Date] = #3/25/2023#,
                          .ObjectID = "K11", .ObjectName = "Minh An", .Description = "Sale of bars"})
         ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E1a", .ExportID = "E1", .ProductID = "G1", .StoreID = "W1",
@@ -60,8 +64,10 @@ Public Class TradeTests
         Assert.Equal(4.0, GlobalBus.GetOutQuantityExportID("G1", "W1", "E1"))
         Assert.Equal(1.0, GlobalBus.GetSumQuantitySaleReturn("G1", "E1"))
         ' Goods sent back to the vendor leave the stock against the purchase.
-        ExportBus.AddNew(New ExportEntity With {.ID = "E2", .ExportTypeID = 2, .Number = "0001/0323", .[Date] = #3/26/2023#, .ImportID = "I1"})
-        ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E2a", .ExportID = "E2", .ProductID = "G1", .StoreID = "W1", .Quantity = 2})
+        ExportBus.AddNew(New ExportEntity With {.ID = "E2", .ExportTypeID = 2, .Number = "0001/0323", .[Date] = #3/26/2023#,
+                         .ImportID = "I1"})
+        ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E2a", .ExportID = "E2", .ProductID = "G1", .StoreID = "W1",
+                               .Quantity = 2})
         Assert.Equal(2.0, GlobalBus.GetSumQuantityExportReturn("G1", "I1"))
         Assert.Equal(12.0, GlobalBus.GetQuantityInventory("G1", "W1", #1/1/2023#, #3/31/2023#))
         ' A voucher that is no longer active moves nothing.
@@ -92,9 +98,9 @@ Public Class TradeTests
         Assert.Equal("0001/0423", ExportBus.GetNewNumberExport(1, 4, 2023))
         Assert.Equal("0004R0323", SaleReturnBus.GetNewNumberSaleReturn(3, 2023))
         Assert.Equal("0001R1123", SaleReturnBus.GetNewNumberSaleReturn(11, 2023))
-        ConfigBus.AddNew(New ConfigEntity With {.Name = "ExpenditureNumberContainsMonth", .Value = "0"})
-        ConfigBus.AddNew(New ConfigEntity With {.Name = "allowNumberDuplicated", .Value = "0"})
-        ConfigBus.AddNew(New ConfigEntity With {.Name = "IsAddMonthYear", .Value = "True"})
+        ConfigBus.Save(New ConfigEntity With {.Name = "ExpenditureNumberContainsMonth", .Value = "0"})
+        ConfigBus.Save(New ConfigEntity With {.Name = "allowNumberDuplicated", .Value = "0"})
+        ConfigBus.Save(New ConfigEntity With {.Name = "IsAddMonthYear", .Value = "True"})
         Assert.Equal("0043", ImportBus.GetNewNumberImport(1, 3, 2023))
         Assert.Equal("0001", ImportBus.GetNewNumberImport(1, 4, 2023))
         Assert.Equal("0008", ExportBus.GetNewNumberExport(1, 3, 2023))
