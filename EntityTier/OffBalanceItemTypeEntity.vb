@@ -5,6 +5,7 @@ Public Class OffBalanceItemTypeEntity
     Inherits RowEntity
 
     Public Property ID As Object
+    Public Property Name As String
 
     Public Sub New()
     End Sub

@@ -6,6 +6,7 @@ Public Class OtherTrans_impdtEntity
 
     Public Property ImportDetailID As String
     Public Property OtherTransID As String
+    Public Property Amount As Double
 
     Public Sub New()
     End Sub

@@ -102,4 +102,10 @@ UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.StockAccount, d.StockDetail1, d.StockDetail2, d.CostAccount, d.CostDetail1, d.CostDetail2,
        d.CurrencyID, d.CostAmount, d.CostAmount * d.ExchangeRate
-FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.CostAmount <> 0;
+FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.CostAmount <> 0
+UNION ALL
+-- Off-balance items post their lines to the off-balance accounts.
+SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
+       d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       d.CurrencyID, d.Amount, d.ConvertedAmount
+FROM OffBalanceItemDetail d JOIN OffBalanceItem h ON h.ID = d.OffBalanceItemID WHERE h.Status = 1;

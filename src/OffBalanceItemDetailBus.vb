@@ -14,7 +14,7 @@ Public Class OffBalanceItemDetailBus
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim arr As New ArrayList
-        sp = "spOffBalanceItem_SelectAction"
+        sp = "spOffBalanceItemDetail_SelectAction"
         Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetAction(sp, Nothing)
         If Not ds Is Nothing Then
             For Each R As DataRow In ds.Tables(0).Rows
@@ -29,7 +29,7 @@ Public Class OffBalanceItemDetailBus
 
     Public Shared Function GetListTable() As DataTable
         Dim t As New DataTable
-        sp = "spOffBalanceItem_SelectAction"
+        sp = "spOffBalanceItemDetail_SelectAction"
         Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetAction(sp, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             t = ds.Tables(0)
@@ -41,7 +41,7 @@ Public Class OffBalanceItemDetailBus
 
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim t As New DataTable
-        sp = "spOffBalanceItem_ListInTimePeriod"
+        sp = "spOffBalanceItemDetail_ListInTimePeriod"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromDate", fromDate))
         arr.Add(New SqlParamValueEntity("@toDate", toDate))
@@ -59,7 +59,7 @@ Public Class OffBalanceItemDetailBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim ha As New Hashtable
-        sp = "spOffBalanceItem_SelectAction"
+        sp = "spOffBalanceItemDetail_SelectAction"
         Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetAction(sp, Nothing)
         If ds Is Nothing Then Return ha
         For Each R As DataRow In ds.Tables(0).Rows
@@ -93,7 +93,7 @@ Public Class OffBalanceItemDetailBus
     Public Shared Function GetItemByKey(ByVal ID As String) As OffBalanceItemDetailEntity
         Item = New OffBalanceItemDetailEntity
         Item.ID = ID
-        Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetAction("spOffBalanceItem_GetItemByKey", Item)
+        Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetAction("spOffBalanceItemDetail_GetItemByKey", Item)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New OffBalanceItemDetailEntity(ds.Tables(0).Rows(0))
         End If
@@ -104,26 +104,26 @@ Public Class OffBalanceItemDetailBus
     ''' The return value is always 1, whatever the procedure did.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As OffBalanceItemDetailEntity) As Integer
-        sp = "spOffBalanceItem_AddNew"
+        sp = "spOffBalanceItemDetail_AddNew"
         OffBalanceItemDetailDataAccess.GetAction(sp, obj)
 
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As OffBalanceItemDetailEntity) As Integer
-        sp = "spOffBalanceItem_Update"
+        sp = "spOffBalanceItemDetail_Update"
         OffBalanceItemDetailDataAccess.GetAction(sp, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As OffBalanceItemDetailEntity) As Integer
-        sp = "spOffBalanceItem_Save"
+        sp = "spOffBalanceItemDetail_Save"
         OffBalanceItemDetailDataAccess.GetAction(sp, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As OffBalanceItemDetailEntity) As Integer
-        sp = "spOffBalanceItem_Delete"
+        sp = "spOffBalanceItemDetail_Delete"
         OffBalanceItemDetailDataAccess.GetAction(sp, obj)
         Return 1
     End Function
