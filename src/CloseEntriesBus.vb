@@ -11,7 +11,7 @@ Public Class CloseEntriesBus
     Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        sql = "[Status_GetAll]"
+        sql = "[CloseEntries_GetAll]"
         ' A DataSet of Nothing yields an empty list. A DataSet that is not Nothing must hold at
         ' least one table.
         Dim ds As DataSet = CloseEntriesDataAccess.GetAction(sql, Nothing)
@@ -25,7 +25,7 @@ Public Class CloseEntriesBus
     End Function
     Public Shared Function GetListTable() As DataTable
         Dim tbl As New DataTable
-        sql = "Status_GetAll"
+        sql = "CloseEntries_GetAll"
         Dim ds As DataSet
         ds = CloseEntriesDataAccess.GetAction(sql, Nothing)
         ' The name is set on the table inside the returned DataSet, so the table returned is that
@@ -40,9 +40,9 @@ Public Class CloseEntriesBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim hs As New Hashtable
-        sql = "[Status_GetAll]"
+        sql = "[CloseEntries_GetAll]"
         Dim ds As DataSet
-        ds = CloseEntriesDataAccess.GetAction("[Status_GetAll]", Nothing)
+        ds = CloseEntriesDataAccess.GetAction("[CloseEntries_GetAll]", Nothing)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CloseEntriesEntity(r)
@@ -55,7 +55,7 @@ Public Class CloseEntriesBus
     Public Shared Function GetItemByKey(ByVal ID As Integer) As CloseEntriesEntity
         da = New CloseEntriesEntity
         da.ID = ID
-        Dim ds As DataSet = CloseEntriesDataAccess.GetAction("[Status_GetByKey]", da)
+        Dim ds As DataSet = CloseEntriesDataAccess.GetAction("[CloseEntries_GetByKey]", da)
         ' Only the first matching row is used. No DataSet or no rows gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CloseEntriesEntity(ds.Tables(0).Rows(0))
@@ -63,23 +63,23 @@ Public Class CloseEntriesBus
         Return Nothing
     End Function
     Public Shared Function AddNew(ByVal obj As CloseEntriesEntity) As Integer
-        sql = "[Status_Insert]"
+        sql = "[CloseEntries_Insert]"
         CloseEntriesDataAccess.GetAction(sql, obj)
         ' The result is always 1, whatever the procedure did.
         Return 1
     End Function
     Public Shared Function Update(ByVal obj As CloseEntriesEntity) As Integer
-        sql = "[Status_Update]"
+        sql = "[CloseEntries_Update]"
         CloseEntriesDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Save(ByVal obj As CloseEntriesEntity) As Integer
-        sql = "[Status_Save]"
+        sql = "[CloseEntries_Save]"
         CloseEntriesDataAccess.GetAction(sql, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As CloseEntriesEntity) As Integer
-        sql = "[Status_Delete]"
+        sql = "[CloseEntries_Delete]"
         CloseEntriesDataAccess.GetAction(sql, obj)
         Return 1
     End Function
@@ -94,7 +94,7 @@ Public Class CloseEntriesBus
     End Function
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim lst As New ArrayList
-        sql = "Status_Search"
+        sql = "CloseEntries_Search"
         da = New CloseEntriesEntity
         da.ID = ID
         Dim ds As DataSet = CloseEntriesDataAccess.GetAction(sql, da)
@@ -107,16 +107,16 @@ Public Class CloseEntriesBus
         Return lst
     End Function
     Public Shared Function UpdateID(ByVal ID As Integer, ByVal newID As Integer) As Integer
-        sql = "Status_UpdateID"
+        sql = "CloseEntries_UpdateID"
         Dim lst As New ArrayList
-        ' The names @ID and @newID must match the parameter names of Status_UpdateID.
+        ' The names @ID and @newID must match the parameter names of CloseEntries_UpdateID.
         lst.Add(New SqlParamValueEntity("@ID", ID))
         lst.Add(New SqlParamValueEntity("@newID", newID))
         CloseEntriesDataAccess.GetActionByAr(sql, lst)
         Return 1
     End Function
     Public Shared Function GetMaxID() As Integer
-        sql = "Status_GetMaxID"
+        sql = "CloseEntries_GetMaxID"
         Dim ds As DataSet
         ds = CloseEntriesDataAccess.GetAction(sql, Nothing)
         If ds IsNot Nothing Then
