@@ -102,4 +102,10 @@ UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.StockAccount, d.StockDetail1, d.StockDetail2, d.CostAccount, d.CostDetail1, d.CostDetail2,
        d.CurrencyID, d.CostAmount, d.CostAmount * d.ExchangeRate
-FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.CostAmount <> 0;
+FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1 AND d.CostAmount <> 0
+UNION ALL
+-- Closing entries post while active (Status 1), on the last day of their month.
+SELECT LAST_DAY(MAKEDATE(a.Year, 1) + INTERVAL (a.Month - 1) MONTH), a.ID, a.Description,
+       a.DebitAccount, a.DebitDetail1, a.DebitDetail2, a.CreditAccount, a.CreditDetail1, a.CreditDetail2,
+       a.Source, a.Amount, a.Amount2
+FROM AutoCloseEntries a WHERE a.Status = 1;
