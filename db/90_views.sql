@@ -108,4 +108,10 @@ UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
        d.CurrencyID, d.Amount, d.ConvertedAmount
-FROM OffBalanceItemDetail d JOIN OffBalanceItem h ON h.ID = d.OffBalanceItemID WHERE h.Status = 1;
+FROM OffBalanceItemDetail d JOIN OffBalanceItem h ON h.ID = d.OffBalanceItemID WHERE h.Status = 1
+UNION ALL
+-- Closing entries post while active (Status 1), on the last day of their month.
+SELECT LAST_DAY(MAKEDATE(a.Year, 1) + INTERVAL (a.Month - 1) MONTH), a.ID, a.Description,
+       a.DebitAccount, a.DebitDetail1, a.DebitDetail2, a.CreditAccount, a.CreditDetail1, a.CreditDetail2,
+       a.Source, a.Amount, a.Amount2
+FROM AutoCloseEntries a WHERE a.Status = 1;

@@ -20,6 +20,14 @@ Public Module Database
         End Using
     End Sub
 
+    ' The first cell of a query, read where no Bus call reads the table.
+    Public Function Scalar(ByVal sql As String) As Object
+        Using conn As New MySqlConnection(ConnectionString)
+            conn.Open()
+            Return New MySqlCommand(sql, conn).ExecuteScalar()
+        End Using
+    End Function
+
     Public Sub Empty(ByVal ParamArray tables() As String)
         For Each table As String In tables
             Execute("DELETE FROM " & table)
