@@ -4,8 +4,14 @@
 Public Class FreeInvoiceDetailEntity
     Inherits RowEntity
 
-    Public Property FreeInvoiceID As String
     Public Property ID As String
+    Public Property FreeInvoiceID As String
+    Public Property Description As String
+    Public Property Quantity As Double
+    Public Property Price As Double
+    Public Property Amount As Double
+    Public Property TaxRate As Double
+    Public Property TaxAmount As Double
 
     Public Sub New()
     End Sub

@@ -5,6 +5,9 @@ Public Class InvoiceIssueEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Number As String
+    Public Property [Date] As Date
+    Public Property Description As String
 
     Public Sub New()
     End Sub

@@ -4,7 +4,12 @@
 Public Class InvoiceListIssueEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Integer
+    Public Property InvoiceIssueDetailID As String
+    Public Property FromNumber As Integer
+    Public Property ToNumber As Integer
+    Public Property [Date] As Date
+    Public Property Description As String
 
     Public Sub New()
     End Sub

@@ -4,7 +4,10 @@
 Public Class InvoicePageEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Integer
+    Public Property InvoiceListIssueID As Integer
+    Public Property InvoiceNumber As String
+    Public Property Description As String
 
     Public Sub New()
     End Sub

@@ -4,7 +4,8 @@
 Public Class InvoiceTypeEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Integer
+    Public Property Name As String
 
     Public Sub New()
     End Sub

@@ -5,6 +5,9 @@ Public Class TaxRateEntity
     Inherits RowEntity
 
     Public Property ID As String
+    Public Property Name As String
+    Public Property TaxType As String
+    Public Property Rate As Double
 
     Public Sub New()
     End Sub

@@ -5,6 +5,7 @@ Public Class UseCaseGoodsAndServiceEntity
     Inherits RowEntity
 
     Public Property ID As Object
+    Public Property Name As String
 
     Public Sub New()
     End Sub
