@@ -375,6 +375,13 @@ CREATE PROCEDURE maspGetServerDatetime()
 -- and deferred expenses, production and time sheets, payrolls and closing entries.
 CREATE PROCEDURE maspCleanComData()
 BEGIN
+  DELETE FROM Invoice_Voucher;
+  DELETE FROM Invoice_expdt;
+  DELETE FROM Invoice_impCost;
+  DELETE FROM Invoice_impdt;
+  DELETE FROM Invoice;
+  DELETE FROM FreeInvoiceDetail;
+  DELETE FROM FreeInvoice;
   DELETE FROM OtherTrans_impdt;
   DELETE FROM OtherTrans_imexpdt;
   DELETE FROM OffBalanceItemDetail;
