@@ -8,7 +8,8 @@
 Public Class ReportBookTests
     Public Sub New()
         Database.Empty("OtherTrans", "OtherTransDetail", "AccBalance", "AccDt1Balance", "Account", "Config",
-                       "A1_Export", "ExportDetail", "Import", "ImportDetail", "ImportCost", "Invoice", "Invoice_expdt")
+                       "A1_Export", "ExportDetail", "Import", "ImportDetail", "ImportCost", "Invoice", "Invoice_expdt",
+                       "FreeInvoice", "FreeInvoiceDetail", "tbl_Detail1")
         For Each account As String() In {({"111", ""}), ({"1111", "111"}), ({"1112", "111"}), ({"112", ""}), ({"1121", "112"}),
                                          ({"131", ""}), ({"511", ""}), ({"642", ""})}
             AccountBus.AddNew(New AccountEntity With {.ID = account(0), .Name = "A" & account(0), .ParentID = account(1)})
@@ -89,5 +90,53 @@ Public Class ReportBookTests
         Dim receivable As DataRow = all.Select("AccountID = '131'")(0)
         Assert.Equal("500/100/200/100", String.Join("/", receivable("OpeningDebit"), receivable("OpeningCredit"), receivable("ClosingDebit"), receivable("ClosingCredit")))
         Assert.Equal("950,700,250,700,700,0,0,200", Column(all, "AccumulatedDebit"))
+    End Sub
+
+    <Fact>
+    Public Sub PrintoutsShowTheVoucherWithItsLinesAndTotals()
+        ConfigBus.AddNew(New ConfigEntity With {.Name = "CompanyName", .Value = "Acme"})
+        Dim header As DataTable = ReportBus.TableRpt_CompanyInfo(#3/1/2033#, #2/1/2033#, #2/28/2033#)
+        Assert.Equal("Acme|" & #2/1/2033#, header.Rows(0)("CompanyName") & "|" & CDate(header.Rows(0)("FromDateHome")))
+        OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = "V4b", .OtherTransID = "V4", .CurrencyID = "VND", .Amount = 50,
+                                   .ConvertedAmount = 50, .DebitAccount = "642", .CreditAccount = "1111", .TaxAccount = "1331", .TaxAmount = 5, .TaxConvertedAmount = 5})
+        Assert.Equal("200,50", Column(ReportBus.TableRpt_OtherTrans("V4"), "Amount"))
+        Assert.Equal("300", Column(ReportBus.TableRpt_Receipt("V1"), "TotalAmount"))
+        Assert.Equal("255", Column(ReportBus.TableRpt_Expense("V4"), "TotalAmount"))
+        Assert.Equal("642,642,1331", Column(ReportBus.TableRpt_OtherVoucher("V4"), "DebitAccount"))
+
+        ExportBus.AddNew(New ExportEntity With {.ID = "E9", .ExportTypeID = 1, .Number = "E9", .[Date] = #3/2/2033#, .ObjectName = "Buyer"})
+        ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E9a", .ExportID = "E9", .Quantity = 2, .Price = 50, .Amount = 100, .TaxAmount = 10, .CostAmount = 60})
+        ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E9b", .ExportID = "E9", .Quantity = 4, .Price = 50, .Amount = 200, .TaxAmount = 20, .CostAmount = 120})
+        ImportBus.AddNew(New ImportEntity With {.ID = "I9", .ImportTypeID = 1, .Number = "I9", .[Date] = #3/2/2033#})
+        ImportDetailBus.AddNew(New ImportDetailEntity With {.ID = "I9a", .ImportID = "I9", .Quantity = 5, .Amount = 500, .TaxAmount = 50})
+        ImportCostBus.AddNew(New ImportCostEntity With {.ID = "I9c", .ImportID = "I9", .Amount = 40, .TaxAmount = 4})
+        Assert.Equal("330", Column(ReportBus.TableRpt_ReceiptFromExport("E9"), "TotalAmount"))
+        Assert.Equal("594", Column(ReportBus.TableRpt_ExpenseFromImport("I9"), "TotalAmount"))
+        Assert.Equal("500", Column(ReportBus.TableRpt_Import("I9"), "ConvertedAmount"))
+        Assert.Equal("100,200", Column(ReportBus.TableRpt_Export("E9"), "Amount"))
+        Assert.Equal("30/60,30/120", String.Join(",", ReportBus.TableRpt_ExportCost("E9").Rows.Cast(Of DataRow)().Select(Function(r) r("Price") & "/" & r("Amount"))))
+
+        InvoiceBus.AddNew(New InvoiceEntity With {.ID = "INV9", .Serial = "AA/33", .InvoiceNumber = "0000009", .[Date] = #3/2/2033#})
+        Invoice_expdtBus.AddNew(New Invoice_expdtEntity With {.InvoiceID = "INV9", .ExportDetailID = "E9b"})
+        FreeInvoiceBus.AddNew(New FreeInvoiceEntity With {.ID = "F9", .Serial = "BB/33", .[Date] = #3/3/2033#})
+        FreeInvoiceDetailBus.AddNew(New FreeInvoiceDetailEntity With {.ID = "F9a", .FreeInvoiceID = "F9", .Description = "Service", .Amount = 70})
+        Assert.Equal("200", Column(ReportBus.TableRpt_Invoice("INV9"), "Amount"))
+        Assert.Equal("AA/33:100,AA/33:200", String.Join(",", ReportBus.TableRpt_InvoiceViewPrint("E9", "AA/33", "0000010").Rows.Cast(Of DataRow)().Select(Function(r) r("Serial") & ":" & r("Amount"))))
+        Assert.Equal("Service", Column(ReportBus.TableRpt_Invoice_P("FreeInvoice", "F9"), "ProductName"))
+
+        Assert.Equal(8, ReportBus.TableRpt_Account().Rows.Count)
+        Detail1Bus.AddNew(New Detail1Entity With {.ID = "C1", .Name = "Alpha", .ObjectGroupID = 7})
+        Detail1Bus.AddNew(New Detail1Entity With {.ID = "C2", .Name = "Beta", .ObjectGroupID = 8})
+        Assert.Equal("C1", Column(ReportBus.TableRpt_Detail1(7), "ID"))
+    End Sub
+
+    <Fact>
+    Public Sub VoucherSearchMeetsAllOrAnyOfTheCriteriaGiven()
+        Dim search = Function(andOr As String) Column(ReportBus.TableRpt_ResultQueryData("Amount", ">", 250, "LIKE", "111", "", "", "", "", "", "", "", "", "", "",
+                                                     "", "", "", "", "", "", "", #2/1/2033#, andOr, #2/1/2033#, #2/28/2033#), "ID")
+        Assert.Equal("V1", search("AND"))
+        Assert.Equal("V1,V3,V2", search("OR"))
+        Assert.Equal("V1,V3,V2,V4", Column(ReportBus.TableRpt_ResultQueryData("Amount", "", 0, "", "", "", "", "", "", "", "", "", "", "", "",
+                                                                             "", "", "", "", "", "", "", #2/1/2033#, "AND", #2/1/2033#, #2/28/2033#), "ID"))
     End Sub
 End Class
