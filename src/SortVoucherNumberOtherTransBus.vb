@@ -12,7 +12,7 @@ Public Class SortVoucherNumberOtherTransBus
 
     Public Shared Sub SortVoucherNumberOtherTrans(ByVal month As Integer, ByVal year As Integer, ByVal transTypeID As Integer)
         Try
-            ProcName = String.Empty
+            ProcName = "VoucherNumber_OtherTrans"
             Dim ListValue As New ArrayList
             ListValue.Add(New SqlParamValueEntity("@Month", month))
             ListValue.Add(New SqlParamValueEntity("@Year", year))
