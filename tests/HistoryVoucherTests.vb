@@ -11,10 +11,11 @@ Public Class HistoryVoucherTests
         Voucher("H2", 1, "0002/0337", #3/20/2037#, "H2a")
         Voucher("H3", 2, "0005/0337", #3/5/2037#)
         StockTransferBus.AddNew(New StockTransferEntity With {.ID = "S1", .Number = "0001CK0337", .[Date] = #3/12/2037#})
-        StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "S1a", .StockTransferID = "S1", .ProductID = "P1", .Quantity = 2})
+        StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "S1a", .StockTransferID = "S1", .Quantity = 2})
     End Sub
 
-    Private Shared Sub Voucher(ByVal id As String, ByVal type As Integer, ByVal number As String, ByVal day As Date, ByVal ParamArray lines() As String)
+    Private Shared Sub Voucher(ByVal id As String, ByVal type As Integer, ByVal number As String, ByVal day As Date,
+                               ByVal ParamArray lines() As String)
         OtherTransBus.AddNew(New OtherTransEntity With {.ID = id, .TransTypeID = type, .Number = number, .[Date] = day})
         For Each line As String In lines
             OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = line, .OtherTransID = id, .Amount = 100})
@@ -27,7 +28,8 @@ Public Class HistoryVoucherTests
 
     <Fact>
     Public Sub TheLogShowsEachWriteOfTheMonthAndEachChangeOfAVoucher()
-        OtherTransBus.Update(New OtherTransEntity With {.ID = "H1", .TransTypeID = 1, .Number = "0001/0337", .[Date] = #3/10/2037#, .Description = "Changed"})
+        OtherTransBus.Update(New OtherTransEntity With {.ID = "H1", .TransTypeID = 1, .Number = "0001/0337", .[Date] = #3/10/2037#,
+                             .Description = "Changed"})
         OtherTransBus.Delete(New OtherTransEntity With {.ID = "H2"})
         Assert.Equal(6, HistoryVoucherBus.ListAll(3, 2037).Rows.Count)
         Assert.Equal(0, HistoryVoucherBus.ListAll(4, 2037).Rows.Count)
@@ -58,7 +60,8 @@ Public Class HistoryVoucherTests
         Assert.Equal("H1a,H1c", Column(OtherTransDetailBus.ListByOtherTransID("H1"), "ID"))
         Assert.Equal("S1a", Column(StockTransferDetailBus.ListByStockTransferID("S1"), "ID"))
         Assert.Equal("H2", Column(RecoverVoucherDeletedBus.ListAll(3, 2037), "ID"))
-        Assert.Equal("Insert,Delete,Recover", Column(HistoryVoucherBus.ListVoucherModifyByRootID_TableName("H1", "OtherTrans"), "Action"))
+        Dim changes As DataTable = HistoryVoucherBus.ListVoucherModifyByRootID_TableName("H1", "OtherTrans")
+        Assert.Equal("Insert,Delete,Recover", Column(changes, "Action"))
         ' A voucher that is not among the deleted ones is left as it is.
         RecoverVoucherDeletedBus.RecoverVoucherByID_tableName("H1", "OtherTrans")
         Assert.Equal(2, OtherTransDetailBus.ListByOtherTransID("H1").Rows.Count)
