@@ -414,6 +414,25 @@ BEGIN
   DELETE FROM TimeSheet;
   DELETE FROM Payroll;
   DELETE FROM AutoCloseEntries;
+  -- What the voucher triggers (db/86) logged and kept of the rows deleted above.
+  DELETE FROM VoucherHistory;
+  DELETE FROM Deleted_A1_Export;
+  DELETE FROM Deleted_ExportDetail;
+  DELETE FROM Deleted_Import;
+  DELETE FROM Deleted_ImportCost;
+  DELETE FROM Deleted_ImportDetail;
+  DELETE FROM Deleted_ImportTax;
+  DELETE FROM Deleted_InnerImExport;
+  DELETE FROM Deleted_InnerImExportDetail;
+  DELETE FROM Deleted_OffBalanceItem;
+  DELETE FROM Deleted_OffBalanceItemDetail;
+  DELETE FROM Deleted_OtherTrans;
+  DELETE FROM Deleted_OtherTransDetail;
+  DELETE FROM Deleted_OtherTransVatInvoice;
+  DELETE FROM Deleted_SaleReturnDetail;
+  DELETE FROM Deleted_StockTransfer;
+  DELETE FROM Deleted_StockTransferDetail;
+  DELETE FROM Deleted_Table_Sys_SaleReturn;
 END //
 
 -- Empties the voucher tables and every balance kept by year or month: of accounts and their
