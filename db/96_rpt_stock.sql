@@ -54,16 +54,13 @@ CREATE VIEW RptOffBalanceMove AS
          IF(d.DebitAccount <> '', d.Quantity, 0) AS QtyIn, IF(d.DebitAccount <> '', d.ConvertedAmount, 0) AS AmtIn,
          IF(d.CreditAccount <> '', d.Quantity, 0) AS QtyOut, IF(d.CreditAccount <> '', d.ConvertedAmount, 0) AS AmtOut
   FROM OffBalanceItem h JOIN OffBalanceItemDetail d ON d.OffBalanceItemID = h.ID WHERE h.Status = 1;
--- Each posting of GL_Entry on its debit side and on its credit side.
+-- Each side of a posting (BookEntry, db/92) in the names of these reports: Debit and Credit in the
+-- currency, DebitVND and CreditVND converted.
 CREATE VIEW RptPosting AS
-  SELECT DebitAccountID AS AccountID, COALESCE(DebitDetail1ID, '') AS Detail1ID, `Date`, Number, Description,
-         CreditAccountID AS ContraAccountID, COALESCE(CurrencyID, 'VND') AS CurrencyID,
-         Amount AS Debit, ConvertedAmount AS DebitVND, 0e0 AS Credit, 0e0 AS CreditVND
-  FROM GL_Entry WHERE DebitAccountID <> ''
-  UNION ALL
-  SELECT CreditAccountID, COALESCE(CreditDetail1ID, ''), `Date`, Number, Description,
-         DebitAccountID, COALESCE(CurrencyID, 'VND'), 0, 0, Amount, ConvertedAmount
-  FROM GL_Entry WHERE CreditAccountID <> '';
+  SELECT AccountID, COALESCE(Detail1ID, '') AS Detail1ID, `Date`, Number, Description,
+         CorrAccountID AS ContraAccountID, COALESCE(CurrencyID, 'VND') AS CurrencyID,
+         DebitAmount AS Debit, Debit AS DebitVND, CreditAmount AS Credit, Credit AS CreditVND
+  FROM BookEntry WHERE AccountID <> '';
 
 DELIMITER //
 -- Whether a key is reported: always, or when p_some, only if the comma-separated p_list holds it.
