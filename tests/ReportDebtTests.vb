@@ -1,0 +1,85 @@
+''' <summary>
+''' Object, debt, loan, purchase, sale and VAT reports, all in 2037, a year no other test class
+''' uses. Customer K1 opens 2037 owing 1000 on 131 and buys for 500 in January; in February it pays
+''' 300 and is owed 50 on 331, K2 buys for 200 and for 100 USD (2400), and bank B1 lends 1000 on
+''' loan L1 (341).
+''' </summary>
+Public Class ReportDebtTests
+    Public Sub New()
+        Database.Empty("tbl_Detail1", "AccBalance", "AccDt1Balance", "AccDt1Dt2Balance", "OtherTrans", "OtherTransDetail",
+                       "OtherTransVatInvoice", "Product", "Invoice", "Import", "ImportDetail", "ImportCost", "ImportTax",
+                       "A1_Export", "ExportDetail", "Table_Sys_SaleReturn", "SaleReturnDetail")
+        Detail1Bus.AddNew(New Detail1Entity With {.ID = "K1", .Name = "Khanh Linh"})
+        AccDt1BalanceBus.AddNew(New AccDt1BalanceEntity With {.AccountID = "131", .Detail1ID = "K1", .CurrencyID = "VND", .Year = 2037,
+                                .OpenDebitVND = 1000, .OpenDebitCurrency = 1000})
+        Voucher("V1", #1/10/2037#, "VND", 500, 500, "131", "K1", Nothing, "5111", Nothing)
+        Voucher("V2", #2/5/2037#, "VND", 300, 300, "1111", Nothing, Nothing, "131", "K1")
+        Voucher("V3", #2/20/2037#, "VND", 200, 200, "131", "K2", Nothing, "5111", Nothing)
+        Voucher("V4", #2/25/2037#, "USD", 100, 2400, "131", "K2", Nothing, "5111", Nothing)
+        Voucher("V5", #2/10/2037#, "VND", 1000, 1000, "1121", Nothing, Nothing, "341", "B1", "L1")
+        Voucher("V6", #2/12/2037#, "VND", 50, 50, "1561", Nothing, Nothing, "331", "K1")
+    End Sub
+
+    Private Shared Sub Voucher(ByVal id As String, ByVal day As Date, ByVal currency As String, ByVal amount As Double, ByVal converted As Double,
+                               ByVal debit As String, ByVal debit1 As String, ByVal debit2 As String, ByVal credit As String,
+                               ByVal credit1 As String, Optional ByVal credit2 As String = Nothing)
+        OtherTransBus.AddNew(New OtherTransEntity With {.ID = id, .TransTypeID = 1, .Number = id, .[Date] = day})
+        OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = id & "a", .OtherTransID = id, .CurrencyID = currency,
+                                   .Amount = amount, .ConvertedAmount = converted, .DebitAccount = debit, .DebitDetail1 = debit1,
+                                   .DebitDetail2 = debit2, .CreditAccount = credit, .CreditDetail1 = credit1, .CreditDetail2 = credit2})
+    End Sub
+
+    ' "key:value" for each row, the key the non-empty cells of the key columns joined by '-'.
+    Private Shared Function Figures(ByVal table As DataTable, ByVal value As String, ParamArray keys() As String) As String
+        Return String.Join(" ", table.Rows.Cast(Of DataRow)().Select(Function(r) String.Join("-",
+            keys.Where(Function(k) Not IsDBNull(r(k))).Select(Function(k) CStr(r(k)))) & ":" & CDbl(r(value))))
+    End Function
+
+    <Fact>
+    Public Sub DetailBooksListThePeriodsEntriesOfEachKeyWithTheBalanceAfterEach()
+        Dim book As DataTable = ReportBus.TableRpt_Detail1Book_AccDt1_All(#2/1/2037#, #2/28/2037#, Nothing, "en")
+        Assert.Equal("131-K1:1200 131-K2:200 131-K2:2600 331-K1:-50 341-B1:-1000", Figures(book, "Balance", "AccountID", "Detail1ID"))
+        Assert.Equal("Khanh Linh", book.Rows(0)("Detail1Name"))
+        Assert.Equal(1500, CDbl(book.Rows(0)("OpeningDebit")))
+        Assert.Equal("131-K2:100", Figures(ReportBus.TableRpt_Detail1Book_AccDt1_All(#2/1/2037#, #2/28/2037#, "USD", "en"),
+                                           "Balance", "AccountID", "Detail1ID"))
+        Assert.Equal("K1:1200 K1:1150", Figures(ReportBus.TableRpt_Detail1Book_Dt1_Some(#2/1/2037#, #2/28/2037#, "K1", Nothing, "en"),
+                                                "Balance", "AccountID", "Detail1ID"))
+        Assert.Equal("131-K2:200 131-K2:2400", Figures(ReportBus.TableRpt_DebtComparing_Some(#2/1/2037#, #2/28/2037#, "131-K2", Nothing, "en"),
+                                                       "Debit", "AccountID", "Detail1ID"))
+        Assert.Equal("331-K1:-50", Figures(ReportBus.TableRpt_CreditDebitDetailBook_Some(#2/1/2037#, #2/28/2037#, "33", Nothing, "en"),
+                                           "Balance", "AccountID", "Detail1ID"))
+        Assert.Equal("341-B1-L1:1000", Figures(ReportBus.TableRpt_Detail2Book_AccDt1Dt2_Some(#2/1/2037#, #2/28/2037#, "341-B1-L1", Nothing, "en"),
+                                               "Credit", "AccountID", "Detail1ID", "Detail2ID"))
+        Assert.Equal("L1:-1000", Figures(ReportBus.TableRpt_Detail2Book_Dt2_All(#2/1/2037#, #2/28/2037#, Nothing, "en"),
+                                         "Balance", "Detail2ID"))
+        Assert.Equal("341-B1-L1:1000", Figures(ReportBus.TableRpt_LoanDetailBook_All(#1/1/2037#, #12/31/2037#, Nothing, "en"),
+                                               "ClosingCredit", "AccountID", "Detail1ID", "Detail2ID"))
+    End Sub
+
+    <Fact>
+    Public Sub SummariesGiveOpeningPeriodAndClosingFiguresByKeyObjectOrAccount()
+        Dim byAccount As DataTable = ReportBus.TableRpt_SummaryBook_Acc_All(#2/1/2037#, #2/28/2037#, Nothing, "en")
+        Assert.Equal("131:1500 331:0 341:0", Figures(byAccount, "OpeningDebit", "AccountID"))
+        Assert.Equal("131:2600 331:0 341:0", Figures(byAccount, "Debit", "AccountID"))
+        Assert.Equal("131:3800 331:0 341:0", Figures(byAccount, "ClosingDebit", "AccountID"))
+        Dim byObject As DataTable = ReportBus.TableRpt_SummaryBook_Detail_Dt1_Some(#2/1/2037#, #2/28/2037#, "K1", Nothing, "en")
+        Assert.Equal("K1:350", Figures(byObject, "Credit", "AccountID", "Detail1ID"))
+        Assert.Equal("K1:1150", Figures(byObject, "ClosingDebit", "AccountID", "Detail1ID"))
+        Assert.Equal("131-K1:1200 131-K2:2600", Figures(ReportBus.TableRpt_CreditDebitSummaryBook_Some(#2/1/2037#, #2/28/2037#, "131", Nothing, "en"),
+                                                        "ClosingDebit", "AccountID", "Detail1ID"))
+        Assert.Equal("1111:300 1121:1000", Figures(ReportBus.TableRpt_OtherSummaryBook_Some(#2/1/2037#, #2/28/2037#, "11"), "Debit", "AccountID"))
+    End Sub
+
+    <Fact>
+    Public Sub OverdueDebtsLayTheBalanceOnTheLatestDebitsAndPaymentBooksPickTheirCurrency()
+        Dim overdue As DataTable = ReportBus.TableRpt_OverdueDebt_Some(#2/28/2037#, "131", Nothing)
+        Assert.Equal("K1:700 K1:500 K2:200 K2:2400", Figures(overdue, "Outstanding", "Detail1ID"))
+        Assert.Equal(58, CInt(overdue.Rows(0)("Days")))
+        Assert.Equal("131-K2:200 131-K2:2400", Figures(ReportBus.TableRpt_PaymentDetailBook_Some(#2/1/2037#, #2/28/2037#, "131-K2", "USD", "en"),
+                                                       "Debit", "AccountID", "Detail1ID"))
+        Dim usd As DataTable = ReportBus.TableRpt_PaymentCurrencyBook_Some(#2/1/2037#, #2/28/2037#, "131-K2", "USD", "en")
+        Assert.Equal("131-K2:100", Figures(usd, "Debit", "AccountID", "Detail1ID"))
+        Assert.Equal("131-K2:2400", Figures(usd, "DebitConverted", "AccountID", "Detail1ID"))
+    End Sub
+End Class
