@@ -6,13 +6,13 @@
 DROP VIEW IF EXISTS ReportSaleLine;
 -- The sale lines, and the lines of the sale returns taken off them (quantities and amounts less).
 CREATE VIEW ReportSaleLine AS
-SELECT 'Sale' AS Kind, h.ID AS VoucherID, h.`Date`, h.Number, h.ObjectID, h.ObjectName, h.Description, h.InvoiceID,
+SELECT 'Sale' AS Kind, h.ID AS VoucherID, d.ID AS DetailID, h.`Date`, h.Number, h.ObjectID, h.ObjectName, h.Description, h.InvoiceID,
        d.ProductID, d.StoreID, d.Quantity, d.Price, d.CurrencyID, d.Amount * d.ExchangeRate AS Amount,
        d.TaxAmount * d.ExchangeRate AS TaxAmount, d.CostAmount * d.ExchangeRate AS CostAmount,
        d.ReceivableAccount AS ObjectAccount, d.SaleAccount
 FROM ExportDetail d JOIN A1_Export h ON h.ID = d.ExportID WHERE h.Status = 1
 UNION ALL
-SELECT 'Return', h.ID, h.`Date`, h.Number, h.ObjectID, h.ObjectName, h.Description, NULL,
+SELECT 'Return', h.ID, d.ID, h.`Date`, h.Number, h.ObjectID, h.ObjectName, h.Description, NULL,
        d.ProductID, d.StoreID, -d.Quantity, d.Price, d.CurrencyID, -d.Amount * d.ExchangeRate,
        -d.TaxAmount * d.ExchangeRate, -d.CostAmount * d.ExchangeRate, d.PayableAccount, d.SaleReturnAccount
 FROM SaleReturnDetail d JOIN Table_Sys_SaleReturn h ON h.ID = d.SaleReturnID WHERE h.Status = 1;
@@ -70,7 +70,7 @@ CREATE PROCEDURE SELECT_Report_SaleSummaryBook_Product(p_ActionOnRecord VARCHAR(
   GROUP BY 1 ORDER BY 1 //
 -- The sheet of the invoices in ("VatSheet_Input": purchase lines and costs, the VAT invoices of
 -- cash, bank and general vouchers) or out ("VatSheet_Output": sale lines) of the period, one row
--- a line: the invoice (that of the voucher), the object and its tax code, the amount, the rate
+-- a line: the invoice (the line's, else the voucher's), the object and its tax code, the amount, the rate
 -- and the tax; the voucher's date and number unless p_HideVoucherInfo.
 CREATE PROCEDURE SELECT_Report_VatSheet(p_ActionOnRecord VARCHAR(50), p_FromDateHome DATE, p_ToDateHome DATE,
     p_HideVoucherInfo BOOLEAN)
@@ -81,14 +81,14 @@ CREATE PROCEDURE SELECT_Report_VatSheet(p_ActionOnRecord VARCHAR(50), p_FromDate
                COALESCE(i.TaxCode, o.TaxCode) AS TaxCode, COALESCE(d.Description, h.Description) AS Description,
                d.Amount * d.ExchangeRate AS Amount, d.TaxAmount * d.ExchangeRate AS TaxAmount,
                h.`Date` AS VoucherDate, h.Number AS VoucherNumber
-        FROM ImportDetail d JOIN Import h ON h.ID = d.ImportID
-        LEFT JOIN Invoice i ON i.ID = h.InvoiceID LEFT JOIN tbl_Detail1 o ON o.ID = h.ObjectID
+        FROM ImportDetail d JOIN Import h ON h.ID = d.ImportID LEFT JOIN Invoice_impdt l ON l.ImportDetailID = d.ID
+        LEFT JOIN Invoice i ON i.ID = COALESCE(l.InvoiceID, h.InvoiceID) LEFT JOIN tbl_Detail1 o ON o.ID = h.ObjectID
         WHERE p_ActionOnRecord = 'VatSheet_Input' AND h.Status = 1
         UNION ALL
         SELECT i.Serial, i.InvoiceNumber, i.`Date`, COALESCE(i.ObjectName, h.ObjectName), COALESCE(i.TaxCode, o.TaxCode),
                COALESCE(c.Description, h.Description), c.Amount * c.ExchangeRate, c.TaxAmount * c.ExchangeRate, h.`Date`, h.Number
-        FROM ImportCost c JOIN Import h ON h.ID = c.ImportID
-        LEFT JOIN Invoice i ON i.ID = h.InvoiceID LEFT JOIN tbl_Detail1 o ON o.ID = h.ObjectID
+        FROM ImportCost c JOIN Import h ON h.ID = c.ImportID LEFT JOIN Invoice_impCost l ON l.ImportCostID = c.ID
+        LEFT JOIN Invoice i ON i.ID = COALESCE(l.InvoiceID, h.InvoiceID) LEFT JOIN tbl_Detail1 o ON o.ID = h.ObjectID
         WHERE p_ActionOnRecord = 'VatSheet_Input' AND h.Status = 1
         UNION ALL
         SELECT v.Serial, v.InvoiceNumber, v.InvoiceDate, v.ObjectName, v.TaxCode, COALESCE(v.Description, h.Description),
@@ -98,7 +98,8 @@ CREATE PROCEDURE SELECT_Report_VatSheet(p_ActionOnRecord VARCHAR(50), p_FromDate
         UNION ALL
         SELECT i.Serial, i.InvoiceNumber, i.`Date`, COALESCE(i.ObjectName, s.ObjectName), COALESCE(i.TaxCode, o.TaxCode),
                s.Description, s.Amount, s.TaxAmount, s.`Date`, s.Number
-        FROM ReportSaleLine s LEFT JOIN Invoice i ON i.ID = s.InvoiceID LEFT JOIN tbl_Detail1 o ON o.ID = s.ObjectID
+        FROM ReportSaleLine s LEFT JOIN Invoice_expdt l ON l.ExportDetailID = s.DetailID
+        LEFT JOIN Invoice i ON i.ID = COALESCE(l.InvoiceID, s.InvoiceID) LEFT JOIN tbl_Detail1 o ON o.ID = s.ObjectID
         WHERE p_ActionOnRecord = 'VatSheet_Output' AND s.Kind = 'Sale') v
   WHERE v.VoucherDate >= p_FromDateHome AND v.VoucherDate < p_ToDateHome + INTERVAL 1 DAY
   ORDER BY v.VoucherDate, v.VoucherNumber, v.InvoiceNumber //

@@ -2,7 +2,8 @@
 ''' Object, debt, loan, purchase, sale and VAT reports, all in 2037, a year no other test class
 ''' uses. Customer K1 opens 2037 owing 1000 on 131 and buys for 500 in January; in February it pays
 ''' 300 and is owed 50 on 331, K2 buys for 200 and for 100 USD (2400), and bank B1 lends 1000 on
-''' loan L1 (341).
+''' loan L1 (341). In March K7 buys 4 of G7 for 800 (VAT 80, cost 400) and returns 1; G7 is bought
+''' from V7 for 1000 (VAT 100).
 ''' </summary>
 Public Class ReportDebtTests
     Public Sub New()
@@ -81,5 +82,41 @@ Public Class ReportDebtTests
         Dim usd As DataTable = ReportBus.TableRpt_PaymentCurrencyBook_Some(#2/1/2037#, #2/28/2037#, "131-K2", "USD", "en")
         Assert.Equal("131-K2:100", Figures(usd, "Debit", "AccountID", "Detail1ID"))
         Assert.Equal("131-K2:2400", Figures(usd, "DebitConverted", "AccountID", "Detail1ID"))
+    End Sub
+
+    <Fact>
+    Public Sub PurchaseAndSaleBooksAndVatSheetsTakeTheActiveLinesOfThePeriod()
+        ProductBus.AddNew(New ProductEntity With {.ID = "G7", .Name = "Cement"})
+        InvoiceBus.AddNew(New InvoiceEntity With {.ID = "Q7IN", .InvoiceTypeID = 1, .Serial = "AA/37", .InvoiceNumber = "0000123",
+                          .[Date] = #3/3/2037#, .ObjectName = "Vinh Phat", .TaxCode = "0101"})
+        InvoiceBus.AddNew(New InvoiceEntity With {.ID = "Q7OUT", .InvoiceTypeID = 2, .Serial = "BB/37", .InvoiceNumber = "0000456",
+                          .[Date] = #3/10/2037#, .ObjectName = "Kim Anh"})
+        ImportBus.AddNew(New ImportEntity With {.ID = "Q7I", .Number = "N7", .[Date] = #3/3/2037#, .ObjectID = "V7", .InvoiceID = "Q7IN"})
+        ImportDetailBus.AddNew(New ImportDetailEntity With {.ID = "Q7Ia", .ImportID = "Q7I", .ProductID = "G7", .Quantity = 10, .Amount = 1000,
+                               .TaxAmount = 100, .StockAccount = "1561", .PayableAccount = "331", .PayableDetail1 = "V7", .TaxAccount = "1331"})
+        ExportBus.AddNew(New ExportEntity With {.ID = "Q7E", .Number = "X7", .[Date] = #3/10/2037#, .ObjectID = "K7", .InvoiceID = "Q7OUT"})
+        ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "Q7Ea", .ExportID = "Q7E", .ProductID = "G7", .Quantity = 4, .Amount = 800,
+                               .TaxAmount = 80, .CostAmount = 400, .ReceivableAccount = "131", .ReceivableDetail1 = "K7", .SaleAccount = "5111",
+                               .TaxAccount = "33311", .CostAccount = "632", .StockAccount = "1561"})
+        SaleReturnBus.AddNew(New SaleReturnEntity With {.ID = "Q7R", .Number = "R7", .[Date] = #3/15/2037#, .ObjectID = "K7", .ExportID = "Q7E"})
+        SaleReturnDetailBus.AddNew(New SaleReturnDetailEntity With {.ID = "Q7Ra", .SaleReturnID = "Q7R", .ProductID = "G7", .Quantity = 1,
+                                   .Amount = 200, .TaxAmount = 20, .CostAmount = 100, .SaleReturnAccount = "5213", .PayableAccount = "131",
+                                   .PayableDetail1 = "K7", .TaxAccount = "33311", .StockAccount = "1561", .CostAccount = "632"})
+        Assert.Equal("N7:1000", Figures(ReportBus.TableRpt_PurchaseJournal(#3/1/2037#, #3/31/2037#), "Amount", "Number"))
+        Assert.Equal("X7:80", Figures(ReportBus.TableRpt_SaleJournal(#3/1/2037#, #3/31/2037#), "TaxAmount", "Number"))
+        Assert.Equal("G7-X7:800 G7-R7:-200", Figures(ReportBus.TableRpt_SaleDetailBook_Some(#3/1/2037#, #3/31/2037#, "G7", "en"),
+                                                     "Amount", "GroupID", "Number"))
+        Assert.Equal("K7-X7:4 K7-R7:-1", Figures(ReportBus.TableRpt_SaleDetailBook_Customer_All(#3/1/2037#, #3/31/2037#, "en"),
+                                                 "Quantity", "GroupID", "Number"))
+        Assert.Equal("G7:300", Figures(ReportBus.TableRpt_SaleSummaryBook(#3/1/2037#, #3/31/2037#, "en"), "Profit", "GroupID"))
+        Assert.Equal("K7:600", Figures(ReportBus.TableRpt_SaleSummaryBook_Customer(#3/1/2037#, #3/31/2037#, "en"), "Revenue", "GroupID"))
+        Assert.Equal("0000123-0101:100", Figures(ReportBus.TableRpt_VatSheet_Input(#3/1/2037#, #3/31/2037#, True),
+                                                 "TaxAmount", "InvoiceNumber", "TaxCode", "VoucherNumber"))
+        Assert.Equal("0000123-N7:10", Figures(ReportBus.TableRpt_VatSheet_Input(#3/1/2037#, #3/31/2037#, False),
+                                              "TaxRate", "InvoiceNumber", "VoucherNumber"))
+        Assert.Equal("0000456-X7:800", Figures(ReportBus.TableRpt_VatSheet_Output_Excel(#3/1/2037#, #3/31/2037#),
+                                               "Amount", "InvoiceNumber", "VoucherNumber"))
+        Assert.Equal("1331:100 33311:-80 33311:-60", Figures(ReportBus.TableRpt_VATmonitoringBook(#3/1/2037#, #3/31/2037#),
+                                                             "Balance", "AccountID"))
     End Sub
 End Class
