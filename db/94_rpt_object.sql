@@ -7,16 +7,16 @@
 -- (an account with those under it), keys "Account-Detail1" or "Account-Detail1-Detail2", and
 -- Detail1 or Detail2 IDs. Lang is taken but the objects keep one name each.
 DROP VIEW IF EXISTS ObjectPosting;
--- Each GL_Entry row twice: on its debit account's side and on its credit account's side, with the
--- account on the other side.
+-- Each GL_Entry row twice: on its debit account's side (Debit, in the currency DebitAmount) and on
+-- its credit account's side (Credit, CreditAmount), each with the account on the other side.
 CREATE VIEW ObjectPosting AS
 SELECT `Date`, Number, Description, DebitAccountID AS AccountID, DebitDetail1ID AS Detail1ID,
-       DebitDetail2ID AS Detail2ID, CreditAccountID AS CorrAccountID, CurrencyID,
-       Amount AS Debit, 0 AS Credit, ConvertedAmount AS DebitConverted, 0 AS CreditConverted
+       DebitDetail2ID AS Detail2ID, CreditAccountID AS CorrAccountID, CreditDetail1ID AS CorrDetail1ID,
+       CurrencyID, Amount AS DebitAmount, 0 AS CreditAmount, ConvertedAmount AS Debit, 0 AS Credit
 FROM GL_Entry
 UNION ALL
-SELECT `Date`, Number, Description, CreditAccountID, CreditDetail1ID, CreditDetail2ID, DebitAccountID, CurrencyID,
-       0, Amount, 0, ConvertedAmount
+SELECT `Date`, Number, Description, CreditAccountID, CreditDetail1ID, CreditDetail2ID, DebitAccountID,
+       DebitDetail1ID, CurrencyID, 0, Amount, 0, ConvertedAmount
 FROM GL_Entry;
 
 DROP PROCEDURE IF EXISTS ReportObjects;
@@ -75,11 +75,11 @@ BEGIN
     AND (p_objects IS NULL OR FIND_IN_SET(IF(p_level = 2, k.Detail2ID, k.Detail1ID), p_objects) > 0)
   GROUP BY 1, 2, 3;
   UPDATE ReportObject k SET
-    k.Debit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.DebitConverted, p.Debit)), 0) FROM ObjectPosting p
+    k.Debit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Debit, p.DebitAmount)), 0) FROM ObjectPosting p
                WHERE (k.AccountID IS NULL OR p.AccountID = k.AccountID) AND (k.Detail1ID IS NULL OR p.Detail1ID = k.Detail1ID)
                  AND (k.Detail2ID IS NULL OR p.Detail2ID = k.Detail2ID) AND p.`Date` >= p_from
                  AND p.`Date` < p_to + INTERVAL 1 DAY AND (p_currencyID IS NULL OR p.CurrencyID = p_currencyID)),
-    k.Credit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.CreditConverted, p.Credit)), 0) FROM ObjectPosting p
+    k.Credit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Credit, p.CreditAmount)), 0) FROM ObjectPosting p
                WHERE (k.AccountID IS NULL OR p.AccountID = k.AccountID) AND (k.Detail1ID IS NULL OR p.Detail1ID = k.Detail1ID)
                  AND (k.Detail2ID IS NULL OR p.Detail2ID = k.Detail2ID) AND p.`Date` >= p_from
                  AND p.`Date` < p_to + INTERVAL 1 DAY AND (p_currencyID IS NULL OR p.CurrencyID = p_currencyID));
@@ -94,10 +94,10 @@ BEGIN
          GREATEST(k.Opening, 0) AS OpeningDebit, GREATEST(-k.Opening, 0) AS OpeningCredit,
          GREATEST(k.OpeningConverted, 0) AS OpeningDebitConverted, GREATEST(-k.OpeningConverted, 0) AS OpeningCreditConverted,
          p.`Date`, p.Number, p.Description, p.AccountID AS EntryAccountID, p.CorrAccountID, p.CurrencyID,
-         COALESCE(IF(p_currencyID IS NULL, p.DebitConverted, p.Debit), 0) AS Debit,
-         COALESCE(IF(p_currencyID IS NULL, p.CreditConverted, p.Credit), 0) AS Credit,
-         COALESCE(p.DebitConverted, 0) AS DebitConverted, COALESCE(p.CreditConverted, 0) AS CreditConverted,
-         k.Opening + SUM(COALESCE(IF(p_currencyID IS NULL, p.DebitConverted - p.CreditConverted, p.Debit - p.Credit), 0))
+         COALESCE(IF(p_currencyID IS NULL, p.Debit, p.DebitAmount), 0) AS Debit,
+         COALESCE(IF(p_currencyID IS NULL, p.Credit, p.CreditAmount), 0) AS Credit,
+         COALESCE(p.Debit, 0) AS DebitConverted, COALESCE(p.Credit, 0) AS CreditConverted,
+         k.Opening + SUM(COALESCE(IF(p_currencyID IS NULL, p.Debit - p.Credit, p.DebitAmount - p.CreditAmount), 0))
            OVER (PARTITION BY k.AccountID, k.Detail1ID, k.Detail2ID ORDER BY p.`Date`, p.Number
                  ROWS UNBOUNDED PRECEDING) AS Balance,
          GREATEST(k.Opening + k.Debit - k.Credit, 0) AS ClosingDebit, GREATEST(k.Credit - k.Debit - k.Opening, 0) AS ClosingCredit
@@ -216,9 +216,9 @@ BEGIN
         JOIN (SELECT TRUE AS IsOpening, NULL AS AccountID, NULL AS Detail1ID, NULL AS `Date`, NULL AS Number,
                      NULL AS Description, NULL AS Amount
               UNION ALL
-              SELECT FALSE, AccountID, Detail1ID, `Date`, Number, Description, IF(p_CurrencyID IS NULL, DebitConverted, Debit)
+              SELECT FALSE, AccountID, Detail1ID, `Date`, Number, Description, IF(p_CurrencyID IS NULL, Debit, DebitAmount)
               FROM ObjectPosting
-              WHERE Debit <> 0 AND `Date` >= MAKEDATE(YEAR(p_ToDateHome), 1) AND `Date` < p_ToDateHome + INTERVAL 1 DAY
+              WHERE (Debit <> 0 OR DebitAmount <> 0) AND `Date` >= MAKEDATE(YEAR(p_ToDateHome), 1) AND `Date` < p_ToDateHome + INTERVAL 1 DAY
                 AND (p_CurrencyID IS NULL OR CurrencyID = p_CurrencyID)) e
           ON e.IsOpening OR (e.AccountID = k.AccountID AND e.Detail1ID = k.Detail1ID)) x
   LEFT JOIN tbl_Detail1 d1 ON d1.ID = x.Detail1ID
