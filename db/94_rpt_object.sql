@@ -1,24 +1,11 @@
 -- Reports of the objects and the debts: the detail and summary books of the accounts, their
 -- Detail1 objects and the Detail2 objects under those, the debt books, the loan, working capital,
 -- payment and VAT monitoring books, the overdue debts. Each reads the opening balances (through
--- ObjectBalance) and what GL_Entry posts, side by side as ObjectPosting shows it.
+-- ObjectBalance) and what GL_Entry posts, side by side as BookEntry shows it.
 -- A currency given: the entries in that currency, amounts in it; none (NULL or ''): all entries,
 -- amounts converted. Filters are comma-separated lists (spaces dropped; NULL or '': all): accounts
 -- (an account with those under it), keys "Account-Detail1" or "Account-Detail1-Detail2", and
 -- Detail1 or Detail2 IDs. Lang is taken but the objects keep one name each.
-DROP VIEW IF EXISTS ObjectPosting;
--- Each GL_Entry row twice: on its debit account's side (Debit, in the currency DebitAmount) and on
--- its credit account's side (Credit, CreditAmount), each with the account on the other side.
-CREATE VIEW ObjectPosting AS
-SELECT `Date`, Number, Description, DebitAccountID AS AccountID, DebitDetail1ID AS Detail1ID,
-       DebitDetail2ID AS Detail2ID, CreditAccountID AS CorrAccountID, CreditDetail1ID AS CorrDetail1ID,
-       CurrencyID, Amount AS DebitAmount, 0 AS CreditAmount, ConvertedAmount AS Debit, 0 AS Credit
-FROM GL_Entry
-UNION ALL
-SELECT `Date`, Number, Description, CreditAccountID, CreditDetail1ID, CreditDetail2ID, DebitAccountID,
-       DebitDetail1ID, CurrencyID, 0, Amount, 0, ConvertedAmount
-FROM GL_Entry;
-
 DROP PROCEDURE IF EXISTS ReportObjects;
 DROP PROCEDURE IF EXISTS ReportObjectBook;
 DROP PROCEDURE IF EXISTS ReportObjectSummary;
@@ -65,7 +52,7 @@ BEGIN
         SELECT AccountID, Detail1ID, Detail2ID FROM AccDt1Dt2Balance
         WHERE p_level = 2 AND Year = YEAR(p_from) AND (p_currencyID IS NULL OR CurrencyID = p_currencyID)
         UNION
-        SELECT AccountID, IF(p_level >= 1, Detail1ID, NULL), IF(p_level = 2, Detail2ID, NULL) FROM ObjectPosting
+        SELECT AccountID, IF(p_level >= 1, Detail1ID, NULL), IF(p_level = 2, Detail2ID, NULL) FROM BookEntry
         WHERE `Date` >= MAKEDATE(YEAR(p_from), 1) AND `Date` < p_to + INTERVAL 1 DAY
           AND (p_currencyID IS NULL OR CurrencyID = p_currencyID)
           AND (p_level < 1 OR Detail1ID IS NOT NULL) AND (p_level < 2 OR Detail2ID IS NOT NULL)) k
@@ -75,11 +62,11 @@ BEGIN
     AND (p_objects IS NULL OR FIND_IN_SET(IF(p_level = 2, k.Detail2ID, k.Detail1ID), p_objects) > 0)
   GROUP BY 1, 2, 3;
   UPDATE ReportObject k SET
-    k.Debit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Debit, p.DebitAmount)), 0) FROM ObjectPosting p
+    k.Debit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Debit, p.DebitAmount)), 0) FROM BookEntry p
                WHERE (k.AccountID IS NULL OR p.AccountID = k.AccountID) AND (k.Detail1ID IS NULL OR p.Detail1ID = k.Detail1ID)
                  AND (k.Detail2ID IS NULL OR p.Detail2ID = k.Detail2ID) AND p.`Date` >= p_from
                  AND p.`Date` < p_to + INTERVAL 1 DAY AND (p_currencyID IS NULL OR p.CurrencyID = p_currencyID)),
-    k.Credit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Credit, p.CreditAmount)), 0) FROM ObjectPosting p
+    k.Credit = (SELECT COALESCE(SUM(IF(p_currencyID IS NULL, p.Credit, p.CreditAmount)), 0) FROM BookEntry p
                WHERE (k.AccountID IS NULL OR p.AccountID = k.AccountID) AND (k.Detail1ID IS NULL OR p.Detail1ID = k.Detail1ID)
                  AND (k.Detail2ID IS NULL OR p.Detail2ID = k.Detail2ID) AND p.`Date` >= p_from
                  AND p.`Date` < p_to + INTERVAL 1 DAY AND (p_currencyID IS NULL OR p.CurrencyID = p_currencyID));
@@ -102,7 +89,7 @@ BEGIN
                  ROWS UNBOUNDED PRECEDING) AS Balance,
          GREATEST(k.Opening + k.Debit - k.Credit, 0) AS ClosingDebit, GREATEST(k.Credit - k.Debit - k.Opening, 0) AS ClosingCredit
   FROM ReportObject k
-  LEFT JOIN ObjectPosting p ON (k.AccountID IS NULL OR p.AccountID = k.AccountID)
+  LEFT JOIN BookEntry p ON (k.AccountID IS NULL OR p.AccountID = k.AccountID)
    AND (k.Detail1ID IS NULL OR p.Detail1ID = k.Detail1ID) AND (k.Detail2ID IS NULL OR p.Detail2ID = k.Detail2ID)
    AND p.`Date` >= p_from AND p.`Date` < p_to + INTERVAL 1 DAY AND (p_currencyID IS NULL OR p.CurrencyID = p_currencyID)
   LEFT JOIN Account a ON a.ID = k.AccountID
@@ -217,7 +204,7 @@ BEGIN
                      NULL AS Description, NULL AS Amount
               UNION ALL
               SELECT FALSE, AccountID, Detail1ID, `Date`, Number, Description, IF(p_CurrencyID IS NULL, Debit, DebitAmount)
-              FROM ObjectPosting
+              FROM BookEntry
               WHERE (Debit <> 0 OR DebitAmount <> 0) AND `Date` >= MAKEDATE(YEAR(p_ToDateHome), 1) AND `Date` < p_ToDateHome + INTERVAL 1 DAY
                 AND (p_CurrencyID IS NULL OR CurrencyID = p_CurrencyID)) e
           ON e.IsOpening OR (e.AccountID = k.AccountID AND e.Detail1ID = k.Detail1ID)) x

@@ -6,7 +6,7 @@
 -- The action codes pick the grouping ("InventoryDetail_Store_*" by store, "_Category_*" by the
 -- product's category, "_Product_*" by product) and the variant ("*_Some": only the groups in the
 -- comma-separated list sent with it). A store and product pair is written "StoreID_ProductID",
--- an account with its Detail1 object "AccountID_Detail1ID" (the account alone where the posting
+-- an account with its Detail1 object "AccountID-Detail1ID", as the other books write it (the account alone where the posting
 -- has none). Account books take the opening balances of the year (AccBalance, AccDt1Balance)
 -- plus what GL_Entry posts from 1 January; Lang is taken, names are kept one a line.
 DROP VIEW IF EXISTS RptStockMove;
@@ -283,7 +283,7 @@ BEGIN
         FROM RptPosting WHERE AccountID REGEXP p_accounts AND (p_currency IS NULL OR CurrencyID = p_currency)
           AND Date >= p_from AND Date < p_to + INTERVAL 1 DAY) r
   LEFT JOIN Account a ON a.ID = r.AccountID
-  WHERE RptPicked(p_list IS NOT NULL, CONCAT_WS('_', r.AccountID, NULLIF(r.Detail1ID, '')), p_list)
+  WHERE RptPicked(p_list IS NOT NULL, CONCAT_WS('-', r.AccountID, NULLIF(r.Detail1ID, '')), p_list)
   WINDOW w AS (PARTITION BY r.AccountID, r.Detail1ID ORDER BY r.Seq, r.Date, r.Number, r.DebitVND, r.CreditVND ROWS UNBOUNDED PRECEDING)
   ORDER BY r.AccountID, r.Detail1ID, r.Seq, r.Date, r.Number, r.DebitVND, r.CreditVND;
   DROP TEMPORARY TABLE RptLedgerPeriod;

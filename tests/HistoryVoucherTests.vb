@@ -6,7 +6,9 @@
 Public Class HistoryVoucherTests
     Public Sub New()
         Database.Empty("OtherTransDetail", "OtherTrans", "StockTransferDetail", "StockTransfer", "Deleted_OtherTransDetail",
-                       "Deleted_OtherTrans", "Deleted_StockTransferDetail", "Deleted_StockTransfer", "VoucherHistory")
+                       "Deleted_OtherTrans", "Deleted_StockTransferDetail", "Deleted_StockTransfer", "Deleted_Import",
+                       "Deleted_A1_Export", "Deleted_InnerImExport", "Deleted_Table_Sys_SaleReturn", "Deleted_OffBalanceItem",
+                       "VoucherHistory")
         Voucher("H1", 1, "0001/0337", #3/10/2037#, "H1a", "H1b")
         Voucher("H2", 1, "0002/0337", #3/20/2037#, "H2a")
         Voucher("H3", 2, "0005/0337", #3/5/2037#)
