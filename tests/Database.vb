@@ -6,7 +6,7 @@ Imports MySqlConnector
 ''' Puts the test database in a known state: empties tables and adds rows that no Bus call makes.
 ''' </summary>
 Public Module Database
-    Private Const ConnectionString As String = "Server=127.0.0.1;Port=3307;Database=accounting;User ID=accounting;Password=accounting"
+    Private ReadOnly ConnectionString As String = DataAccessTier.My.MySettings.Default.ConnectionString
 
     Public Sub Execute(ByVal sql As String, ByVal ParamArray values() As Object)
         Using conn As New MySqlConnection(ConnectionString)
