@@ -260,8 +260,8 @@ Public Class ImportBus
                 Number = StringNumber & CStr(IIf(isNextYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
                 Return Number
             End If
-            ' With no usable previous number, the counter is "0001" plus the same optional suffix.
-            Return "0001" & CStr(IIf(isNextYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
+            ' With no usable previous number, the counter is "0000" plus the same optional suffix.
+            Return "0000" & CStr(IIf(isNextYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
         Catch ex As Exception
             ' Any failure shows a message box and returns an empty string, so callers must treat
             ' an empty result as "no number proposed".

@@ -93,7 +93,7 @@ Public Class TradeTests
     <Fact>
     Public Sub NewNumbersFollowTheHighestOfTheMonth()
         Assert.Equal("0043C0323", ImportBus.GetNewNumberImport(1, 3, 2023))
-        Assert.Equal("0001C0423", ImportBus.GetNewNumberImport(1, 4, 2023))
+        Assert.Equal("0000C0423", ImportBus.GetNewNumberImport(1, 4, 2023))
         Assert.Equal("0008/0323", ExportBus.GetNewNumberExport(1, 3, 2023))
         Assert.Equal("0001/0423", ExportBus.GetNewNumberExport(1, 4, 2023))
         Assert.Equal("0004R0323", SaleReturnBus.GetNewNumberSaleReturn(3, 2023))
@@ -102,7 +102,7 @@ Public Class TradeTests
         ConfigBus.Save(New ConfigEntity With {.Name = "allowNumberDuplicated", .Value = "0"})
         ConfigBus.Save(New ConfigEntity With {.Name = "IsAddMonthYear", .Value = "True"})
         Assert.Equal("0043", ImportBus.GetNewNumberImport(1, 3, 2023))
-        Assert.Equal("0001", ImportBus.GetNewNumberImport(1, 4, 2023))
+        Assert.Equal("0000", ImportBus.GetNewNumberImport(1, 4, 2023))
         Assert.Equal("0008", ExportBus.GetNewNumberExport(1, 3, 2023))
         Assert.Equal("0004", SaleReturnBus.GetNewNumberSaleReturn(3, 2023))
     End Sub
