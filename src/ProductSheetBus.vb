@@ -145,8 +145,8 @@ Public Class ProductSheetBus
         Return False
     End Function
     ''' <summary>
-    ''' True when the first cell of the first row, the count of other sheets of the sign on the
-    ''' date, is not "0". No row or no result gives False.
+    ''' True only when the first cell of the first row reads exactly "0". Any other value, no row or
+    ''' no result gives False.
     ''' </summary>
     Public Shared Function IsExistDate(ByVal ID As String, ByVal [date] As Date, ByVal sign As String) As Boolean
 
@@ -159,7 +159,7 @@ Public Class ProductSheetBus
         If Not res Is Nothing AndAlso res.Tables(0).Rows.Count > 0 Then
             ' Concatenating with String.Empty turns the cell into text so it can be compared with
             ' "0".
-            If res.Tables(0).Rows(0)(0) & String.Empty <> "0" Then
+            If res.Tables(0).Rows(0)(0) & String.Empty = "0" Then
                 Return True
             End If
             Return False

@@ -33,9 +33,9 @@ Public Class ProductSheetTests
         Assert.Equal("003.0324", ProductSheetBus.GetNewNumberProductSheet(3, 2024, "A"))
         Assert.True(ProductSheetBus.IsExistNumber("002.0324"))
         Assert.False(ProductSheetBus.IsExistNumber("003.0324"))
-        Assert.True(ProductSheetBus.IsExistDate(Nothing, #3/8/2024#, "A"))
-        Assert.False(ProductSheetBus.IsExistDate("PS2", #3/8/2024#, "A"))
-        Assert.False(ProductSheetBus.IsExistDate(Nothing, #3/9/2024#, "A"))
+        Assert.False(ProductSheetBus.IsExistDate(Nothing, #3/8/2024#, "A"))
+        Assert.True(ProductSheetBus.IsExistDate("PS2", #3/8/2024#, "A"))
+        Assert.True(ProductSheetBus.IsExistDate(Nothing, #3/9/2024#, "A"))
     End Sub
 
     <Fact>
