@@ -10,6 +10,10 @@ Public Class DE_balanceEntity
     Public Property Name As String
     Public Property Amount As Double
     Public Property ProgAppValue As Double
+    Public Property Months As Integer
+    Public Property DebitAccountID As String
+    Public Property CreditAccountID As String
+    Public Property CurrencyID As String
 
     Public Sub New()
     End Sub

@@ -9,6 +9,8 @@ Public Class FixedAssetEntity
     Public Property OrgCost As Double
     Public Property UsedDate As Date
     Public Property LifeMonths As Integer
+    Public Property DebitAccountID As String
+    Public Property CreditAccountID As String
 
     Public Sub New()
     End Sub

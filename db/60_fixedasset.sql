@@ -1,14 +1,16 @@
 -- Fixed assets: the assets, their yearly balances, depreciation entries, cost adjustments with
 -- their reasons, increase reasons and liquidations. An asset is depreciated on a straight line:
 -- OrgCost / LifeMonths a month, from the month of UsedDate for LifeMonths months, and not from
--- the month it is liquidated on.
+-- the month it is liquidated on, debiting its DebitAccountID and crediting its CreditAccountID.
 DROP TABLE IF EXISTS FixedAsset;
 CREATE TABLE FixedAsset (
   ID VARCHAR(20) NOT NULL PRIMARY KEY,
   Name VARCHAR(255) NULL,
   OrgCost DOUBLE NOT NULL DEFAULT 0,
   UsedDate DATE NULL,
-  LifeMonths INT NOT NULL DEFAULT 0
+  LifeMonths INT NOT NULL DEFAULT 0,
+  DebitAccountID VARCHAR(20) NULL,
+  CreditAccountID VARCHAR(20) NULL
 );
 
 -- The opening balance of an asset for a year: its cost and the depreciation accumulated before.
@@ -157,16 +159,21 @@ CREATE PROCEDURE pr_Ass_FixedAsset_List()
   SELECT * FROM FixedAsset ORDER BY ID //
 CREATE PROCEDURE pr_Ass_FixedAsset_SelectByPK(p_ID VARCHAR(20))
   SELECT * FROM FixedAsset WHERE ID = p_ID //
-CREATE PROCEDURE pr_Ass_FixedAsset_Add(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT)
-  INSERT INTO FixedAsset (ID, Name, OrgCost, UsedDate, LifeMonths)
-  VALUES (p_ID, p_Name, p_OrgCost, p_UsedDate, p_LifeMonths) //
-CREATE PROCEDURE pr_Ass_FixedAsset_Update(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT)
-  UPDATE FixedAsset SET Name = p_Name, OrgCost = p_OrgCost, UsedDate = p_UsedDate, LifeMonths = p_LifeMonths
+CREATE PROCEDURE pr_Ass_FixedAsset_Add(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT,
+    p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20))
+  INSERT INTO FixedAsset (ID, Name, OrgCost, UsedDate, LifeMonths, DebitAccountID, CreditAccountID)
+  VALUES (p_ID, p_Name, p_OrgCost, p_UsedDate, p_LifeMonths, p_DebitAccountID, p_CreditAccountID) //
+CREATE PROCEDURE pr_Ass_FixedAsset_Update(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT,
+    p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20))
+  UPDATE FixedAsset SET Name = p_Name, OrgCost = p_OrgCost, UsedDate = p_UsedDate, LifeMonths = p_LifeMonths,
+    DebitAccountID = p_DebitAccountID, CreditAccountID = p_CreditAccountID
   WHERE ID = p_ID //
-CREATE PROCEDURE pr_Ass_FixedAsset_Save(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT)
-  INSERT INTO FixedAsset (ID, Name, OrgCost, UsedDate, LifeMonths)
-  VALUES (p_ID, p_Name, p_OrgCost, p_UsedDate, p_LifeMonths)
-  ON DUPLICATE KEY UPDATE Name = p_Name, OrgCost = p_OrgCost, UsedDate = p_UsedDate, LifeMonths = p_LifeMonths //
+CREATE PROCEDURE pr_Ass_FixedAsset_Save(p_ID VARCHAR(20), p_Name VARCHAR(255), p_OrgCost DOUBLE, p_UsedDate DATE, p_LifeMonths INT,
+    p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20))
+  INSERT INTO FixedAsset (ID, Name, OrgCost, UsedDate, LifeMonths, DebitAccountID, CreditAccountID)
+  VALUES (p_ID, p_Name, p_OrgCost, p_UsedDate, p_LifeMonths, p_DebitAccountID, p_CreditAccountID)
+  ON DUPLICATE KEY UPDATE Name = p_Name, OrgCost = p_OrgCost, UsedDate = p_UsedDate, LifeMonths = p_LifeMonths,
+    DebitAccountID = p_DebitAccountID, CreditAccountID = p_CreditAccountID //
 CREATE PROCEDURE pr_Ass_FixedAsset_Delete(p_ID VARCHAR(20))
   DELETE FROM FixedAsset WHERE ID = p_ID //
 CREATE PROCEDURE pr_Ass_FixedAsset_SearchByID(p_ID VARCHAR(20))

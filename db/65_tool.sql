@@ -1,7 +1,7 @@
 -- Tools and deferred expenses. A tool's value is apportioned in equal monthly parts over its
 -- months from its start date; ToolEntries holds the parts apportioned, one row per tool and month,
 -- and posts them. Tool_balance holds what was apportioned before a year. Deferred expenses keep
--- the same scheme in DE_balance and DE_depEntries.
+-- the same scheme in DE_balance (with their months and accounts) and DE_depEntries.
 DROP TABLE IF EXISTS ApportionType;
 CREATE TABLE ApportionType (
   ID INT NOT NULL PRIMARY KEY,
@@ -77,6 +77,10 @@ CREATE TABLE DE_balance (
   Name VARCHAR(255) NULL,
   Amount DOUBLE NOT NULL DEFAULT 0,
   ProgAppValue DOUBLE NOT NULL DEFAULT 0,
+  Months INT NOT NULL DEFAULT 1,
+  DebitAccountID VARCHAR(20) NULL,
+  CreditAccountID VARCHAR(20) NULL,
+  CurrencyID VARCHAR(10) NULL,
   PRIMARY KEY (DEID, Year)
 );
 
@@ -346,13 +350,21 @@ CREATE PROCEDURE DE_balance_SelectAll()
   SELECT * FROM DE_balance ORDER BY DEID, Year //
 CREATE PROCEDURE DE_balance_SelectByKey(p_DEID VARCHAR(50), p_Year INT)
   SELECT * FROM DE_balance WHERE DEID = p_DEID AND Year = p_Year //
-CREATE PROCEDURE DE_balance_Insert(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE)
-  INSERT INTO DE_balance (DEID, Year, Name, Amount, ProgAppValue) VALUES (p_DEID, p_Year, p_Name, p_Amount, p_ProgAppValue) //
-CREATE PROCEDURE DE_balance_Update(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE)
-  UPDATE DE_balance SET Name = p_Name, Amount = p_Amount, ProgAppValue = p_ProgAppValue WHERE DEID = p_DEID AND Year = p_Year //
-CREATE PROCEDURE DE_balance_Save(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE)
-  INSERT INTO DE_balance (DEID, Year, Name, Amount, ProgAppValue) VALUES (p_DEID, p_Year, p_Name, p_Amount, p_ProgAppValue)
-  ON DUPLICATE KEY UPDATE Name = p_Name, Amount = p_Amount, ProgAppValue = p_ProgAppValue //
+CREATE PROCEDURE DE_balance_Insert(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE,
+    p_Months INT, p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20), p_CurrencyID VARCHAR(10))
+  INSERT INTO DE_balance (DEID, Year, Name, Amount, ProgAppValue, Months, DebitAccountID, CreditAccountID, CurrencyID)
+  VALUES (p_DEID, p_Year, p_Name, p_Amount, p_ProgAppValue, p_Months, p_DebitAccountID, p_CreditAccountID, p_CurrencyID) //
+CREATE PROCEDURE DE_balance_Update(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE,
+    p_Months INT, p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20), p_CurrencyID VARCHAR(10))
+  UPDATE DE_balance SET Name = p_Name, Amount = p_Amount, ProgAppValue = p_ProgAppValue,
+    Months = p_Months, DebitAccountID = p_DebitAccountID, CreditAccountID = p_CreditAccountID, CurrencyID = p_CurrencyID
+  WHERE DEID = p_DEID AND Year = p_Year //
+CREATE PROCEDURE DE_balance_Save(p_DEID VARCHAR(50), p_Year INT, p_Name VARCHAR(255), p_Amount DOUBLE, p_ProgAppValue DOUBLE,
+    p_Months INT, p_DebitAccountID VARCHAR(20), p_CreditAccountID VARCHAR(20), p_CurrencyID VARCHAR(10))
+  INSERT INTO DE_balance (DEID, Year, Name, Amount, ProgAppValue, Months, DebitAccountID, CreditAccountID, CurrencyID)
+  VALUES (p_DEID, p_Year, p_Name, p_Amount, p_ProgAppValue, p_Months, p_DebitAccountID, p_CreditAccountID, p_CurrencyID)
+  ON DUPLICATE KEY UPDATE Name = p_Name, Amount = p_Amount, ProgAppValue = p_ProgAppValue,
+    Months = p_Months, DebitAccountID = p_DebitAccountID, CreditAccountID = p_CreditAccountID, CurrencyID = p_CurrencyID //
 CREATE PROCEDURE DE_balance_Delete(p_DEID VARCHAR(50), p_Year INT)
   DELETE FROM DE_balance WHERE DEID = p_DEID AND Year = p_Year //
 CREATE PROCEDURE EIP_GetApportionValueByMonth_Year(p_DEID VARCHAR(50), p_month INT, p_year INT)

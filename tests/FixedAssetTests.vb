@@ -13,10 +13,12 @@ Public Class FixedAssetTests
 
     <Fact>
     Public Sub AssetsAreStoredListedAndSearched()
-        FixedAssetBus.Update(New FixedAssetEntity With {.ID = "TS02", .Name = "Laptop", .OrgCost = 24000000, .UsedDate = #7/1/2024#, .LifeMonths = 24})
+        FixedAssetBus.Update(New FixedAssetEntity With {.ID = "TS02", .Name = "Laptop", .OrgCost = 24000000, .UsedDate = #7/1/2024#, .LifeMonths = 24,
+                                                        .DebitAccountID = "6274", .CreditAccountID = "2141"})
         FixedAssetBus.Save(New FixedAssetEntity With {.ID = "TS03", .Name = "Lathe", .OrgCost = 24000000, .UsedDate = #3/1/2024#, .LifeMonths = 48})
         Assert.Equal({"TS01", "TS02", "TS03"}, IDs(FixedAssetBus.GetListArr()))
-        Assert.Equal("Laptop", FixedAssetBus.GetItemByKey("TS02").Name)
+        Dim ts02 As FixedAssetEntity = FixedAssetBus.GetItemByKey("TS02")
+        Assert.Equal("Laptop 6274 2141", String.Join(" ", {ts02.Name, ts02.DebitAccountID, ts02.CreditAccountID}))
         Assert.Equal(#3/1/2024#, FixedAssetBus.GetItemByKey("TS03").UsedDate)
         Assert.Equal({"TS02", "TS03"}, IDs(FixedAssetBus.SearchByOrgCost(24000000)))
         Assert.Equal({"TS01"}, IDs(FixedAssetBus.SearchByName("ruck")))

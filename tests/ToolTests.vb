@@ -149,7 +149,8 @@ Public Class ToolTests
     Public Sub DeferredExpensesSumTheirEntriesOnTheOpeningBalance()
         DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D1", .Year = 2024, .Name = "Rent", .Amount = 1200, .ProgAppValue = 300})
         DE_balanceBus.Save(New DE_balanceEntity With {.DEID = "D2", .Year = 2024, .Name = "Repair", .Amount = 600})
-        DE_balanceBus.Update(New DE_balanceEntity With {.DEID = "D2", .Year = 2024, .Name = "Repairs", .Amount = 600})
+        DE_balanceBus.Update(New DE_balanceEntity With {.DEID = "D2", .Year = 2024, .Name = "Repairs", .Amount = 600, .Months = 6,
+                                                        .DebitAccountID = "6427", .CreditAccountID = "2429", .CurrencyID = "VND"})
         For month As Integer = 1 To 3
             DE_depEntriesBus.AddNew(New DE_depEntriesEntity With {.ID = "D1", .Month = month, .Year = 2024, .Amount = 100, .ConvertedAmount = 100})
             DE_depEntriesBus.Save(New DE_depEntriesEntity With {.ID = "D2", .Month = month, .Year = 2024, .Amount = 50, .ConvertedAmount = 50})
@@ -160,7 +161,8 @@ Public Class ToolTests
         Assert.Equal(170, DE_balanceBus.GetTotalAppValueByMonth_Year(2, 2024))
         Assert.Equal(500, DE_balanceBus.GetProgressiveAppValueByMonth_Year("D1", 2, 2024))
         Assert.Equal(170, DE_balanceBus.GetProgressiveAppValueByMonth_Year("D2", 3, 2024))
-        Assert.Equal("Repairs", DE_balanceBus.GetItemByKey("D2", 2024).Name)
+        Dim d2 As DE_balanceEntity = DE_balanceBus.GetItemByKey("D2", 2024)
+        Assert.Equal("Repairs 6 6427 2429 VND", String.Join(" ", {d2.Name, CStr(d2.Months), d2.DebitAccountID, d2.CreditAccountID, d2.CurrencyID}))
         Assert.True(DE_balanceBus.isExist("D1", 2024))
         DE_balanceBus.Delete(New DE_balanceEntity With {.DEID = "D1", .Year = 2024})
         Assert.Equal("DE_balance", DE_balanceBus.GetListTable().TableName)
