@@ -187,6 +187,7 @@ DROP PROCEDURE IF EXISTS maGetSumQuantityExportReturn;
 DROP PROCEDURE IF EXISTS maGetSumquantityConsignment;
 DROP PROCEDURE IF EXISTS maspGetAvgPriceByTime;
 DROP PROCEDURE IF EXISTS maGetAvgPriceByMonth;
+DROP PROCEDURE IF EXISTS AvgPriceOfMonth;
 DROP PROCEDURE IF EXISTS maspGetListStoreHasDataByTime;
 DROP PROCEDURE IF EXISTS maspGetListProductHasDataByStoreID_Time;
 DROP PROCEDURE IF EXISTS maspGetProductListToAdjustInventory;
@@ -886,18 +887,28 @@ CREATE PROCEDURE maspGetAvgPriceByTime(p_productID VARCHAR(50), p_storeID VARCHA
     UNION ALL
     SELECT QtyIn, AmtIn FROM StockMove WHERE StoreID = p_storeID AND ProductID = p_productID
     AND Date >= MAKEDATE(YEAR(p_toDate), 1) AND Date < DATE(p_toDate) + INTERVAL 1 DAY) q //
--- By month: the stock at the start of the month and what the month received.
-CREATE PROCEDURE maGetAvgPriceByMonth(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_month INT, p_year INT)
+-- By month, for each store and product: (value at the month's start + value received in the
+-- month) / (quantity at the start + quantity received), into the temporary table AvgPrice.
+CREATE PROCEDURE AvgPriceOfMonth(p_month INT, p_year INT)
 BEGIN
   DECLARE v_start DATE DEFAULT MAKEDATE(p_year, 1) + INTERVAL (p_month - 1) MONTH;
-  SELECT COALESCE(SUM(q.Amount) / NULLIF(SUM(q.Quantity), 0), 0) AS Price FROM (
-    SELECT Quantity, Amount FROM Inventories WHERE StoreID = p_storeID AND ProductID = p_productID AND Year = p_year
-    UNION ALL
-    SELECT QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove WHERE StoreID = p_storeID AND ProductID = p_productID
-    AND Date >= MAKEDATE(p_year, 1) AND Date < v_start
-    UNION ALL
-    SELECT QtyIn, AmtIn FROM StockMove WHERE StoreID = p_storeID AND ProductID = p_productID
-    AND Date >= v_start AND Date < v_start + INTERVAL 1 MONTH) q;
+  DROP TEMPORARY TABLE IF EXISTS AvgPrice;
+  CREATE TEMPORARY TABLE AvgPrice AS
+    SELECT q.StoreID, q.ProductID, SUM(q.Amount) / NULLIF(SUM(q.Quantity), 0) AS Price FROM (
+      SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
+      UNION ALL
+      SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
+      WHERE Date >= MAKEDATE(p_year, 1) AND Date < v_start
+      UNION ALL
+      SELECT StoreID, ProductID, QtyIn, AmtIn FROM StockMove
+      WHERE Date >= v_start AND Date < v_start + INTERVAL 1 MONTH) q
+    GROUP BY q.StoreID, q.ProductID;
+END //
+CREATE PROCEDURE maGetAvgPriceByMonth(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_month INT, p_year INT)
+BEGIN
+  CALL AvgPriceOfMonth(p_month, p_year);
+  SELECT COALESCE((SELECT Price FROM AvgPrice WHERE StoreID = p_storeID AND ProductID = p_productID), 0) AS Price;
+  DROP TEMPORARY TABLE AvgPrice;
 END //
 -- The stores, and the products of a store, that have opening stock in the year of p_fromDate
 -- or movements in the period.
