@@ -14,7 +14,7 @@ Public Class PeriodEndTests
     Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double)
         InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = id, .[Date] = day, .StoreID = "SE1"})
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = id & "a", .InnerImExportID = id, .ProductID = "PE1",
-                                      .Quantity = quantity, .Amount = amount, .DebitAccount = "1529", .CreditAccount = "1549"})
+                                      .Quantity = quantity, .Amount = amount, .ConvertedAmount = amount, .DebitAccount = "1529", .CreditAccount = "1549"})
     End Sub
 
     Private Shared Sub Sale(ByVal id As String, ByVal day As Date, ByVal quantity As Double)

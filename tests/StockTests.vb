@@ -20,7 +20,7 @@ Public Class StockTests
         StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T1", .Number = "0012CK0324", .[Date] = #3/15/2024#,
                                 .FromStoreID = "S1", .ToStoreID = "S2", .ObjectName = "Mr Binh", .Description = "To the yard"})
         StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T1a", .StockTransferID = "T1", .ProductID = "P1",
-                                      .Quantity = 3, .Amount = 345, .DebitAccount = "1561", .CreditAccount = "1561", .Description = "bars"})
+                                      .Quantity = 3, .Amount = 345, .ConvertedAmount = 345, .DebitAccount = "1561", .CreditAccount = "1561", .Description = "bars"})
     End Sub
 
     Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal number As String, ByVal day As Date,
@@ -28,7 +28,7 @@ Public Class StockTests
         InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = number, .[Date] = day,
                                 .StoreID = "S1", .Description = description})
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = id & "a", .InnerImExportID = id, .ProductID = product,
-                                      .Quantity = quantity, .Amount = amount, .DebitAccount = "1521", .CreditAccount = "154"})
+                                      .Quantity = quantity, .Amount = amount, .ConvertedAmount = amount, .DebitAccount = "1521", .CreditAccount = "154"})
     End Sub
 
     Private Shared Function Column(ByVal table As DataTable, ByVal name As String) As String()
@@ -57,6 +57,14 @@ Public Class StockTests
         ' April starts with 13 worth 1000 + 1300 - 460 - 345 = 1495 and receives 7 for 1050.
         Assert.Equal(127.25, GlobalBus.getAvgPriceByMonth("S1", "P1", 4, 2024))
         Assert.Equal(0.0, GlobalBus.getAvgPriceByMonth("S1", "P2", 4, 2024))
+    End Sub
+
+    <Fact>
+    Public Sub ALineInAnotherCurrencyMovesStockAtItsConvertedAmount()
+        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = "R3", .InnerImExTypeID = 1, .Number = "0002.0324", .[Date] = #3/6/2024#, .StoreID = "S3"})
+        InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = "R3a", .InnerImExportID = "R3", .ProductID = "P2",
+                                      .Quantity = 2, .CurrencyID = "USD", .Amount = 10, .ConvertedAmount = 250})
+        Assert.Equal(125.0, GlobalBus.getAvgPriceByTime("S3", "P2", #3/31/2024#))
     End Sub
 
     <Fact>
@@ -96,7 +104,7 @@ Public Class StockTests
     <Fact>
     Public Sub LineSumsFollowTheAccounts()
         StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T1b", .StockTransferID = "T1", .ProductID = "P2",
-                                      .Quantity = 1, .Amount = 55, .DebitAccount = "1561", .CreditAccount = "1562"})
+                                      .Quantity = 1, .Amount = 55, .ConvertedAmount = 55, .DebitAccount = "1561", .CreditAccount = "1562"})
         Assert.Equal(400.0, StockTransferDetailBus.GetSumDebitAmount("T1", "1561", Nothing, Nothing))
         Assert.Equal(55.0, StockTransferDetailBus.GetSumCreditAmount("T1", "1562", Nothing, Nothing))
         Assert.Equal(0.0, StockTransferDetailBus.GetSumCreditAmount("T1", "1562", "C01", Nothing))
