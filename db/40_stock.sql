@@ -865,7 +865,7 @@ CREATE PROCEDURE maGetQuantityByInnerImExportID(p_productID VARCHAR(50), p_store
   WHERE Kind = 'InnerImExport' AND VoucherID = p_innerImExportID AND ProductID = p_productID AND StoreID = p_storeID //
 CREATE PROCEDURE maGetOutQuantityFromExportID(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_exportID VARCHAR(50))
   SELECT COALESCE(SUM(QtyOut), 0) FROM StockMove
-  WHERE Kind = 'Export' AND VoucherID = p_exportID AND ProductID = p_productID AND StoreID = p_storeID //
+  WHERE Kind IN ('Export', 'ExportReturn', 'ExportConsignment') AND VoucherID = p_exportID AND ProductID = p_productID AND StoreID = p_storeID //
 CREATE PROCEDURE maGetInQuantityFromImportID(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_importID VARCHAR(50))
   SELECT COALESCE(SUM(QtyIn), 0) FROM StockMove
   WHERE Kind = 'Import' AND VoucherID = p_importID AND ProductID = p_productID AND StoreID = p_storeID //

@@ -69,6 +69,7 @@ Public Class TradeTests
         ExportDetailBus.AddNew(New ExportDetailEntity With {.ID = "E2a", .ExportID = "E2", .ProductID = "G1", .StoreID = "W1",
                                .Quantity = 2})
         Assert.Equal(2.0, GlobalBus.GetSumQuantityExportReturn("G1", "I1"))
+        Assert.Equal(2.0, GlobalBus.GetOutQuantityExportID("G1", "W1", "E2"))
         Assert.Equal(12.0, GlobalBus.GetQuantityInventory("G1", "W1", #1/1/2023#, #3/31/2023#))
         ' A voucher that is no longer active moves nothing.
         ExportBus.UpdateStatus("E1", 0)
