@@ -911,17 +911,17 @@ BEGIN
   DROP TEMPORARY TABLE AvgPrice;
 END //
 -- The stores, and the products of a store, that have opening stock in the year of p_fromDate
--- or movements in the period.
+-- or movements from the first day of that year to p_toDate.
 CREATE PROCEDURE maspGetListStoreHasDataByTime(p_fromDate DATETIME, p_toDate DATETIME)
   SELECT s.* FROM Store s
   WHERE EXISTS (SELECT 1 FROM Inventories i WHERE i.StoreID = s.ID AND i.Year = YEAR(p_fromDate))
-  OR EXISTS (SELECT 1 FROM StockMove m WHERE m.StoreID = s.ID AND m.Date >= DATE(p_fromDate) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
+  OR EXISTS (SELECT 1 FROM StockMove m WHERE m.StoreID = s.ID AND m.Date >= MAKEDATE(YEAR(p_fromDate), 1) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
   ORDER BY s.ID //
 CREATE PROCEDURE maspGetListProductHasDataByStoreID_Time(p_storeID VARCHAR(50), p_fromDate DATETIME, p_toDate DATETIME)
   SELECT p.* FROM Product p
   WHERE EXISTS (SELECT 1 FROM Inventories i WHERE i.ProductID = p.ID AND i.StoreID = p_storeID AND i.Year = YEAR(p_fromDate))
   OR EXISTS (SELECT 1 FROM StockMove m WHERE m.ProductID = p.ID AND m.StoreID = p_storeID
-    AND m.Date >= DATE(p_fromDate) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
+    AND m.Date >= MAKEDATE(YEAR(p_fromDate), 1) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
   ORDER BY p.ID //
 -- The book stock of every store and product at the end of the month, for the stock count.
 CREATE PROCEDURE maspGetProductListToAdjustInventory(p_month INT, p_year INT)

@@ -71,6 +71,9 @@ Public Class StockTests
     Public Sub StoresAndProductsWithStockAreListed()
         Assert.Equal({"S1", "S2"}, Column(GlobalBus.ListStoreHasDataByTime(#3/1/2024#, #3/31/2024#), "ID"))
         Assert.Equal({"P1"}, Column(GlobalBus.ListProductHasDataByStoreID_Time("S2", #3/1/2024#, #3/31/2024#), "ID"))
+        ' Stock moved earlier in the year counts in a later period.
+        Assert.Equal({"S1", "S2"}, Column(GlobalBus.ListStoreHasDataByTime(#4/1/2024#, #4/30/2024#), "ID"))
+        Assert.Equal({"P1"}, Column(GlobalBus.ListProductHasDataByStoreID_Time("S2", #4/1/2024#, #4/30/2024#), "ID"))
         Dim book As DataTable = GlobalBus.GetProductListToAdjustInventory(3, 2024)
         Assert.Equal({"S1", "S2"}, Column(book, "StoreID"))
         Assert.Equal({"13", "3"}, Column(book, "Quantity"))
