@@ -232,9 +232,9 @@ Public Class StockTransferBus
                     ' Only the leading four characters are treated as the counter. If they are not
                     ' numeric, CInt throws and the Catch handles it.
                     MaxNumber = MaxNumber.Substring(0, 4)
-                    ' Addition binds tighter than &, so "0012" becomes "00" & 13, which is "0013".
-                    MaxNumber = "00" & CInt(MaxNumber) + 1
-                    ' Keeps four digits. A maximum of 9999 becomes "0010000" and is cut to "0000".
+                    ' Addition binds tighter than &, so "0012" becomes "0000" & 13, which is "000013".
+                    MaxNumber = "0000" & CInt(MaxNumber) + 1
+                    ' Keeps four digits: "0013". A maximum of 9999 becomes "000010000" and is cut to "0000".
                     MaxNumber = Microsoft.VisualBasic.Right(MaxNumber, 4)
                     ' Example: maximum "0012CK0324" with month 3 and year 2024 gives "0013CK0324",
                     ' or "0013" when the suffix is off.

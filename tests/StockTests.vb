@@ -83,6 +83,8 @@ Public Class StockTests
     Public Sub NewNumbersFollowTheHighestOfTheMonth()
         Assert.Equal("0013CK0324", StockTransferBus.GetNewNumberStockTransfer(3, 2024))
         Assert.Equal("0001CK0424", StockTransferBus.GetNewNumberStockTransfer(4, 2024))
+        StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T2", .Number = "0002CK0524", .[Date] = #5/2/2024#})
+        Assert.Equal("0003CK0524", StockTransferBus.GetNewNumberStockTransfer(5, 2024))
         Assert.Equal("0008.0324", InnerImExportBus.GetNewNumberInnerImExport(1, 3, 2024))
         Assert.Equal("0001.0424", InnerImExportBus.GetNewNumberInnerImExport(2, 4, 2024))
         Assert.True(StockTransferBus.IsExistNumber("0012CK0324"))
