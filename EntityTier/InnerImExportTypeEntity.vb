@@ -4,7 +4,7 @@
 Public Class InnerImExportTypeEntity
     Inherits RowEntity
 
-    Public Property ID As String
+    Public Property ID As Object
     Public Property Name As String
     Public Property IsImport As Boolean
 

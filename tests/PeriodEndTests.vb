@@ -27,8 +27,8 @@ Public Class PeriodEndTests
     <Fact>
     Public Sub IssuesAndSalesOfTheMonthTakeItsAveragePrice()
         InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE1", .ProductID = "PE1", .Year = 2035, .Quantity = 10, .Amount = 1000})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "1", .Name = "Receipt", .IsImport = True})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "2", .Name = "Issue"})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 1, .Name = "Receipt", .IsImport = True})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
         ExportTypeBus.AddNew(New ExportTypeEntity With {.ID = 1, .Name = "Sale"})
         Inner("R5", 1, #5/5/2035#, 10, 3000)
         Inner("I5", 2, #5/10/2035#, 4, 0)

@@ -18,8 +18,8 @@ Public Class ReportStockTests
         SummaryStore_StoreBus.AddNew(New SummaryStore_StoreEntity With {.SummaryStoreID = "SW", .StoreID = "W1"})
         SummaryStore_StoreBus.AddNew(New SummaryStore_StoreEntity With {.SummaryStoreID = "SW", .StoreID = "W2"})
         InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "W1", .ProductID = "G1", .Year = 2036, .Quantity = 10, .Amount = 1000})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "1", .Name = "Receipt", .IsImport = True})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "2", .Name = "Issue"})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 1, .Name = "Receipt", .IsImport = True})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
         Inner("R0", 1, #1/10/2036#, "G1", 5, 500, "1561", "154")
         Inner("R1", 1, #2/5/2036#, "G1", 10, 1200, "1561", "154")
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = "R1b", .InnerImExportID = "R1", .ProductID = "G2",

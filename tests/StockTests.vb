@@ -13,8 +13,8 @@ Public Class StockTests
         StoreBus.AddNew(New StoreEntity With {.ID = "S2", .Name = "Yard"})
         StoreBus.AddNew(New StoreEntity With {.ID = "S3", .Name = "Empty"})
         InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "S1", .ProductID = "P1", .Year = 2024, .Quantity = 10, .Amount = 1000})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "1", .Name = "Receipt", .IsImport = True})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "2", .Name = "Issue"})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 1, .Name = "Receipt", .IsImport = True})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
         Inner("R1", 1, "0007.0324", #3/5/2024#, "P1", 10, 1300, "Receipt from workshop")
         Inner("I1", 2, "0001.0324", #3/10/2024#, "P1", 4, 460, "Issue to site")
         StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T1", .Number = "0012CK0324", .[Date] = #3/15/2024#,
@@ -133,5 +133,11 @@ Public Class StockTests
         Assert.False(InnerImExportBus.IsAutoAdjustInventory(2, 3, 2024))
         Assert.Equal("R1", InnerImExportBus.GetItemAdjustInventory(1, 3, 2024).ID)
         Assert.Null(InnerImExportBus.GetItemAdjustInventory(1, 4, 2024).ID)
+    End Sub
+
+    <Fact>
+    Public Sub InnerTypesAreFoundByTheirNumber()
+        Assert.True(InnerImExportTypeBus.isExist(1))
+        Assert.False(InnerImExportTypeBus.isExist(3))
     End Sub
 End Class
