@@ -253,21 +253,23 @@ BEGIN
   DROP TEMPORARY TABLE YearEnd;
 END //
 
--- The month's issues out of a store that carry a price, the inner issues and the stock
--- transfers (from their store), take the month's average price.
+-- The month's issues out of a store that carry a price, the stock transfers (from their store)
+-- and then the inner issues, take the month's average price; the averages are worked out again
+-- after the transfers, which change those of the stores they enter.
 CREATE PROCEDURE maspUpdateAvgPriceByMonth(p_month INT, p_year INT)
 BEGIN
   DECLARE v_start DATE DEFAULT MAKEDATE(p_year, 1) + INTERVAL (p_month - 1) MONTH;
+  CALL AvgPriceOfMonth(p_month, p_year);
+  UPDATE StockTransferDetail d JOIN StockTransfer h ON h.ID = d.StockTransferID
+    JOIN AvgPrice p ON p.StoreID = h.FromStoreID AND p.ProductID = d.ProductID
+  SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
+  WHERE p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
   CALL AvgPriceOfMonth(p_month, p_year);
   UPDATE InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID
     JOIN InnerImExportType t ON t.ID = h.InnerImExTypeID
     JOIN AvgPrice p ON p.StoreID = h.StoreID AND p.ProductID = d.ProductID
   SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
   WHERE NOT t.IsImport AND p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
-  UPDATE StockTransferDetail d JOIN StockTransfer h ON h.ID = d.StockTransferID
-    JOIN AvgPrice p ON p.StoreID = h.FromStoreID AND p.ProductID = d.ProductID
-  SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
-  WHERE p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
   DROP TEMPORARY TABLE AvgPrice;
 END //
 

@@ -11,8 +11,9 @@ Public Class PeriodEndTests
                        "DamageTool", "DE_balance", "DE_depEntries", "AutoCloseEntries", "BackupHistory")
     End Sub
 
-    Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double)
-        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = id, .[Date] = day, .StoreID = "SE1"})
+    Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double,
+                             Optional ByVal store As String = "SE1")
+        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = id, .[Date] = day, .StoreID = store})
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = id & "a", .InnerImExportID = id, .ProductID = "PE1",
                                       .Quantity = quantity, .Amount = amount, .ConvertedAmount = amount, .DebitAccount = "1529", .CreditAccount = "1549"})
     End Sub
@@ -44,6 +45,22 @@ Public Class PeriodEndTests
         GlobalBus.UpdatePrimeCost(5, 2035)
         Assert.Equal(1000.0, ExportDetailBus.GetItemByKey("E5a").CostAmount)
         Assert.Equal(0.0, ExportDetailBus.GetItemByKey("E6a").CostAmount)
+    End Sub
+
+    ' SE1 opens 2035 with 10 worth 1600; in July it sends 5 to SE2, which issues 2 of them.
+    Private Shared Sub JulyTransfer()
+        InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE1", .ProductID = "PE1", .Year = 2035, .Quantity = 10, .Amount = 1600})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
+        StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T7", .Number = "T7", .[Date] = #7/2/2035#, .FromStoreID = "SE1", .ToStoreID = "SE2"})
+        StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T7a", .StockTransferID = "T7", .ProductID = "PE1", .Quantity = 5})
+        Inner("I7", 2, #7/9/2035#, 2, 0, "SE2")
+    End Sub
+
+    <Fact>
+    Public Sub OneRunPricesAnIssueFromTheStoreATransferEnters()
+        JulyTransfer()
+        GlobalBus.UpdateAvgPriceByMonth(7, 2035)
+        Assert.Equal(320.0, InnerImExportDetailBus.GetItemByKey("I7a").Amount)
     End Sub
 
     <Fact>
