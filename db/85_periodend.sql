@@ -208,9 +208,18 @@ END //
 
 -- The balances at the end of the year become the opening balances of the next, in place of
 -- those it had: by account (AccBalance), by account and Detail1 (AccDt1Balance) and by account,
--- Detail1 and Detail2 (AccDt1Dt2Balance), each per currency.
+-- Detail1 and Detail2 (AccDt1Dt2Balance), each per currency; and each store's and product's
+-- stock, its opening of the year plus what StockMove moves in it (Inventories).
 CREATE PROCEDURE maspUpdateBalanceToNextYear(p_year INT)
 BEGIN
+  DELETE FROM Inventories WHERE Year = p_year + 1;
+  INSERT INTO Inventories (StoreID, ProductID, Year, Quantity, Amount)
+  SELECT q.StoreID, q.ProductID, p_year + 1, SUM(q.Quantity), SUM(q.Amount) FROM (
+    SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
+    UNION ALL
+    SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
+    WHERE YEAR(Date) = p_year AND StoreID IS NOT NULL AND ProductID IS NOT NULL) q
+  GROUP BY q.StoreID, q.ProductID HAVING SUM(q.Quantity) <> 0 OR SUM(q.Amount) <> 0;
   DELETE FROM AccBalance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Balance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Dt2Balance WHERE Year = p_year + 1;

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Period end in 2035: average prices and the cost of sales of a month, the depreciation and
-''' apportion entries generated for a month, the apportioned values carried to the next year, and
-''' data maintenance (server time, backup, clean-up).
+''' apportion entries generated for a month, the apportioned values and the stock carried to the
+''' next year, and data maintenance (server time, backup, clean-up).
 ''' </summary>
 Public Class PeriodEndTests
     Public Sub New()
@@ -61,6 +61,16 @@ Public Class PeriodEndTests
         JulyTransfer()
         GlobalBus.UpdateAvgPriceByMonth(7, 2035)
         Assert.Equal(320.0, InnerImExportDetailBus.GetItemByKey("I7a").Amount)
+    End Sub
+
+    <Fact>
+    Public Sub TheYearEndStockOpensTheNextYearInPlaceOfAnEarlierCarry()
+        JulyTransfer()
+        InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE2", .ProductID = "PE1", .Year = 2036, .Quantity = 99})
+        GlobalBus.UpdateAvgPriceByMonth(7, 2035)
+        GlobalBus.UpdateBalanceToNextYear(2035)
+        Assert.Equal({"5 800", "3 480"}, {"SE1", "SE2"}.Select(Function(store) InventoriesBus.GetItemByKey(store, "PE1", 2036)).Select(
+                     Function(i) i.Quantity & " " & i.Amount).ToArray())
     End Sub
 
     <Fact>
