@@ -330,14 +330,14 @@ CREATE VIEW InnerImExportView AS
 -- 'ExportConsignment').
 CREATE VIEW StockMove AS
   SELECT 'StockTransfer' AS Kind, h.ID AS VoucherID, CAST(NULL AS CHAR(50)) AS RefID, h.Date, h.FromStoreID AS StoreID, d.ProductID,
-         0e0 AS QtyIn, 0e0 AS AmtIn, d.Quantity AS QtyOut, d.Amount AS AmtOut
+         0e0 AS QtyIn, 0e0 AS AmtIn, d.Quantity AS QtyOut, d.ConvertedAmount AS AmtOut
   FROM StockTransfer h JOIN StockTransferDetail d ON d.StockTransferID = h.ID WHERE h.Status = 1
   UNION ALL
-  SELECT 'StockTransfer', h.ID, NULL, h.Date, h.ToStoreID, d.ProductID, d.Quantity, d.Amount, 0, 0
+  SELECT 'StockTransfer', h.ID, NULL, h.Date, h.ToStoreID, d.ProductID, d.Quantity, d.ConvertedAmount, 0, 0
   FROM StockTransfer h JOIN StockTransferDetail d ON d.StockTransferID = h.ID WHERE h.Status = 1
   UNION ALL
   SELECT 'InnerImExport', h.ID, NULL, h.Date, h.StoreID, d.ProductID,
-         IF(t.IsImport, d.Quantity, 0), IF(t.IsImport, d.Amount, 0), IF(t.IsImport, 0, d.Quantity), IF(t.IsImport, 0, d.Amount)
+         IF(t.IsImport, d.Quantity, 0), IF(t.IsImport, d.ConvertedAmount, 0), IF(t.IsImport, 0, d.Quantity), IF(t.IsImport, 0, d.ConvertedAmount)
   FROM InnerImExport h JOIN InnerImExportDetail d ON d.InnerImExportID = h.ID
   JOIN InnerImExportType t ON t.ID = h.InnerImExTypeID WHERE h.Status = 1;
 
@@ -865,7 +865,7 @@ CREATE PROCEDURE maGetQuantityByInnerImExportID(p_productID VARCHAR(50), p_store
   WHERE Kind = 'InnerImExport' AND VoucherID = p_innerImExportID AND ProductID = p_productID AND StoreID = p_storeID //
 CREATE PROCEDURE maGetOutQuantityFromExportID(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_exportID VARCHAR(50))
   SELECT COALESCE(SUM(QtyOut), 0) FROM StockMove
-  WHERE Kind = 'Export' AND VoucherID = p_exportID AND ProductID = p_productID AND StoreID = p_storeID //
+  WHERE Kind IN ('Export', 'ExportReturn', 'ExportConsignment') AND VoucherID = p_exportID AND ProductID = p_productID AND StoreID = p_storeID //
 CREATE PROCEDURE maGetInQuantityFromImportID(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_importID VARCHAR(50))
   SELECT COALESCE(SUM(QtyIn), 0) FROM StockMove
   WHERE Kind = 'Import' AND VoucherID = p_importID AND ProductID = p_productID AND StoreID = p_storeID //
@@ -911,17 +911,17 @@ BEGIN
   DROP TEMPORARY TABLE AvgPrice;
 END //
 -- The stores, and the products of a store, that have opening stock in the year of p_fromDate
--- or movements in the period.
+-- or movements from the first day of that year to p_toDate.
 CREATE PROCEDURE maspGetListStoreHasDataByTime(p_fromDate DATETIME, p_toDate DATETIME)
   SELECT s.* FROM Store s
   WHERE EXISTS (SELECT 1 FROM Inventories i WHERE i.StoreID = s.ID AND i.Year = YEAR(p_fromDate))
-  OR EXISTS (SELECT 1 FROM StockMove m WHERE m.StoreID = s.ID AND m.Date >= DATE(p_fromDate) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
+  OR EXISTS (SELECT 1 FROM StockMove m WHERE m.StoreID = s.ID AND m.Date >= MAKEDATE(YEAR(p_fromDate), 1) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
   ORDER BY s.ID //
 CREATE PROCEDURE maspGetListProductHasDataByStoreID_Time(p_storeID VARCHAR(50), p_fromDate DATETIME, p_toDate DATETIME)
   SELECT p.* FROM Product p
   WHERE EXISTS (SELECT 1 FROM Inventories i WHERE i.ProductID = p.ID AND i.StoreID = p_storeID AND i.Year = YEAR(p_fromDate))
   OR EXISTS (SELECT 1 FROM StockMove m WHERE m.ProductID = p.ID AND m.StoreID = p_storeID
-    AND m.Date >= DATE(p_fromDate) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
+    AND m.Date >= MAKEDATE(YEAR(p_fromDate), 1) AND m.Date < DATE(p_toDate) + INTERVAL 1 DAY)
   ORDER BY p.ID //
 -- The book stock of every store and product at the end of the month, for the stock count.
 CREATE PROCEDURE maspGetProductListToAdjustInventory(p_month INT, p_year INT)

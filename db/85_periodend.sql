@@ -208,9 +208,18 @@ END //
 
 -- The balances at the end of the year become the opening balances of the next, in place of
 -- those it had: by account (AccBalance), by account and Detail1 (AccDt1Balance) and by account,
--- Detail1 and Detail2 (AccDt1Dt2Balance), each per currency.
+-- Detail1 and Detail2 (AccDt1Dt2Balance), each per currency; and each store's and product's
+-- stock, its opening of the year plus what StockMove moves in it (Inventories).
 CREATE PROCEDURE maspUpdateBalanceToNextYear(p_year INT)
 BEGIN
+  DELETE FROM Inventories WHERE Year = p_year + 1;
+  INSERT INTO Inventories (StoreID, ProductID, Year, Quantity, Amount)
+  SELECT q.StoreID, q.ProductID, p_year + 1, SUM(q.Quantity), SUM(q.Amount) FROM (
+    SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
+    UNION ALL
+    SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
+    WHERE YEAR(Date) = p_year AND StoreID IS NOT NULL AND ProductID IS NOT NULL) q
+  GROUP BY q.StoreID, q.ProductID HAVING SUM(q.Quantity) <> 0 OR SUM(q.Amount) <> 0;
   DELETE FROM AccBalance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Balance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Dt2Balance WHERE Year = p_year + 1;
@@ -253,21 +262,23 @@ BEGIN
   DROP TEMPORARY TABLE YearEnd;
 END //
 
--- The month's issues out of a store that carry a price, the inner issues and the stock
--- transfers (from their store), take the month's average price.
+-- The month's issues out of a store that carry a price, the stock transfers (from their store)
+-- and then the inner issues, take the month's average price; the averages are worked out again
+-- after the transfers, which change those of the stores they enter.
 CREATE PROCEDURE maspUpdateAvgPriceByMonth(p_month INT, p_year INT)
 BEGIN
   DECLARE v_start DATE DEFAULT MAKEDATE(p_year, 1) + INTERVAL (p_month - 1) MONTH;
+  CALL AvgPriceOfMonth(p_month, p_year);
+  UPDATE StockTransferDetail d JOIN StockTransfer h ON h.ID = d.StockTransferID
+    JOIN AvgPrice p ON p.StoreID = h.FromStoreID AND p.ProductID = d.ProductID
+  SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
+  WHERE p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
   CALL AvgPriceOfMonth(p_month, p_year);
   UPDATE InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID
     JOIN InnerImExportType t ON t.ID = h.InnerImExTypeID
     JOIN AvgPrice p ON p.StoreID = h.StoreID AND p.ProductID = d.ProductID
   SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
   WHERE NOT t.IsImport AND p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
-  UPDATE StockTransferDetail d JOIN StockTransfer h ON h.ID = d.StockTransferID
-    JOIN AvgPrice p ON p.StoreID = h.FromStoreID AND p.ProductID = d.ProductID
-  SET d.Price = p.Price, d.Amount = d.Quantity * p.Price, d.ConvertedAmount = d.Quantity * p.Price
-  WHERE p.Price IS NOT NULL AND h.Date >= v_start AND h.Date < v_start + INTERVAL 1 MONTH;
   DROP TEMPORARY TABLE AvgPrice;
 END //
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Period end in 2035: average prices and the cost of sales of a month, the depreciation and
-''' apportion entries generated for a month, the apportioned values carried to the next year, and
-''' data maintenance (server time, backup, clean-up).
+''' apportion entries generated for a month, the apportioned values and the stock carried to the
+''' next year, and data maintenance (server time, backup, clean-up).
 ''' </summary>
 Public Class PeriodEndTests
     Public Sub New()
@@ -11,10 +11,11 @@ Public Class PeriodEndTests
                        "DamageTool", "DE_balance", "DE_depEntries", "AutoCloseEntries", "BackupHistory")
     End Sub
 
-    Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double)
-        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = id, .[Date] = day, .StoreID = "SE1"})
+    Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double,
+                             Optional ByVal store As String = "SE1")
+        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = id, .[Date] = day, .StoreID = store})
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = id & "a", .InnerImExportID = id, .ProductID = "PE1",
-                                      .Quantity = quantity, .Amount = amount, .DebitAccount = "1529", .CreditAccount = "1549"})
+                                      .Quantity = quantity, .Amount = amount, .ConvertedAmount = amount, .DebitAccount = "1529", .CreditAccount = "1549"})
     End Sub
 
     Private Shared Sub Sale(ByVal id As String, ByVal day As Date, ByVal quantity As Double)
@@ -27,8 +28,8 @@ Public Class PeriodEndTests
     <Fact>
     Public Sub IssuesAndSalesOfTheMonthTakeItsAveragePrice()
         InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE1", .ProductID = "PE1", .Year = 2035, .Quantity = 10, .Amount = 1000})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "1", .Name = "Receipt", .IsImport = True})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "2", .Name = "Issue"})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 1, .Name = "Receipt", .IsImport = True})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
         ExportTypeBus.AddNew(New ExportTypeEntity With {.ID = 1, .Name = "Sale"})
         Inner("R5", 1, #5/5/2035#, 10, 3000)
         Inner("I5", 2, #5/10/2035#, 4, 0)
@@ -44,6 +45,32 @@ Public Class PeriodEndTests
         GlobalBus.UpdatePrimeCost(5, 2035)
         Assert.Equal(1000.0, ExportDetailBus.GetItemByKey("E5a").CostAmount)
         Assert.Equal(0.0, ExportDetailBus.GetItemByKey("E6a").CostAmount)
+    End Sub
+
+    ' SE1 opens 2035 with 10 worth 1600; in July it sends 5 to SE2, which issues 2 of them.
+    Private Shared Sub JulyTransfer()
+        InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE1", .ProductID = "PE1", .Year = 2035, .Quantity = 10, .Amount = 1600})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
+        StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T7", .Number = "T7", .[Date] = #7/2/2035#, .FromStoreID = "SE1", .ToStoreID = "SE2"})
+        StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T7a", .StockTransferID = "T7", .ProductID = "PE1", .Quantity = 5})
+        Inner("I7", 2, #7/9/2035#, 2, 0, "SE2")
+    End Sub
+
+    <Fact>
+    Public Sub OneRunPricesAnIssueFromTheStoreATransferEnters()
+        JulyTransfer()
+        GlobalBus.UpdateAvgPriceByMonth(7, 2035)
+        Assert.Equal(320.0, InnerImExportDetailBus.GetItemByKey("I7a").Amount)
+    End Sub
+
+    <Fact>
+    Public Sub TheYearEndStockOpensTheNextYearInPlaceOfAnEarlierCarry()
+        JulyTransfer()
+        InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "SE2", .ProductID = "PE1", .Year = 2036, .Quantity = 99})
+        GlobalBus.UpdateAvgPriceByMonth(7, 2035)
+        GlobalBus.UpdateBalanceToNextYear(2035)
+        Assert.Equal({"5 800", "3 480"}, {"SE1", "SE2"}.Select(Function(store) InventoriesBus.GetItemByKey(store, "PE1", 2036)).Select(
+                     Function(i) i.Quantity & " " & i.Amount).ToArray())
     End Sub
 
     <Fact>

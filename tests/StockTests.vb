@@ -13,14 +13,14 @@ Public Class StockTests
         StoreBus.AddNew(New StoreEntity With {.ID = "S2", .Name = "Yard"})
         StoreBus.AddNew(New StoreEntity With {.ID = "S3", .Name = "Empty"})
         InventoriesBus.AddNew(New InventoriesEntity With {.StoreID = "S1", .ProductID = "P1", .Year = 2024, .Quantity = 10, .Amount = 1000})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "1", .Name = "Receipt", .IsImport = True})
-        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = "2", .Name = "Issue"})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 1, .Name = "Receipt", .IsImport = True})
+        InnerImExportTypeBus.AddNew(New InnerImExportTypeEntity With {.ID = 2, .Name = "Issue"})
         Inner("R1", 1, "0007.0324", #3/5/2024#, "P1", 10, 1300, "Receipt from workshop")
         Inner("I1", 2, "0001.0324", #3/10/2024#, "P1", 4, 460, "Issue to site")
         StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T1", .Number = "0012CK0324", .[Date] = #3/15/2024#,
                                 .FromStoreID = "S1", .ToStoreID = "S2", .ObjectName = "Mr Binh", .Description = "To the yard"})
         StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T1a", .StockTransferID = "T1", .ProductID = "P1",
-                                      .Quantity = 3, .Amount = 345, .DebitAccount = "1561", .CreditAccount = "1561", .Description = "bars"})
+                                      .Quantity = 3, .Amount = 345, .ConvertedAmount = 345, .DebitAccount = "1561", .CreditAccount = "1561", .Description = "bars"})
     End Sub
 
     Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal number As String, ByVal day As Date,
@@ -28,7 +28,7 @@ Public Class StockTests
         InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = id, .InnerImExTypeID = type, .Number = number, .[Date] = day,
                                 .StoreID = "S1", .Description = description})
         InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = id & "a", .InnerImExportID = id, .ProductID = product,
-                                      .Quantity = quantity, .Amount = amount, .DebitAccount = "1521", .CreditAccount = "154"})
+                                      .Quantity = quantity, .Amount = amount, .ConvertedAmount = amount, .DebitAccount = "1521", .CreditAccount = "154"})
     End Sub
 
     Private Shared Function Column(ByVal table As DataTable, ByVal name As String) As String()
@@ -60,9 +60,20 @@ Public Class StockTests
     End Sub
 
     <Fact>
+    Public Sub ALineInAnotherCurrencyMovesStockAtItsConvertedAmount()
+        InnerImExportBus.AddNew(New InnerImExportEntity With {.ID = "R3", .InnerImExTypeID = 1, .Number = "0002.0324", .[Date] = #3/6/2024#, .StoreID = "S3"})
+        InnerImExportDetailBus.AddNew(New InnerImExportDetailEntity With {.ID = "R3a", .InnerImExportID = "R3", .ProductID = "P2",
+                                      .Quantity = 2, .CurrencyID = "USD", .Amount = 10, .ConvertedAmount = 250})
+        Assert.Equal(125.0, GlobalBus.getAvgPriceByTime("S3", "P2", #3/31/2024#))
+    End Sub
+
+    <Fact>
     Public Sub StoresAndProductsWithStockAreListed()
         Assert.Equal({"S1", "S2"}, Column(GlobalBus.ListStoreHasDataByTime(#3/1/2024#, #3/31/2024#), "ID"))
         Assert.Equal({"P1"}, Column(GlobalBus.ListProductHasDataByStoreID_Time("S2", #3/1/2024#, #3/31/2024#), "ID"))
+        ' Stock moved earlier in the year counts in a later period.
+        Assert.Equal({"S1", "S2"}, Column(GlobalBus.ListStoreHasDataByTime(#4/1/2024#, #4/30/2024#), "ID"))
+        Assert.Equal({"P1"}, Column(GlobalBus.ListProductHasDataByStoreID_Time("S2", #4/1/2024#, #4/30/2024#), "ID"))
         Dim book As DataTable = GlobalBus.GetProductListToAdjustInventory(3, 2024)
         Assert.Equal({"S1", "S2"}, Column(book, "StoreID"))
         Assert.Equal({"13", "3"}, Column(book, "Quantity"))
@@ -72,6 +83,8 @@ Public Class StockTests
     Public Sub NewNumbersFollowTheHighestOfTheMonth()
         Assert.Equal("0013CK0324", StockTransferBus.GetNewNumberStockTransfer(3, 2024))
         Assert.Equal("0001CK0424", StockTransferBus.GetNewNumberStockTransfer(4, 2024))
+        StockTransferBus.AddNew(New StockTransferEntity With {.ID = "T2", .Number = "0002CK0524", .[Date] = #5/2/2024#})
+        Assert.Equal("0003CK0524", StockTransferBus.GetNewNumberStockTransfer(5, 2024))
         Assert.Equal("0008.0324", InnerImExportBus.GetNewNumberInnerImExport(1, 3, 2024))
         Assert.Equal("0001.0424", InnerImExportBus.GetNewNumberInnerImExport(2, 4, 2024))
         Assert.True(StockTransferBus.IsExistNumber("0012CK0324"))
@@ -96,7 +109,7 @@ Public Class StockTests
     <Fact>
     Public Sub LineSumsFollowTheAccounts()
         StockTransferDetailBus.AddNew(New StockTransferDetailEntity With {.ID = "T1b", .StockTransferID = "T1", .ProductID = "P2",
-                                      .Quantity = 1, .Amount = 55, .DebitAccount = "1561", .CreditAccount = "1562"})
+                                      .Quantity = 1, .Amount = 55, .ConvertedAmount = 55, .DebitAccount = "1561", .CreditAccount = "1562"})
         Assert.Equal(400.0, StockTransferDetailBus.GetSumDebitAmount("T1", "1561", Nothing, Nothing))
         Assert.Equal(55.0, StockTransferDetailBus.GetSumCreditAmount("T1", "1562", Nothing, Nothing))
         Assert.Equal(0.0, StockTransferDetailBus.GetSumCreditAmount("T1", "1562", "C01", Nothing))
@@ -120,5 +133,11 @@ Public Class StockTests
         Assert.False(InnerImExportBus.IsAutoAdjustInventory(2, 3, 2024))
         Assert.Equal("R1", InnerImExportBus.GetItemAdjustInventory(1, 3, 2024).ID)
         Assert.Null(InnerImExportBus.GetItemAdjustInventory(1, 4, 2024).ID)
+    End Sub
+
+    <Fact>
+    Public Sub InnerTypesAreFoundByTheirNumber()
+        Assert.True(InnerImExportTypeBus.isExist(1))
+        Assert.False(InnerImExportTypeBus.isExist(3))
     End Sub
 End Class
