@@ -109,13 +109,13 @@ CREATE PROCEDURE CloseEntries_Insert(p_ID INT, p_Name VARCHAR(255), p_FromAccoun
   VALUES (p_ID, p_Name, p_FromAccountID, p_ToAccountID, COALESCE(p_Kind, 'Profit')) //
 CREATE PROCEDURE CloseEntries_Update(p_ID INT, p_Name VARCHAR(255), p_FromAccountID VARCHAR(20), p_ToAccountID VARCHAR(20), p_Kind VARCHAR(20))
   UPDATE CloseEntries SET Name = p_Name, FromAccountID = p_FromAccountID, ToAccountID = p_ToAccountID,
-    Kind = COALESCE(p_Kind, 'Profit')
+    Kind = COALESCE(p_Kind, Kind)
   WHERE ID = p_ID //
 CREATE PROCEDURE CloseEntries_Save(p_ID INT, p_Name VARCHAR(255), p_FromAccountID VARCHAR(20), p_ToAccountID VARCHAR(20), p_Kind VARCHAR(20))
   INSERT INTO CloseEntries (ID, Name, FromAccountID, ToAccountID, Kind)
   VALUES (p_ID, p_Name, p_FromAccountID, p_ToAccountID, COALESCE(p_Kind, 'Profit'))
   ON DUPLICATE KEY UPDATE Name = p_Name, FromAccountID = p_FromAccountID, ToAccountID = p_ToAccountID,
-    Kind = COALESCE(p_Kind, 'Profit') //
+    Kind = COALESCE(p_Kind, Kind) //
 CREATE PROCEDURE CloseEntries_Delete(p_ID INT)
   DELETE FROM CloseEntries WHERE ID = p_ID //
 CREATE PROCEDURE CloseEntries_Search(p_ID VARCHAR(20))

@@ -55,6 +55,13 @@ Public Class CloseEntriesTests
     End Sub
 
     <Fact>
+    Public Sub AnUpdateThatNamesNoKindKeepsTheKind()
+        CloseEntriesBus.Update(New CloseEntriesEntity With {.ID = "5", .Name = "Purchase costs", .FromAccountID = "15629", .ToAccountID = "6329"})
+        CloseEntriesBus.Save(New CloseEntriesEntity With {.ID = "4", .Name = "VAT", .FromAccountID = "1339", .ToAccountID = "33319"})
+        Assert.Equal({"PurchasingExpense", "Vat"}, {CloseEntriesBus.GetItemByKey(5).Kind, CloseEntriesBus.GetItemByKey(4).Kind})
+    End Sub
+
+    <Fact>
     Public Sub ProfitClosesEachDefinitionOnTheBalanceLeftByThoseBefore()
         Dim preview As DataTable = GlobalBus.getCloseEntries(3, 2035)
         Assert.Equal({"5119>9119=1000", "9119>6329=600", "9119>4219=0", "33319>1339=50", "6329>15629=30"},
