@@ -390,6 +390,8 @@ BEGIN
   DELETE FROM TimeSheetDetail;
   DELETE FROM TimeSheet;
   DELETE FROM Payroll;
+  DELETE FROM PayVacation;
+  DELETE FROM TetBonus;
   DELETE FROM AutoCloseEntries;
   -- What the voucher triggers (db/86) logged and kept of the rows deleted above.
   DELETE FROM VoucherHistory;
@@ -413,7 +415,8 @@ BEGIN
 END //
 
 -- Empties the voucher tables and every balance kept by year or month: of accounts and their
--- objects, stock and work in progress, assets, tools, deferred expenses and closing balances.
+-- objects, stock and work in progress, assets, tools, deferred expenses, closing balances, tax
+-- declarations and statement notes.
 CREATE PROCEDURE maspCleanAllData()
 BEGIN
   CALL maspCleanComData();
@@ -426,6 +429,9 @@ BEGIN
   DELETE FROM Tool_balance;
   DELETE FROM DE_balance;
   DELETE FROM CloseBalance;
+  DELETE FROM TaxDeclareReport_balance;
+  DELETE FROM CompanyIncomeTax_balance;
+  DELETE FROM FinancialInterpretation_balance;
 END //
 
 -- Copies every table of the database into the database <name>_backup, made anew, and records

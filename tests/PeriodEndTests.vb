@@ -8,7 +8,8 @@ Public Class PeriodEndTests
         Database.Empty("Product", "Store", "Inventories", "InnerImExportType", "InnerImExport", "InnerImExportDetail",
                        "StockTransfer", "StockTransferDetail", "ExportType", "A1_Export", "ExportDetail", "FixedAsset",
                        "FA_depEntries", "FALiquidation", "Tool", "ToolEntries", "Tool_balance", "StopApportionTool",
-                       "DamageTool", "DE_balance", "DE_depEntries", "AutoCloseEntries", "BackupHistory")
+                       "DamageTool", "DE_balance", "DE_depEntries", "AutoCloseEntries", "BackupHistory",
+                       "PayVacation", "TetBonus", "TaxDeclareReport_balance", "CompanyIncomeTax_balance", "FinancialInterpretation_balance")
     End Sub
 
     Private Shared Sub Inner(ByVal id As String, ByVal type As Integer, ByVal day As Date, ByVal quantity As Double, ByVal amount As Double)
@@ -92,7 +93,10 @@ Public Class PeriodEndTests
         Assert.Equal("900 10 6427", carried.ProgAppValue & " " & carried.Months & " " & carried.DebitAccountID)
     End Sub
 
-    Private Const Vouchers As String = "SELECT (SELECT COUNT(*) FROM AutoCloseEntries) + (SELECT COUNT(*) FROM ToolEntries) + (SELECT COUNT(*) FROM A1_Export)"
+    Private Const Vouchers As String = "SELECT (SELECT COUNT(*) FROM AutoCloseEntries) + (SELECT COUNT(*) FROM ToolEntries) + (SELECT COUNT(*) FROM A1_Export)" &
+                                     " + (SELECT COUNT(*) FROM PayVacation) + (SELECT COUNT(*) FROM TetBonus)"
+    Private Const Balances As String = "SELECT (SELECT COUNT(*) FROM TaxDeclareReport_balance) + (SELECT COUNT(*) FROM CompanyIncomeTax_balance)" &
+                                       " + (SELECT COUNT(*) FROM FinancialInterpretation_balance)"
 
     ' An opening balance and three vouchers of three areas.
     Private Shared Sub Fill()
@@ -100,7 +104,12 @@ Public Class PeriodEndTests
         AutoCloseEntriesBus.InsertOther("KC", "1", "9991", Nothing, Nothing, "9992", Nothing, Nothing, "VND", 5, 5, "x", 1, Nothing, "admin", 1, 1, 2035)
         ToolEntriesBus.AddNew(New ToolEntriesEntity With {.ID = "TL9", .Month = 1, .Year = 2035, .Amount = 1})
         ExportBus.AddNew(New ExportEntity With {.ID = "E9", .ExportTypeID = 1, .Number = "E9", .[Date] = #1/9/2035#})
-        Assert.Equal(3L, CLng(Database.Scalar(Vouchers)))
+        PayVacationBus.AddNew(New PayVacationEntity With {.EmployeeID = "E9", .Year = 2035})
+        TetBonusBus.AddNew(New TetBonusEntity With {.EmployeeID = "E9", .Year = 2035})
+        TaxDeclareReport_balanceBus.Save(New TaxDeclareReport_balanceEntity With {.ID = 1, .Month = 1, .Year = 2035, .Amount = 1})
+        CompanyIncomeTax_balanceBus.Save(New CompanyIncomeTax_balanceEntity With {.ID = 1, .Year = 2035, .Amount = 1})
+        FinancialInterpretation_balanceBus.Save(New FinancialInterpretation_balanceEntity With {.ID = 1, .Year = 2035, .Amount = 1})
+        Assert.Equal({5L, 3L}, {CLng(Database.Scalar(Vouchers)), CLng(Database.Scalar(Balances))})
     End Sub
 
     <Fact>
@@ -117,5 +126,6 @@ Public Class PeriodEndTests
         GlobalBus.DeleteAllData()
         Assert.Equal(0L, CLng(Database.Scalar(Vouchers)))
         Assert.Null(AccBalanceBus.GetItemByKey("9991", "VND", 2035))
+        Assert.Equal(0L, CLng(Database.Scalar(Balances)))
     End Sub
 End Class
