@@ -78,15 +78,18 @@ CREATE PROCEDURE Menu_UpdateOrderDisplayForIncrease(p_oldOrder INT, p_newOrder I
 CREATE PROCEDURE Menu_UpdateOrderDisplayForDecrease(p_oldOrder INT, p_newOrder INT, p_parentID VARCHAR(50))
   UPDATE Menu SET orderDisplay = IF(orderDisplay = p_oldOrder, p_newOrder, orderDisplay + 1)
   WHERE parentID = p_parentID AND orderDisplay BETWEEN p_newOrder AND p_oldOrder //
--- Moves an item under a new parent as its last child, with its new code; its children and the
--- authorities on it follow.
+-- Moves an item under a new parent as its last child, with its new code; the items under it take
+-- the new code in place of the old at the start of theirs, and the authorities on them follow.
 CREATE PROCEDURE Menu_UpdateByDrapDrop(p_itemID VARCHAR(50), p_newItemID VARCHAR(50), p_newParentID VARCHAR(50))
 BEGIN
   DECLARE newOrder INT;
   SELECT COALESCE(MAX(orderDisplay), 0) + 1 INTO newOrder FROM Menu WHERE parentID = p_newParentID;
-  UPDATE Menu SET parentID = p_newItemID WHERE parentID = p_itemID;
-  UPDATE Menu SET itemID = p_newItemID, parentID = p_newParentID, orderDisplay = newOrder
-  WHERE itemID = p_itemID;
-  UPDATE Authorities SET itemID = p_newItemID WHERE itemID = p_itemID;
+  UPDATE Menu SET parentID = CONCAT(p_newItemID, SUBSTRING(parentID, LENGTH(p_itemID) + 1))
+  WHERE parentID LIKE CONCAT(p_itemID, '%');
+  UPDATE Menu SET itemID = CONCAT(p_newItemID, SUBSTRING(itemID, LENGTH(p_itemID) + 1))
+  WHERE itemID LIKE CONCAT(p_itemID, '%');
+  UPDATE Menu SET parentID = p_newParentID, orderDisplay = newOrder WHERE itemID = p_newItemID;
+  UPDATE Authorities SET itemID = CONCAT(p_newItemID, SUBSTRING(itemID, LENGTH(p_itemID) + 1))
+  WHERE itemID LIKE CONCAT(p_itemID, '%');
 END //
 DELIMITER ;

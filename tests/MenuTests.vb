@@ -74,12 +74,14 @@ Public Class MenuTests
         AddItem("0131", "013", "Control texts", "frmControlText", 1)
         AddItem("021", "02", "Accounts", "frmAccount", 1)
         AuthoritiesBus.AddNew(New AuthoritiesEntity With {.userID = "u1", .itemID = "013", .RightValue = 1})
+        AuthoritiesBus.AddNew(New AuthoritiesEntity With {.userID = "u1", .itemID = "0131", .RightValue = 1})
         MenuBus.UpdateByDrapDrop("013", "022", "02")
         Assert.Equal({"011", "012"}, Children("01"))
         Assert.Equal({"021", "022"}, Children("02"))
         Assert.Equal("frmConfig", MenuBus.GetItemByCommand("frmConfig").command)
         Assert.Equal(2, MenuBus.GetItemByCommand("frmConfig").orderDisplay)
-        Assert.Equal({"0131"}, Children("022"))
+        Assert.Equal({"0221"}, Children("022"))
         Assert.NotNull(AuthoritiesBus.getItemByKey("u1", "022"))
+        Assert.NotNull(AuthoritiesBus.getItemByKey("u1", "0221"))
     End Sub
 End Class
