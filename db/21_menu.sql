@@ -29,11 +29,11 @@ DELIMITER //
 -- The children of a parent in display order.
 CREATE PROCEDURE Menu_GetAction(p_parentID VARCHAR(50))
   SELECT * FROM Menu WHERE parentID = p_parentID ORDER BY orderDisplay //
--- The same, only the items on which the user holds an authority.
+-- The same, only the items on which, or on an item under which, the user holds an authority.
 CREATE PROCEDURE GetAction_ParentID_UserID(p_parentID VARCHAR(50), p_userID VARCHAR(50))
   SELECT m.* FROM Menu m
   WHERE m.parentID = p_parentID
-    AND EXISTS (SELECT 1 FROM Authorities a WHERE a.userID = p_userID AND a.itemID = m.itemID)
+    AND EXISTS (SELECT 1 FROM Authorities a WHERE a.userID = p_userID AND a.itemID LIKE CONCAT(m.itemID, '%'))
   ORDER BY m.orderDisplay //
 CREATE PROCEDURE GetAction_ItemID(p_itemID VARCHAR(50))
   SELECT * FROM Menu WHERE itemID = p_itemID //

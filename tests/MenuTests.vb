@@ -40,6 +40,7 @@ Public Class MenuTests
         Assert.Equal({"011", "013"}, MenuBus.getListMenuByParentID_UserID("01", "u1").Keys.Cast(Of String)().OrderBy(Function(k) k).ToArray())
         Assert.Equal("012", MenuBus.ListByIDParent_UserID("01", "u2").Tables(0).Rows(0)("itemID"))
         Assert.Empty(MenuBus.getListMenuByParentID_UserID("01", "u3"))
+        Assert.Equal({"01"}, MenuBus.getListMenuByParentID_UserID("0", "u1").Keys.Cast(Of String)().ToArray())
     End Sub
 
     <Fact>
