@@ -74,9 +74,12 @@ CREATE PROCEDURE usp_BalanceSheet_SaveEntity(p_ID INT, p_Name VARCHAR(255))
   ON DUPLICATE KEY UPDATE Name = p_Name //
 CREATE PROCEDURE usp_BalanceSheet_DeleteEntity(p_ID INT)
   DELETE FROM BalanceSheet WHERE ID = p_ID //
--- Gives the line a new number; a number already taken fails on the key.
+-- Gives the line a new number, and its accounts with it; a number already taken fails on the key.
 CREATE PROCEDURE usp_BalanceSheet_UpdateID(p_prmID INT, p_prmNewID INT)
-  UPDATE BalanceSheet SET ID = p_prmNewID WHERE ID = p_prmID //
+BEGIN
+  UPDATE BalanceSheet SET ID = p_prmNewID WHERE ID = p_prmID;
+  UPDATE BalanceSheetAccount SET ID = p_prmNewID WHERE ID = p_prmID;
+END //
 
 CREATE PROCEDURE SP_IncomeStatement_List()
   SELECT ID, Name FROM IncomeStatement ORDER BY ID //
@@ -92,7 +95,10 @@ CREATE PROCEDURE SP_IncomeStatement_Save(p_ID INT, p_Name VARCHAR(255))
 CREATE PROCEDURE SP_IncomeStatement_Delete(p_ID INT)
   DELETE FROM IncomeStatement WHERE ID = p_ID //
 CREATE PROCEDURE SP_IncomeStatement_UpdateID(p_ID INT, p_newID INT)
-  UPDATE IncomeStatement SET ID = p_newID WHERE ID = p_ID //
+BEGIN
+  UPDATE IncomeStatement SET ID = p_newID WHERE ID = p_ID;
+  UPDATE IncomeStatementAccount SET ID = p_newID WHERE ID = p_ID;
+END //
 
 CREATE PROCEDURE pr_Ass_FinancialInterpretation_List()
   SELECT ID, GroupID, Name, IsHeader, IsCommonInfo FROM FinancialInterpretation ORDER BY ID //

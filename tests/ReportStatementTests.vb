@@ -35,6 +35,9 @@ Public Class ReportStatementTests
         Dim table As DataTable = ReportBus.TableRpt_BalanceSheet(#2/1/2031#, #2/28/2031#, "en")
         Assert.Equal("1=1500 2=500", Figures(table, "OpeningAmount"))
         Assert.Equal("1=1600 2=600", Figures(table, "ClosingAmount"))
+        ' A renumbered line keeps its accounts.
+        BalanceSheetBus.UpdateID(1, 3)
+        Assert.Equal("2=600 3=1600", Figures(ReportBus.TableRpt_BalanceSheet(#2/1/2031#, #2/28/2031#, "en"), "ClosingAmount"))
     End Sub
 
     <Fact>
@@ -53,6 +56,8 @@ Public Class ReportStatementTests
         Assert.Equal("1=300 2=-200", Figures(ReportBus.TableRpt_CashFlowStatement_Month(#2/1/2031#, #2/28/2031#, "en"), "Amount"))
         Assert.Equal("1=300 2=-200", Figures(ReportBus.TableRpt_CashFlowStatement_Quarter(#5/1/2031#, #7/31/2031#, "en"), "PreviousAmount"))
         Assert.Equal("1=800 2=-200", Figures(ReportBus.TableRpt_CashFlowStatement_Year(#1/1/2032#, #12/31/2032#, "en"), "PreviousAmount"))
+        IncomeStatementBus.UpdateID(1, 3)
+        Assert.Equal("2=200 3=300", Figures(ReportBus.TableRpt_IncomeStatement_Month(#2/1/2031#, #2/28/2031#, "en"), "Amount"))
     End Sub
 
     <Fact>
