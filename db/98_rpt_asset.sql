@@ -2,7 +2,7 @@
 -- FA_depToMonth (db/60); tools and deferred expenses take what their entries apportion, on top of
 -- what their balance of the year holds as apportioned before it. A period is a month ("@Month"
 -- with p_Month), a quarter ("@Quarter" with p_Quarter) or else the year. A deferred expense is
--- long-term when its entries of the year credit account 242, short-term when they credit 142.
+-- long-term when its own CreditAccountID is 242, short-term when it is 142.
 DROP FUNCTION IF EXISTS ReportFirstMonth;
 DROP FUNCTION IF EXISTS ReportLastMonth;
 DROP PROCEDURE IF EXISTS Report_FADepreciationByMonths;
@@ -79,8 +79,8 @@ CREATE PROCEDURE SELECT_Report_ToolApportion(p_ActionOnRecord VARCHAR(50), p_Dep
                          AND e.Year = YEAR(p_DepDate) AND e.Month <= MONTH(p_DepDate)), 0) AS ProgAppValue
         FROM Tool WHERE StartDate <= LAST_DAY(p_DepDate)) t
   ORDER BY t.ID //
--- Each deferred expense of the year p_Year whose entries of the year credit an account
--- starting with p_accountID (any when empty), over the months p_first to p_last: apportioned
+-- Each deferred expense of the year p_Year whose own CreditAccountID starts with p_accountID
+-- (any when empty), over the months p_first to p_last: apportioned
 -- before, in and by the end of the period, and what is left.
 CREATE PROCEDURE Report_DEByMonths(p_accountID VARCHAR(20), p_first INT, p_last INT, p_Year INT)
   SELECT d.DEID, d.Name, d.Amount,
@@ -90,8 +90,7 @@ CREATE PROCEDURE Report_DEByMonths(p_accountID VARCHAR(20), p_first INT, p_last 
          d.Amount - d.ProgAppValue - COALESCE(SUM(IF(e.Month <= p_last, e.Amount, 0)), 0) AS RemainValue
   FROM DE_balance d LEFT JOIN DE_depEntries e ON e.ID = d.DEID AND e.Year = d.Year
   WHERE d.Year = p_Year
-    AND (p_accountID = '' OR EXISTS (SELECT 1 FROM DE_depEntries x WHERE x.ID = d.DEID AND x.Year = p_Year
-                                     AND x.CreditAccountID LIKE CONCAT(p_accountID, '%')))
+    AND (p_accountID = '' OR d.CreditAccountID LIKE CONCAT(p_accountID, '%'))
   GROUP BY d.DEID, d.Name, d.Amount, d.ProgAppValue ORDER BY d.DEID //
 CREATE PROCEDURE SELECT_Report_DEApportion(p_ActionOnRecord VARCHAR(50), p_AppDate DATE)
   CALL Report_DEByMonths('', MONTH(p_AppDate), MONTH(p_AppDate), YEAR(p_AppDate)) //

@@ -104,8 +104,8 @@ Public Class ReportStatementTests
         ToolEntriesBus.AddNew(New ToolEntriesEntity With {.ID = "T1", .Month = 4, .Year = 2031, .DebitAccountID = "6273", .ConvertedAmount = 50, .Amount = 50})
         ToolEntriesBus.AddNew(New ToolEntriesEntity With {.ID = "T1", .Month = 5, .Year = 2031, .DebitAccountID = "6273", .ConvertedAmount = 50, .Amount = 50})
         FA_depEntriesBus.AddNew(New FA_depEntriesEntity With {.ID = "1", .Month = 5, .Year = 2031, .DebitAccountID = "6273", .CreditAccountID = "214", .ConvertedAmount = 200})
-        DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D1", .Year = 2031, .Name = "Rent", .Amount = 1200})
-        DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D2", .Year = 2031, .Name = "Repairs", .Amount = 600, .ProgAppValue = 100})
+        DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D1", .Year = 2031, .Name = "Rent", .Amount = 1200, .CreditAccountID = "242"})
+        DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D2", .Year = 2031, .Name = "Repairs", .Amount = 600, .ProgAppValue = 100, .CreditAccountID = "142"})
         For Each e As Object() In {New Object() {"D1", 5, "242", 100}, New Object() {"D1", 6, "242", 100},
                                    New Object() {"D2", 6, "142", 50}, New Object() {"D2", 9, "142", 50}}
             DE_depEntriesBus.AddNew(New DE_depEntriesEntity With {.ID = e(0), .Month = e(1), .Year = 2031, .DebitAccountID = "6418",
@@ -123,6 +123,9 @@ Public Class ReportStatementTests
         Assert.Equal("D2=100", Figures(ReportBus.TableRpt_ShortTermDE_Year(2031), "AppValue", "DEID"))
         Assert.Equal("D2=50", Figures(ReportBus.TableRpt_ShortTermDE_Month(9, 2031), "AppValue", "DEID"))
         Assert.Equal("D1=200", Figures(ReportBus.TableRpt_LongTermDE_Year(2031), "AppValue", "DEID"))
+        ' An expense with no entries yet is in the report of its own account.
+        DE_balanceBus.AddNew(New DE_balanceEntity With {.DEID = "D3", .Year = 2031, .Name = "Licence", .Amount = 300, .CreditAccountID = "242"})
+        Assert.Equal("D1=1000 D3=300", Figures(ReportBus.TableRpt_LongTermDE_Month(6, 2031), "RemainValue", "DEID"))
         Dim may As DataTable = ReportBus.TableRpt_GeneralOfDEApportion_FADepreciation(5, 2031)
         Assert.Equal("6273=200 6418=0", Figures(may, "FADepreciation", "DebitAccountID"))
         Assert.Equal("6273=250 6418=100", Figures(may, "Total", "DebitAccountID"))
