@@ -296,11 +296,13 @@ CREATE PROCEDURE Position_SearchByID(p_ID VARCHAR(20))
 CREATE PROCEDURE Position_SearchByName(p_Name VARCHAR(255))
   SELECT * FROM `Position` WHERE Name LIKE CONCAT('%', p_Name, '%') ORDER BY ID //
 
--- Salary types. SalaryTypeBus hands some of its jobs over as SQL text: SalaryType_RunSql runs
--- that text as given, with the entity's ID and Name as @ID and @Name.
+-- Salary types. SalaryTypeBus hands some of its jobs over as SQL Server text: SalaryType_RunSql
+-- runs it with the entity's ID and Name as @ID and @Name, its N'%' + @X + '%' (text joined by +)
+-- made CONCAT('%', @X, '%') first.
 CREATE PROCEDURE SalaryType_RunSql(p_Sql VARCHAR(1000), p_ID INT, p_Name VARCHAR(255))
 BEGIN
-  SET @ID = p_ID, @Name = p_Name, @SalaryTypeSql = p_Sql;
+  SET @ID = p_ID, @Name = p_Name,
+      @SalaryTypeSql = REGEXP_REPLACE(p_Sql, 'N?''%''\\s*\\+\\s*(@\\w+)\\s*\\+\\s*N?''%''', 'CONCAT(''%'', \\1, ''%'')');
   PREPARE stmt FROM @SalaryTypeSql;
   EXECUTE stmt;
   DEALLOCATE PREPARE stmt;

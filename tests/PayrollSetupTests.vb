@@ -91,6 +91,10 @@ Public Class PayrollSetupTests
         Assert.True(SalaryTypeBus.isExist(4))
         Assert.False(SalaryTypeBus.isExist(2))
         Assert.Equal(4, SalaryTypeBus.GetMaxID())
+        ' The search matches part of the ID or the name.
+        SalaryTypeBus.AddNew(New SalaryTypeEntity With {.ID = 14, .Name = "Weekly", .WorkDays = 5})
+        Assert.Equal({"Workshop", "Weekly"}, Names(SalaryTypeBus.SearchByID(4)))
+        Assert.Equal({"Weekly"}, Names(SalaryTypeBus.SearchByName("ly")))
 
         DeductionBus.AddNew(New DeductionEntity With {.ID = 1, .Name = "Social insurance", .Rate = 8})
         DeductionBus.AddNew(New DeductionEntity With {.ID = 11, .Name = "Health insurance", .Rate = 1})
