@@ -29,11 +29,11 @@ DELIMITER //
 -- The children of a parent in display order.
 CREATE PROCEDURE Menu_GetAction(p_parentID VARCHAR(50))
   SELECT * FROM Menu WHERE parentID = p_parentID ORDER BY orderDisplay //
--- The same, only the items on which the user holds an authority.
+-- The same, only the items on which, or on an item under which, the user holds an authority.
 CREATE PROCEDURE GetAction_ParentID_UserID(p_parentID VARCHAR(50), p_userID VARCHAR(50))
   SELECT m.* FROM Menu m
   WHERE m.parentID = p_parentID
-    AND EXISTS (SELECT 1 FROM Authorities a WHERE a.userID = p_userID AND a.itemID = m.itemID)
+    AND EXISTS (SELECT 1 FROM Authorities a WHERE a.userID = p_userID AND a.itemID LIKE CONCAT(m.itemID, '%'))
   ORDER BY m.orderDisplay //
 CREATE PROCEDURE GetAction_ItemID(p_itemID VARCHAR(50))
   SELECT * FROM Menu WHERE itemID = p_itemID //
@@ -78,15 +78,18 @@ CREATE PROCEDURE Menu_UpdateOrderDisplayForIncrease(p_oldOrder INT, p_newOrder I
 CREATE PROCEDURE Menu_UpdateOrderDisplayForDecrease(p_oldOrder INT, p_newOrder INT, p_parentID VARCHAR(50))
   UPDATE Menu SET orderDisplay = IF(orderDisplay = p_oldOrder, p_newOrder, orderDisplay + 1)
   WHERE parentID = p_parentID AND orderDisplay BETWEEN p_newOrder AND p_oldOrder //
--- Moves an item under a new parent as its last child, with its new code; its children and the
--- authorities on it follow.
+-- Moves an item under a new parent as its last child, with its new code; the items under it take
+-- the new code in place of the old at the start of theirs, and the authorities on them follow.
 CREATE PROCEDURE Menu_UpdateByDrapDrop(p_itemID VARCHAR(50), p_newItemID VARCHAR(50), p_newParentID VARCHAR(50))
 BEGIN
   DECLARE newOrder INT;
   SELECT COALESCE(MAX(orderDisplay), 0) + 1 INTO newOrder FROM Menu WHERE parentID = p_newParentID;
-  UPDATE Menu SET parentID = p_newItemID WHERE parentID = p_itemID;
-  UPDATE Menu SET itemID = p_newItemID, parentID = p_newParentID, orderDisplay = newOrder
-  WHERE itemID = p_itemID;
-  UPDATE Authorities SET itemID = p_newItemID WHERE itemID = p_itemID;
+  UPDATE Menu SET parentID = CONCAT(p_newItemID, SUBSTRING(parentID, LENGTH(p_itemID) + 1))
+  WHERE parentID LIKE CONCAT(p_itemID, '%');
+  UPDATE Menu SET itemID = CONCAT(p_newItemID, SUBSTRING(itemID, LENGTH(p_itemID) + 1))
+  WHERE itemID LIKE CONCAT(p_itemID, '%');
+  UPDATE Menu SET parentID = p_newParentID, orderDisplay = newOrder WHERE itemID = p_newItemID;
+  UPDATE Authorities SET itemID = CONCAT(p_newItemID, SUBSTRING(itemID, LENGTH(p_itemID) + 1))
+  WHERE itemID LIKE CONCAT(p_itemID, '%');
 END //
 DELIMITER ;

@@ -109,13 +109,13 @@ CREATE PROCEDURE CloseEntries_Insert(p_ID INT, p_Name VARCHAR(255), p_FromAccoun
   VALUES (p_ID, p_Name, p_FromAccountID, p_ToAccountID, COALESCE(p_Kind, 'Profit')) //
 CREATE PROCEDURE CloseEntries_Update(p_ID INT, p_Name VARCHAR(255), p_FromAccountID VARCHAR(20), p_ToAccountID VARCHAR(20), p_Kind VARCHAR(20))
   UPDATE CloseEntries SET Name = p_Name, FromAccountID = p_FromAccountID, ToAccountID = p_ToAccountID,
-    Kind = COALESCE(p_Kind, 'Profit')
+    Kind = COALESCE(p_Kind, Kind)
   WHERE ID = p_ID //
 CREATE PROCEDURE CloseEntries_Save(p_ID INT, p_Name VARCHAR(255), p_FromAccountID VARCHAR(20), p_ToAccountID VARCHAR(20), p_Kind VARCHAR(20))
   INSERT INTO CloseEntries (ID, Name, FromAccountID, ToAccountID, Kind)
   VALUES (p_ID, p_Name, p_FromAccountID, p_ToAccountID, COALESCE(p_Kind, 'Profit'))
   ON DUPLICATE KEY UPDATE Name = p_Name, FromAccountID = p_FromAccountID, ToAccountID = p_ToAccountID,
-    Kind = COALESCE(p_Kind, 'Profit') //
+    Kind = COALESCE(p_Kind, Kind) //
 CREATE PROCEDURE CloseEntries_Delete(p_ID INT)
   DELETE FROM CloseEntries WHERE ID = p_ID //
 CREATE PROCEDURE CloseEntries_Search(p_ID VARCHAR(20))
@@ -401,6 +401,8 @@ BEGIN
   DELETE FROM TimeSheetDetail;
   DELETE FROM TimeSheet;
   DELETE FROM Payroll;
+  DELETE FROM PayVacation;
+  DELETE FROM TetBonus;
   DELETE FROM AutoCloseEntries;
   -- What the voucher triggers (db/86) logged and kept of the rows deleted above.
   DELETE FROM VoucherHistory;
@@ -424,7 +426,8 @@ BEGIN
 END //
 
 -- Empties the voucher tables and every balance kept by year or month: of accounts and their
--- objects, stock and work in progress, assets, tools, deferred expenses and closing balances.
+-- objects, stock and work in progress, assets, tools, deferred expenses, closing balances, tax
+-- declarations and statement notes.
 CREATE PROCEDURE maspCleanAllData()
 BEGIN
   CALL maspCleanComData();
@@ -437,6 +440,9 @@ BEGIN
   DELETE FROM Tool_balance;
   DELETE FROM DE_balance;
   DELETE FROM CloseBalance;
+  DELETE FROM TaxDeclareReport_balance;
+  DELETE FROM CompanyIncomeTax_balance;
+  DELETE FROM FinancialInterpretation_balance;
 END //
 
 -- Copies every table of the database into the database <name>_backup, made anew, and records

@@ -40,6 +40,7 @@ Public Class MenuTests
         Assert.Equal({"011", "013"}, MenuBus.getListMenuByParentID_UserID("01", "u1").Keys.Cast(Of String)().OrderBy(Function(k) k).ToArray())
         Assert.Equal("012", MenuBus.ListByIDParent_UserID("01", "u2").Tables(0).Rows(0)("itemID"))
         Assert.Empty(MenuBus.getListMenuByParentID_UserID("01", "u3"))
+        Assert.Equal({"01"}, MenuBus.getListMenuByParentID_UserID("0", "u1").Keys.Cast(Of String)().ToArray())
     End Sub
 
     <Fact>
@@ -74,12 +75,14 @@ Public Class MenuTests
         AddItem("0131", "013", "Control texts", "frmControlText", 1)
         AddItem("021", "02", "Accounts", "frmAccount", 1)
         AuthoritiesBus.AddNew(New AuthoritiesEntity With {.userID = "u1", .itemID = "013", .RightValue = 1})
+        AuthoritiesBus.AddNew(New AuthoritiesEntity With {.userID = "u1", .itemID = "0131", .RightValue = 1})
         MenuBus.UpdateByDrapDrop("013", "022", "02")
         Assert.Equal({"011", "012"}, Children("01"))
         Assert.Equal({"021", "022"}, Children("02"))
         Assert.Equal("frmConfig", MenuBus.GetItemByCommand("frmConfig").command)
         Assert.Equal(2, MenuBus.GetItemByCommand("frmConfig").orderDisplay)
-        Assert.Equal({"0131"}, Children("022"))
+        Assert.Equal({"0221"}, Children("022"))
         Assert.NotNull(AuthoritiesBus.getItemByKey("u1", "022"))
+        Assert.NotNull(AuthoritiesBus.getItemByKey("u1", "0221"))
     End Sub
 End Class
