@@ -283,12 +283,12 @@ BEGIN
   END IF;
   RETURN COALESCE(opening, 0) + (
     SELECT COALESCE(SUM(IF(p_converted, ConvertedAmount, Amount) * (
-             (DebitAccountID = p_accountID
-              AND (p_detail1ID IS NULL OR DebitDetail1ID = p_detail1ID)
-              AND (p_detail2ID IS NULL OR DebitDetail2ID = p_detail2ID))
-           - (CreditAccountID = p_accountID
-              AND (p_detail1ID IS NULL OR CreditDetail1ID = p_detail1ID)
-              AND (p_detail2ID IS NULL OR CreditDetail2ID = p_detail2ID)))), 0)
+             (DebitAccountID <=> p_accountID
+              AND (p_detail1ID IS NULL OR DebitDetail1ID <=> p_detail1ID)
+              AND (p_detail2ID IS NULL OR DebitDetail2ID <=> p_detail2ID))
+           - (CreditAccountID <=> p_accountID
+              AND (p_detail1ID IS NULL OR CreditDetail1ID <=> p_detail1ID)
+              AND (p_detail2ID IS NULL OR CreditDetail2ID <=> p_detail2ID)))), 0)
     FROM GL_Entry
     WHERE `Date` >= MAKEDATE(p_year, 1) AND `Date` < p_before
       AND (p_currencyID IS NULL OR CurrencyID = p_currencyID));

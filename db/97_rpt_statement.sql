@@ -44,16 +44,16 @@ CREATE FUNCTION StatementBalance(p_accountID VARCHAR(20), p_year INT, p_before D
   READS SQL DATA
   RETURN COALESCE((SELECT SUM(OpenDebitVND - OpenCreditVND) FROM AccBalance
                    WHERE Year = p_year AND AccountID LIKE CONCAT(p_accountID, '%')), 0)
-       + COALESCE((SELECT SUM(ConvertedAmount * ((DebitAccountID LIKE CONCAT(p_accountID, '%'))
-                                               - (CreditAccountID LIKE CONCAT(p_accountID, '%'))))
+       + COALESCE((SELECT SUM(ConvertedAmount * ((COALESCE(DebitAccountID, '') LIKE CONCAT(p_accountID, '%'))
+                                               - (COALESCE(CreditAccountID, '') LIKE CONCAT(p_accountID, '%'))))
                    FROM GL_Entry WHERE `Date` >= MAKEDATE(p_year, 1) AND `Date` < p_before), 0) //
 -- What GL_Entry posts from the debit to the credit account (each with those under it) from
 -- p_from to p_to, converted.
 CREATE FUNCTION StatementTurnover(p_debitID VARCHAR(20), p_creditID VARCHAR(20), p_from DATE, p_to DATE) RETURNS DOUBLE
   READS SQL DATA
   RETURN COALESCE((SELECT SUM(ConvertedAmount) FROM GL_Entry
-                   WHERE DebitAccountID LIKE CONCAT(COALESCE(p_debitID, ''), '%')
-                     AND CreditAccountID LIKE CONCAT(COALESCE(p_creditID, ''), '%')
+                   WHERE COALESCE(DebitAccountID, '') LIKE CONCAT(COALESCE(p_debitID, ''), '%')
+                     AND COALESCE(CreditAccountID, '') LIKE CONCAT(COALESCE(p_creditID, ''), '%')
                      AND `Date` BETWEEN p_from AND p_to), 0) //
 -- The months of the period that an action code names: "@Month" 1, "@Quarter" 3, else a year.
 CREATE FUNCTION StatementMonths(p_action VARCHAR(50)) RETURNS INT

@@ -7,7 +7,7 @@
 Public Class OffBalanceTests
     Public Sub New()
         Database.Empty("OffBalanceItemType", "OffBalanceItem", "OffBalanceItemDetail", "OtherTrans_impdt", "OtherTrans_imexpdt",
-                       "Import", "ImportDetail", "InnerImExport", "InnerImExportDetail", "OtherTrans")
+                       "Import", "ImportDetail", "InnerImExport", "InnerImExportDetail", "OtherTrans", "Account")
         ConfigBus.Delete(New ConfigEntity With {.Name = "PrefixYearMonth"})
         OffBalanceItemTypeBus.AddNew(New OffBalanceItemTypeEntity With {.ID = 1, .Name = "Held for others"})
         OffBalanceItemTypeBus.AddNew(New OffBalanceItemTypeEntity With {.ID = 2, .Name = "Given back"})
@@ -120,6 +120,17 @@ Public Class OffBalanceTests
         OffBalanceItemDetailBus.DeleteByOffBalanceItemID("B1")
         Assert.Equal("B3a", IDs(OffBalanceItemDetailBus.GetListTable()))
         Assert.Equal(3, OffBalanceItemBus.GetListArr().Count)
+    End Sub
+
+    <Fact>
+    Public Sub LinesCountInTheBalancesAndTheTrialBalance()
+        AccountBus.AddNew(New AccountEntity With {.ID = "002", .Name = "Goods held"})
+        AccountBus.AddNew(New AccountEntity With {.ID = "003", .Name = "Consigned goods"})
+        Assert.Equal("4000000.00", GlobalBus.getBalanceObjectByString("002", Nothing, Nothing, Nothing, #6/30/2031#))
+        Assert.Equal("900000.00", GlobalBus.getBalanceObjectByString("003", Nothing, Nothing, Nothing, #6/30/2031#))
+        Dim trial As DataTable = ReportBus.TableRpt_TrialBalance(#6/1/2031#, #6/30/2031#, "en", False, False, False)
+        Assert.Equal("002:6000000/2000000/4000000 003:900000/0/900000", String.Join(" ", trial.Select("AccountID LIKE '00%'").Select(
+            Function(r) r("AccountID") & ":" & r("Debit") & "/" & r("Credit") & "/" & r("ClosingDebit"))))
     End Sub
 
     <Fact>
