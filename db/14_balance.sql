@@ -332,19 +332,19 @@ CREATE PROCEDURE maspGetTableBalanceObject(p_currencyID VARCHAR(10), p_fromDate 
            ObjectBalance(k.AccountID, k.Detail1ID, NULL, p_currencyID, FALSE, YEAR(p_fromDate), p_fromDate) AS Opening,
            (SELECT COALESCE(SUM(g.Amount), 0) FROM GL_Entry g
             WHERE g.DebitAccountID = k.AccountID AND g.DebitDetail1ID = k.Detail1ID AND g.CurrencyID = p_currencyID
-              AND g.`Date` BETWEEN p_fromDate AND p_toDate) AS Debit,
+              AND g.`Date` >= p_fromDate AND g.`Date` < p_toDate + INTERVAL 1 DAY) AS Debit,
            (SELECT COALESCE(SUM(g.Amount), 0) FROM GL_Entry g
             WHERE g.CreditAccountID = k.AccountID AND g.CreditDetail1ID = k.Detail1ID AND g.CurrencyID = p_currencyID
-              AND g.`Date` BETWEEN p_fromDate AND p_toDate) AS Credit
+              AND g.`Date` >= p_fromDate AND g.`Date` < p_toDate + INTERVAL 1 DAY) AS Credit
     FROM (SELECT AccountID, Detail1ID FROM AccDt1Balance WHERE Year = YEAR(p_fromDate) AND CurrencyID = p_currencyID
           UNION
           SELECT DebitAccountID, DebitDetail1ID FROM GL_Entry
           WHERE DebitDetail1ID IS NOT NULL AND CurrencyID = p_currencyID
-            AND `Date` BETWEEN MAKEDATE(YEAR(p_fromDate), 1) AND p_toDate
+            AND `Date` >= MAKEDATE(YEAR(p_fromDate), 1) AND `Date` < p_toDate + INTERVAL 1 DAY
           UNION
           SELECT CreditAccountID, CreditDetail1ID FROM GL_Entry
           WHERE CreditDetail1ID IS NOT NULL AND CurrencyID = p_currencyID
-            AND `Date` BETWEEN MAKEDATE(YEAR(p_fromDate), 1) AND p_toDate) k
+            AND `Date` >= MAKEDATE(YEAR(p_fromDate), 1) AND `Date` < p_toDate + INTERVAL 1 DAY) k
   ) o
   ORDER BY o.AccountID, o.Detail1ID //
 

@@ -54,7 +54,7 @@ CREATE FUNCTION StatementTurnover(p_debitID VARCHAR(20), p_creditID VARCHAR(20),
   RETURN COALESCE((SELECT SUM(ConvertedAmount) FROM GL_Entry
                    WHERE COALESCE(DebitAccountID, '') LIKE CONCAT(COALESCE(p_debitID, ''), '%')
                      AND COALESCE(CreditAccountID, '') LIKE CONCAT(COALESCE(p_creditID, ''), '%')
-                     AND `Date` BETWEEN p_from AND p_to), 0) //
+                     AND `Date` >= p_from AND `Date` < p_to + INTERVAL 1 DAY), 0) //
 -- The months of the period that an action code names: "@Month" 1, "@Quarter" 3, else a year.
 CREATE FUNCTION StatementMonths(p_action VARCHAR(50)) RETURNS INT
   DETERMINISTIC

@@ -56,6 +56,19 @@ Public Class ReportStatementTests
     End Sub
 
     <Fact>
+    Public Sub AVoucherOnTheLastDayWithATimeOfDayCountsInItsPeriod()
+        IncomeStatementBus.AddNew(New IncomeStatementEntity With {.ID = 1, .Name = "Revenue"})
+        Database.Execute("INSERT INTO IncomeStatementAccount (ID, DebitAccountID, CreditAccountID, Sign) VALUES (1, NULL, '511', 1)")
+        Database.Execute("INSERT INTO CashFlowStatement (ID, Name, DebitAccountID, CreditAccountID, Sign) VALUES (1, 'Receipts from sales', '11', '511', 1)")
+        Voucher("S3", #2/28/2031 10:30:00 AM#, 100, "1111", "5111")
+        OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = "S3b", .OtherTransID = "S3", .CurrencyID = "VND", .Amount = 50,
+                                   .ConvertedAmount = 50, .DebitAccount = "131", .DebitDetail1 = "K9", .CreditAccount = "5111"})
+        Assert.Equal("1=450", Figures(ReportBus.TableRpt_IncomeStatement_Month(#2/1/2031#, #2/28/2031#, "en"), "Amount"))
+        Assert.Equal("1=400", Figures(ReportBus.TableRpt_CashFlowStatement_Month(#2/1/2031#, #2/28/2031#, "en"), "Amount"))
+        Assert.Equal(50, CDbl(GlobalBus.GetTableBalanceObject("VND", #2/1/2031#, #2/28/2031#).Select("Detail1ID = 'K9'")(0)("Debit")))
+    End Sub
+
+    <Fact>
     Public Sub NotesAndTaxDeclarationsShowTheAmountsOfTheirYearOrMonth()
         FinancialInterpretationBus.AddNew(New FinancialInterpretationEntity With {.ID = 1, .GroupID = 1, .Name = "Cash"})
         FinancialInterpretationBus.AddNew(New FinancialInterpretationEntity With {.ID = 2, .GroupID = 1, .Name = "Bank"})
