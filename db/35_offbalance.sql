@@ -256,11 +256,13 @@ CREATE PROCEDURE spOffBalanceItemDetail_DeleteByOffBalanceItemID(p_OffBalanceIte
 CREATE PROCEDURE spOffBalanceItemDetail_GetSumDebitAmount(p_OffBalanceItemID VARCHAR(50), p_DebitAccount VARCHAR(20),
     p_DebitDetail1 VARCHAR(50), p_DebitDetail2 VARCHAR(50))
   SELECT COALESCE(SUM(Amount), 0) FROM OffBalanceItemDetail WHERE OffBalanceItemID = p_OffBalanceItemID
-  AND DebitAccount = p_DebitAccount AND DebitDetail1 <=> p_DebitDetail1 AND DebitDetail2 <=> p_DebitDetail2 //
+  AND DebitAccount = p_DebitAccount AND COALESCE(DebitDetail1, '') = COALESCE(p_DebitDetail1, '')
+  AND COALESCE(DebitDetail2, '') = COALESCE(p_DebitDetail2, '') //
 CREATE PROCEDURE spOffBalanceItemDetail_GetSumCreditAmount(p_OffBalanceItemID VARCHAR(50), p_CreditAccount VARCHAR(20),
     p_CreditDetail1 VARCHAR(50), p_CreditDetail2 VARCHAR(50))
   SELECT COALESCE(SUM(Amount), 0) FROM OffBalanceItemDetail WHERE OffBalanceItemID = p_OffBalanceItemID
-  AND CreditAccount = p_CreditAccount AND CreditDetail1 <=> p_CreditDetail1 AND CreditDetail2 <=> p_CreditDetail2 //
+  AND CreditAccount = p_CreditAccount AND COALESCE(CreditDetail1, '') = COALESCE(p_CreditDetail1, '')
+  AND COALESCE(CreditDetail2, '') = COALESCE(p_CreditDetail2, '') //
 -- The quantity of a product that an active item moves in its store.
 CREATE PROCEDURE maGetQuantityByOffBalanceItemID(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_offBalanceItemID VARCHAR(50))
   SELECT COALESCE(SUM(d.Quantity), 0) FROM OffBalanceItemDetail d JOIN OffBalanceItem h ON h.ID = d.OffBalanceItemID

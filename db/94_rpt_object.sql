@@ -55,7 +55,7 @@ BEGIN
         SELECT AccountID, IF(p_level >= 1, Detail1ID, NULL), IF(p_level = 2, Detail2ID, NULL) FROM BookEntry
         WHERE `Date` >= MAKEDATE(YEAR(p_from), 1) AND `Date` < p_to + INTERVAL 1 DAY
           AND (p_currencyID IS NULL OR CurrencyID = p_currencyID)
-          AND (p_level < 1 OR Detail1ID IS NOT NULL) AND (p_level < 2 OR Detail2ID IS NOT NULL)) k
+          AND (p_level < 1 OR Detail1ID <> '') AND (p_level < 2 OR Detail2ID <> '')) k
   WHERE k.AccountID IS NOT NULL
     AND (p_accounts IS NULL OR k.AccountID REGEXP CONCAT('^(', REPLACE(p_accounts, ',', '|'), ')'))
     AND (p_keys IS NULL OR FIND_IN_SET(CONCAT_WS('-', k.AccountID, k.Detail1ID, k.Detail2ID), p_keys) > 0)

@@ -111,6 +111,7 @@ Public Class OffBalanceTests
         Assert.Equal("B1a,B1b", IDs(OffBalanceItemDetailBus.ListByOffBalanceItemID("B1")))
         Assert.Equal(6000000.0, OffBalanceItemDetailBus.GetSumDebitAmount("B1", "002", Nothing, Nothing))
         Assert.Equal(0.0, OffBalanceItemDetailBus.GetSumDebitAmount("B1", "002", "K1", Nothing))
+        Assert.Equal(6000000.0, OffBalanceItemDetailBus.GetSumDebitAmount("B1", "002", "", ""))
         Assert.Equal(2000000.0, OffBalanceItemDetailBus.GetSumCreditAmount("B3", "002", Nothing, Nothing))
         OffBalanceItemDetailBus.Update(New OffBalanceItemDetailEntity With {.ID = "B1b", .OffBalanceItemID = "B1", .ProductID = "OBG1",
                                        .Quantity = 10, .Amount = 500000, .DebitAccount = "002"})

@@ -73,6 +73,15 @@ Public Class ReportDebtTests
     End Sub
 
     <Fact>
+    Public Sub AnEmptyObjectIsNoObject()
+        Voucher("V7", #2/15/2037#, "VND", 40, 40, "1111", "", "", "711", "", "")
+        Assert.Equal("131-K1 131-K2 131-K2 331-K1 341-B1", String.Join(" ", ReportBus.TableRpt_Detail1Book_AccDt1_All(
+            #2/1/2037#, #2/28/2037#, Nothing, "en").Rows.Cast(Of DataRow)().Select(Function(r) r("AccountID") & "-" & r("Detail1ID"))))
+        Assert.Equal("B1:0 K1:1500 K2:0", Figures(ReportBus.TableRpt_SummaryBook_Detail_Dt1_All(#2/1/2037#, #2/28/2037#, Nothing, "en"),
+                                                  "OpeningDebit", "Detail1ID"))
+    End Sub
+
+    <Fact>
     Public Sub OverdueDebtsLayTheBalanceOnTheLatestDebitsAndPaymentBooksPickTheirCurrency()
         Dim overdue As DataTable = ReportBus.TableRpt_OverdueDebt_Some(#2/28/2037#, "131", Nothing)
         Assert.Equal("K1:700 K1:500 K2:200 K2:2400", Figures(overdue, "Outstanding", "Detail1ID"))
