@@ -131,7 +131,8 @@ CREATE PROCEDURE SELECT_Report_AccountDetailBook(p_FromDateHome DATE, p_ToDateHo
 -- Each account (with those under it; only the top accounts unless p_SubAccount) that has a
 -- figure: its balance at the start, its debit and credit in the period and its balance at the
 -- end, converted, each balance on its side. With p_DebtBalance an account kept by Detail1
--- objects shows on each side the balances of its objects on that side. With p_Accumulate the
+-- objects shows on each side the balances of its objects on that side, and what no object holds
+-- on its own side. With p_Accumulate the
 -- debit and credit from the start of the year to the end of the period come too.
 CREATE PROCEDURE SELECT_Report_TrialBalance(p_ActionOnRecord VARCHAR(50), p_FromDateHome DATE, p_ToDateHome DATE,
     p_DebtBalance BOOLEAN, p_Accumulate BOOLEAN, p_SubAccount BOOLEAN)
@@ -145,6 +146,10 @@ BEGIN
     FROM (SELECT AccountID, Detail1ID FROM AccDt1Balance WHERE p_DebtBalance AND Year = y
           UNION SELECT AccountID, Detail1ID FROM BookEntry
           WHERE p_DebtBalance AND Detail1ID <> '' AND `Date` >= MAKEDATE(y, 1) AND `Date` < p_ToDateHome + INTERVAL 1 DAY) k;
+  INSERT INTO TrialObject
+    SELECT AccountID, '', ObjectBalance(AccountID, NULL, NULL, NULL, TRUE, y, p_FromDateHome) - SUM(Opening),
+           ObjectBalance(AccountID, NULL, NULL, NULL, TRUE, y, p_ToDateHome + INTERVAL 1 DAY) - SUM(Closing)
+    FROM TrialObject GROUP BY AccountID;
   SELECT * FROM (
     SELECT a.ID AS AccountID, a.Name,
            IF(o.AccountID IS NULL, GREATEST(t.Opening, 0), o.OpeningDebit) AS OpeningDebit,

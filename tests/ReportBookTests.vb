@@ -93,6 +93,13 @@ Public Class ReportBookTests
     End Sub
 
     <Fact>
+    Public Sub TrialBalanceByObjectKeepsWhatNoObjectHoldsInTheAccount()
+        Voucher("V5", #2/26/2033#, "VND", 70, 70, "1121", Nothing, "511", Nothing)
+        Dim bank As DataRow = ReportBus.TableRpt_TrialBalance(#2/1/2033#, #2/28/2033#, "en", True, False, False).Select("AccountID = '112'")(0)
+        Assert.Equal("0/770/0/770", String.Join("/", bank("OpeningDebit"), bank("Debit"), bank("Credit"), bank("ClosingDebit")))
+    End Sub
+
+    <Fact>
     Public Sub PrintoutsShowTheVoucherWithItsLinesAndTotals()
         ConfigBus.AddNew(New ConfigEntity With {.Name = "CompanyName", .Value = "Acme"})
         Dim header As DataTable = ReportBus.TableRpt_CompanyInfo(#3/1/2033#, #2/1/2033#, #2/28/2033#)
