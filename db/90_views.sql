@@ -32,16 +32,21 @@ SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
 FROM InnerImExportDetail d JOIN InnerImExport h ON h.ID = d.InnerImExportID WHERE h.Status = 1
 UNION ALL
 -- Cash, bank and general vouchers post while active (Status 1): each line's amount, and its VAT
--- from the line's credit account to its tax account.
+-- from the line's credit account to its tax account, or on the vouchers that take money in
+-- (the receipt and credit note kinds of OtherTransKind) from its tax account to its debit account.
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
        d.DebitAccount, d.DebitDetail1, d.DebitDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
        d.CurrencyID, d.Amount, d.ConvertedAmount
 FROM OtherTransDetail d JOIN OtherTrans h ON h.ID = d.OtherTransID WHERE h.Status = 1
 UNION ALL
 SELECT h.`Date`, h.Number, COALESCE(d.Description, h.Description),
-       d.TaxAccount, d.TaxDetail1, d.TaxDetail2, d.CreditAccount, d.CreditDetail1, d.CreditDetail2,
+       IF(k.Kind IS NULL, d.TaxAccount, d.DebitAccount), IF(k.Kind IS NULL, d.TaxDetail1, d.DebitDetail1),
+       IF(k.Kind IS NULL, d.TaxDetail2, d.DebitDetail2), IF(k.Kind IS NULL, d.CreditAccount, d.TaxAccount),
+       IF(k.Kind IS NULL, d.CreditDetail1, d.TaxDetail1), IF(k.Kind IS NULL, d.CreditDetail2, d.TaxDetail2),
        d.CurrencyID, d.TaxAmount, d.TaxConvertedAmount
-FROM OtherTransDetail d JOIN OtherTrans h ON h.ID = d.OtherTransID WHERE h.Status = 1 AND d.TaxAmount <> 0
+FROM OtherTransDetail d JOIN OtherTrans h ON h.ID = d.OtherTransID
+LEFT JOIN OtherTransKind k ON k.TransTypeID = h.TransTypeID AND k.Kind IN ('Receipt', 'CreditNote')
+WHERE h.Status = 1 AND d.TaxAmount <> 0
 UNION ALL
 -- Purchases post while active: each line into stock (or to a cost) and its tax, both owed to the
 -- vendor; each cost into stock and its tax, owed; each import tax as it stands.

@@ -117,7 +117,7 @@ Public Class BalanceTests
 
     <Fact>
     Public Sub BalanceAtADateTakesTheActiveVoucherPostings()
-        OtherTransBus.AddNew(New OtherTransEntity With {.ID = "X1", .TransTypeID = 1, .Number = "0001/0325", .[Date] = #3/10/2025#})
+        OtherTransBus.AddNew(New OtherTransEntity With {.ID = "X1", .TransTypeID = 9, .Number = "0001/0325", .[Date] = #3/10/2025#})
         OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = "X1a", .OtherTransID = "X1", .CurrencyID = "USD", .Amount = 20,
                                    .ConvertedAmount = 460000, .DebitAccount = "131", .DebitDetail1 = "C01", .CreditAccount = "511",
                                    .TaxAccount = "1331", .TaxAmount = 2, .TaxConvertedAmount = 46000})

@@ -146,4 +146,13 @@ Public Class OtherTransTests
         Assert.Equal(1, OtherTransVatInvoiceBus.GetListArr().Count)
         Assert.Equal("OtherTransVatInvoice", OtherTransVatInvoiceBus.GetListTable().TableName)
     End Sub
+
+    <Fact>
+    Public Sub VatOnAReceiptPostsFromTheTaxAccountToTheLinesDebitAccount()
+        OtherTransBus.AddNew(New OtherTransEntity With {.ID = "R9", .TransTypeID = 1, .Number = "0001/0639", .[Date] = #6/10/2039#})
+        OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = "R9a", .OtherTransID = "R9", .Amount = 1000000, .ConvertedAmount = 1000000,
+                                   .DebitAccount = "1111", .CreditAccount = "5113", .TaxAccount = "33311", .TaxAmount = 100000, .TaxConvertedAmount = 100000})
+        Assert.Equal("1100000.00/-1000000.00/-100000.00", String.Join("/", {"1111", "5113", "33311"}.Select(
+            Function(a) GlobalBus.getBalanceObjectByString(a, Nothing, Nothing, Nothing, #6/30/2039#))))
+    End Sub
 End Class
