@@ -324,22 +324,7 @@ CREATE VIEW InnerImExportView AS
   SELECT h.*, (SELECT COALESCE(SUM(d.Amount), 0) FROM InnerImExportDetail d WHERE d.InnerImExportID = h.ID) AS TotalAmount
   FROM InnerImExport h;
 
--- Every stock movement of an active voucher, one row per line and store: Kind and VoucherID
--- name the voucher, RefID the voucher it returns against. The purchases, sales and returns add
--- their lines here with UNION ALL (Kinds 'Import', 'Export', 'SaleReturn', 'ExportReturn',
--- 'ExportConsignment').
-CREATE VIEW StockMove AS
-  SELECT 'StockTransfer' AS Kind, h.ID AS VoucherID, CAST(NULL AS CHAR(50)) AS RefID, h.Date, h.FromStoreID AS StoreID, d.ProductID,
-         0e0 AS QtyIn, 0e0 AS AmtIn, d.Quantity AS QtyOut, d.ConvertedAmount AS AmtOut
-  FROM StockTransfer h JOIN StockTransferDetail d ON d.StockTransferID = h.ID WHERE h.Status = 1
-  UNION ALL
-  SELECT 'StockTransfer', h.ID, NULL, h.Date, h.ToStoreID, d.ProductID, d.Quantity, d.ConvertedAmount, 0, 0
-  FROM StockTransfer h JOIN StockTransferDetail d ON d.StockTransferID = h.ID WHERE h.Status = 1
-  UNION ALL
-  SELECT 'InnerImExport', h.ID, NULL, h.Date, h.StoreID, d.ProductID,
-         IF(t.IsImport, d.Quantity, 0), IF(t.IsImport, d.ConvertedAmount, 0), IF(t.IsImport, 0, d.Quantity), IF(t.IsImport, 0, d.ConvertedAmount)
-  FROM InnerImExport h JOIN InnerImExportDetail d ON d.InnerImExportID = h.ID
-  JOIN InnerImExportType t ON t.ID = h.InnerImExTypeID WHERE h.Status = 1;
+-- StockMove, every stock movement of an active voucher, is defined in db/50_trade.sql.
 
 DELIMITER //
 -- Products. OutsideTrack marks the products whose stock is not tracked.

@@ -346,7 +346,10 @@ CREATE VIEW SaleReturnView AS
   SELECT h.*, (SELECT COALESCE(SUM(d.Amount + d.TaxAmount), 0) FROM SaleReturnDetail d WHERE d.SaleReturnID = h.ID) AS TotalAmount
   FROM Table_Sys_SaleReturn h;
 
--- StockMove (db/40_stock.sql) with the lines of the active purchases, sales and sale returns.
+-- Every stock movement of an active voucher, one row per line and store: Kind ('StockTransfer',
+-- 'InnerImExport', 'Import', 'Export', 'SaleReturn', 'ExportReturn', 'ExportConsignment') and
+-- VoucherID name the voucher, RefID the voucher it returns against. The procedures of
+-- db/40_stock.sql read it.
 CREATE OR REPLACE VIEW StockMove AS
   SELECT 'StockTransfer' AS Kind, h.ID AS VoucherID, CAST(NULL AS CHAR(50)) AS RefID, h.Date, h.FromStoreID AS StoreID, d.ProductID,
          0e0 AS QtyIn, 0e0 AS AmtIn, d.Quantity AS QtyOut, d.ConvertedAmount AS AmtOut
