@@ -187,6 +187,7 @@ DROP PROCEDURE IF EXISTS maGetSumQuantityExportReturn;
 DROP PROCEDURE IF EXISTS maGetSumquantityConsignment;
 DROP PROCEDURE IF EXISTS maspGetAvgPriceByTime;
 DROP PROCEDURE IF EXISTS maGetAvgPriceByMonth;
+DROP PROCEDURE IF EXISTS BookStockOfMonth;
 DROP PROCEDURE IF EXISTS AvgPriceOfMonth;
 DROP PROCEDURE IF EXISTS maspGetListStoreHasDataByTime;
 DROP PROCEDURE IF EXISTS maspGetListProductHasDataByStoreID_Time;
@@ -872,22 +873,35 @@ CREATE PROCEDURE maspGetAvgPriceByTime(p_productID VARCHAR(50), p_storeID VARCHA
     UNION ALL
     SELECT QtyIn, AmtIn FROM StockMove WHERE StoreID = p_storeID AND ProductID = p_productID
     AND Date >= MAKEDATE(YEAR(p_toDate), 1) AND Date < DATE(p_toDate) + INTERVAL 1 DAY) q //
+-- The book stock of every store and product at the end of the month p_month (0: the year's
+-- opening): the opening of the year plus what StockMove moves up to then, into the temporary
+-- table BookStock.
+CREATE PROCEDURE BookStockOfMonth(p_month INT, p_year INT)
+BEGIN
+  DROP TEMPORARY TABLE IF EXISTS BookStock;
+  CREATE TEMPORARY TABLE BookStock AS
+    SELECT q.StoreID, q.ProductID, SUM(q.Quantity) AS Quantity, SUM(q.Amount) AS Amount FROM (
+      SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
+      UNION ALL
+      SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
+      WHERE Date >= MAKEDATE(p_year, 1) AND Date < MAKEDATE(p_year, 1) + INTERVAL p_month MONTH) q
+    GROUP BY q.StoreID, q.ProductID;
+END //
 -- By month, for each store and product: (value at the month's start + value received in the
 -- month) / (quantity at the start + quantity received), into the temporary table AvgPrice.
 CREATE PROCEDURE AvgPriceOfMonth(p_month INT, p_year INT)
 BEGIN
   DECLARE v_start DATE DEFAULT MAKEDATE(p_year, 1) + INTERVAL (p_month - 1) MONTH;
+  CALL BookStockOfMonth(p_month - 1, p_year);
   DROP TEMPORARY TABLE IF EXISTS AvgPrice;
   CREATE TEMPORARY TABLE AvgPrice AS
     SELECT q.StoreID, q.ProductID, SUM(q.Amount) / NULLIF(SUM(q.Quantity), 0) AS Price FROM (
-      SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
-      UNION ALL
-      SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
-      WHERE Date >= MAKEDATE(p_year, 1) AND Date < v_start
+      SELECT StoreID, ProductID, Quantity, Amount FROM BookStock
       UNION ALL
       SELECT StoreID, ProductID, QtyIn, AmtIn FROM StockMove
       WHERE Date >= v_start AND Date < v_start + INTERVAL 1 MONTH) q
     GROUP BY q.StoreID, q.ProductID;
+  DROP TEMPORARY TABLE BookStock;
 END //
 CREATE PROCEDURE maGetAvgPriceByMonth(p_productID VARCHAR(50), p_storeID VARCHAR(50), p_month INT, p_year INT)
 BEGIN
@@ -910,11 +924,10 @@ CREATE PROCEDURE maspGetListProductHasDataByStoreID_Time(p_storeID VARCHAR(50), 
   ORDER BY p.ID //
 -- The book stock of every store and product at the end of the month, for the stock count.
 CREATE PROCEDURE maspGetProductListToAdjustInventory(p_month INT, p_year INT)
-  SELECT q.StoreID, q.ProductID, p.Name AS ProductName, SUM(q.Quantity) AS Quantity, SUM(q.Amount) AS Amount FROM (
-    SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
-    UNION ALL
-    SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
-    WHERE Date >= MAKEDATE(p_year, 1) AND Date < MAKEDATE(p_year, 1) + INTERVAL p_month MONTH) q
-  LEFT JOIN Product p ON p.ID = q.ProductID
-  GROUP BY q.StoreID, q.ProductID, p.Name ORDER BY q.StoreID, q.ProductID //
+BEGIN
+  CALL BookStockOfMonth(p_month, p_year);
+  SELECT b.StoreID, b.ProductID, p.Name AS ProductName, b.Quantity, b.Amount FROM BookStock b
+  LEFT JOIN Product p ON p.ID = b.ProductID ORDER BY b.StoreID, b.ProductID;
+  DROP TEMPORARY TABLE BookStock;
+END //
 DELIMITER ;

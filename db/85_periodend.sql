@@ -209,17 +209,15 @@ END //
 -- The balances at the end of the year become the opening balances of the next, in place of
 -- those it had: by account (AccBalance), by account and Detail1 (AccDt1Balance) and by account,
 -- Detail1 and Detail2 (AccDt1Dt2Balance), each per currency; and each store's and product's
--- stock, its opening of the year plus what StockMove moves in it (Inventories).
+-- book stock at the year's end (Inventories).
 CREATE PROCEDURE maspUpdateBalanceToNextYear(p_year INT)
 BEGIN
+  CALL BookStockOfMonth(12, p_year);
   DELETE FROM Inventories WHERE Year = p_year + 1;
   INSERT INTO Inventories (StoreID, ProductID, Year, Quantity, Amount)
-  SELECT q.StoreID, q.ProductID, p_year + 1, SUM(q.Quantity), SUM(q.Amount) FROM (
-    SELECT StoreID, ProductID, Quantity, Amount FROM Inventories WHERE Year = p_year
-    UNION ALL
-    SELECT StoreID, ProductID, QtyIn - QtyOut, AmtIn - AmtOut FROM StockMove
-    WHERE YEAR(Date) = p_year AND StoreID IS NOT NULL AND ProductID IS NOT NULL) q
-  GROUP BY q.StoreID, q.ProductID HAVING SUM(q.Quantity) <> 0 OR SUM(q.Amount) <> 0;
+  SELECT StoreID, ProductID, p_year + 1, Quantity, Amount FROM BookStock
+  WHERE StoreID IS NOT NULL AND ProductID IS NOT NULL AND (Quantity <> 0 OR Amount <> 0);
+  DROP TEMPORARY TABLE BookStock;
   DELETE FROM AccBalance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Balance WHERE Year = p_year + 1;
   DELETE FROM AccDt1Dt2Balance WHERE Year = p_year + 1;
