@@ -1,4 +1,4 @@
--- Users, their authorities on menu items, and the branches they may work in.
+-- Users, their authorities on menu items, the rights, and the branches they may work in.
 DROP TABLE IF EXISTS AppUser;
 CREATE TABLE AppUser (
   userID VARCHAR(50) NOT NULL PRIMARY KEY,
@@ -12,6 +12,13 @@ CREATE TABLE Authorities (
   itemID VARCHAR(50) NOT NULL,
   RightValue INT NOT NULL DEFAULT 0,
   PRIMARY KEY (userID, itemID)
+);
+
+-- The rights, by value; an authority's RightValue is one of them. RightBus.ListData reads it
+-- through the SQL Server stand-in (stubs/SqlServer).
+DROP TABLE IF EXISTS Table_Sys_Right;
+CREATE TABLE Table_Sys_Right (
+  Value INT NOT NULL PRIMARY KEY
 );
 
 DROP TABLE IF EXISTS User_Branch;
