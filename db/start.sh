@@ -1,6 +1,8 @@
 #!/usr/bin/env bash
 # Starts the MariaDB server that stands in for SQL Server, when it is not running, and loads the
-# database: its user, then every db/*.sql in name order. Safe to run again.
+# database: its user, then every db/*.sql in name order. Then starts the SQL Server stand-in
+# (stubs/SqlServer, built when missing) on 127.0.0.1:1433 when nothing listens there, for
+# RightDataAccess. Safe to run again.
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 data="$here/data"
@@ -32,3 +34,14 @@ for f in "$here"/*.sql; do
   client accounting < "$f"
 done
 echo "MariaDB ready on 127.0.0.1:$port, database accounting"
+
+listening() { (exec 3<>/dev/tcp/127.0.0.1/1433) 2>/dev/null; }
+if ! listening; then
+  stub="$here/../stubs/SqlServer"
+  exe="$stub/bin/Debug/net48/SqlServer.exe"
+  [ -f "$exe" ] || dotnet build "$stub" --nologo -v q
+  nohup mono "$exe" "Server=127.0.0.1;Port=$port" >"$data/sqlserver.log" 2>&1 &
+  for _ in $(seq 30); do listening && break; sleep 1; done
+  listening || { cat "$data/sqlserver.log" >&2; exit 1; }
+fi
+echo "SQL Server stand-in ready on 127.0.0.1:1433"
