@@ -1,6 +1,6 @@
 ''' <summary>
-''' Runs the SQL that RightBus gives on SQL Server, the only server that can give a SqlDataReader.
-''' No SQL Server runs here, so this fails to connect.
+''' Runs the SQL that RightBus gives on SQL Server, the only server that can give a SqlDataReader:
+''' here the stand-in for it (stubs/SqlServer) that db/start.sh starts.
 ''' </summary>
 Public Class RightDataAccess
     Public Shared Function GetDataReader(ByVal sql As String, ByVal entity As RightEntity) As SqlClient.SqlDataReader
