@@ -135,56 +135,60 @@ Module Program
         Return CType(reply.BaseStream, MemoryStream).ToArray()
     End Function
 
-    ' Runs the batch's text (after ALL_HEADERS) and answers each result set with COLMETADATA,
-    ' a ROW a row and DONE with its row count.
+    ' Runs the batch's text (after ALL_HEADERS) and answers each result set, then DONE with the
+    ' rows the batch changed.
     Private Function RunBatch(ByVal db As MySqlConnection, ByVal batch() As Byte) As Byte()
         Dim headers As Integer = BitConverter.ToInt32(batch, 0)
         Dim sql As String = Encoding.Unicode.GetString(batch, headers, batch.Length - headers)
         Dim reply As New BinaryWriter(New MemoryStream())
         Using cmd As New MySqlCommand(sql, db), reader As MySqlDataReader = cmd.ExecuteReader()
             Do
-                If reader.FieldCount > 0 Then
-                    Dim isInt(reader.FieldCount - 1) As Boolean
-                    reply.Write(CByte(&H81))
-                    reply.Write(CUShort(reader.FieldCount))
-                    For i As Integer = 0 To reader.FieldCount - 1
-                        Dim t As Type = reader.GetFieldType(i)
-                        isInt(i) = t Is GetType(Integer) OrElse t Is GetType(Short) OrElse t Is GetType(UShort) OrElse t Is GetType(Byte) OrElse t Is GetType(SByte)
-                        reply.Write(0UI)
-                        reply.Write(CUShort(1))
-                        If isInt(i) Then
-                            reply.Write(New Byte() {&H26, 4})
-                        Else
-                            reply.Write(New Byte() {&HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34})
-                        End If
-                        Dim name() As Byte = Encoding.Unicode.GetBytes(reader.GetName(i))
-                        reply.Write(CByte(name.Length \ 2))
-                        reply.Write(name)
-                    Next
-                    Dim rows As Long = 0
-                    While reader.Read()
-                        reply.Write(CByte(&HD1))
-                        For i As Integer = 0 To reader.FieldCount - 1
-                            If reader.IsDBNull(i) Then
-                                If isInt(i) Then reply.Write(CByte(0)) Else reply.Write(UShort.MaxValue)
-                            ElseIf isInt(i) Then
-                                reply.Write(CByte(4))
-                                reply.Write(Convert.ToInt32(reader.GetValue(i)))
-                            Else
-                                Dim text() As Byte = Encoding.Unicode.GetBytes(Convert.ToString(reader.GetValue(i), CultureInfo.InvariantCulture))
-                                reply.Write(CUShort(text.Length))
-                                reply.Write(text)
-                            End If
-                        Next
-                        rows += 1
-                    End While
-                    WriteDone(reply, &H11, &HC1, rows)
-                End If
+                If reader.FieldCount > 0 Then WriteResult(reply, reader)
             Loop While reader.NextResult()
             WriteDone(reply, If(reader.RecordsAffected >= 0, &H10, 0), 0, Math.Max(reader.RecordsAffected, 0))
         End Using
         Return CType(reply.BaseStream, MemoryStream).ToArray()
     End Function
+
+    ' One result set: COLMETADATA (integer columns as int, the others as nvarchar), a ROW a row
+    ' and DONE with its row count.
+    Private Sub WriteResult(ByVal reply As BinaryWriter, ByVal reader As MySqlDataReader)
+        Dim isInt(reader.FieldCount - 1) As Boolean
+        reply.Write(CByte(&H81))
+        reply.Write(CUShort(reader.FieldCount))
+        For i As Integer = 0 To reader.FieldCount - 1
+            Dim t As Type = reader.GetFieldType(i)
+            isInt(i) = t Is GetType(Integer) OrElse t Is GetType(Short) OrElse t Is GetType(UShort) OrElse t Is GetType(Byte) OrElse t Is GetType(SByte)
+            reply.Write(0UI)
+            reply.Write(CUShort(1))
+            If isInt(i) Then
+                reply.Write(New Byte() {&H26, 4})
+            Else
+                reply.Write(New Byte() {&HE7, &H40, &H1F, 9, 4, &HD0, 0, &H34})
+            End If
+            Dim name() As Byte = Encoding.Unicode.GetBytes(reader.GetName(i))
+            reply.Write(CByte(name.Length \ 2))
+            reply.Write(name)
+        Next
+        Dim rows As Long = 0
+        While reader.Read()
+            reply.Write(CByte(&HD1))
+            For i As Integer = 0 To reader.FieldCount - 1
+                If reader.IsDBNull(i) Then
+                    If isInt(i) Then reply.Write(CByte(0)) Else reply.Write(UShort.MaxValue)
+                ElseIf isInt(i) Then
+                    reply.Write(CByte(4))
+                    reply.Write(Convert.ToInt32(reader.GetValue(i)))
+                Else
+                    Dim text() As Byte = Encoding.Unicode.GetBytes(Convert.ToString(reader.GetValue(i), CultureInfo.InvariantCulture))
+                    reply.Write(CUShort(text.Length))
+                    reply.Write(text)
+                End If
+            Next
+            rows += 1
+        End While
+        WriteDone(reply, &H11, &HC1, rows)
+    End Sub
 
     ' DONE: status (&H10 a count is given, &H1 more results follow), command (&HC1 a SELECT's,
     ' whose count is no change), row count.
