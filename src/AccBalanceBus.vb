@@ -2,12 +2,11 @@ Imports DataAccessTier
 Imports EntityTier
 Public Class AccBalanceBus
     '================Declare new object==================================
-    Private Shared obj As AccBalanceEntity
+    <ThreadStatic()> Private Shared obj As AccBalanceEntity
     ''' <summary>
-    ''' Shared by every call in the class and overwritten on each one; it only holds the last action
-    ''' name used.
+    ''' One per thread, overwritten by each call on it; it only holds the last action name used.
     ''' </summary>
-    Shared msp As String = String.Empty
+    <ThreadStatic()> Shared msp As String = String.Empty
 #Region "Tabblestore function return IList<> and DataSet"
 
     Public Shared Function GetListArr() As ArrayList
@@ -147,12 +146,11 @@ Public Class AccBalanceBus
 End Class
 Public Class AccDt1BalanceBus
     '================Declare new object==================================
-    Private Shared obj As AccDt1BalanceEntity
+    <ThreadStatic()> Private Shared obj As AccDt1BalanceEntity
     ''' <summary>
-    ''' Shared by every call in the class and overwritten on each one; it only holds the last action
-    ''' name used.
+    ''' One per thread, overwritten by each call on it; it only holds the last action name used.
     ''' </summary>
-    Shared msp As String = String.Empty
+    <ThreadStatic()> Shared msp As String = String.Empty
 #Region "Tabblestore function return IList<> and DataSet"
 
     Public Shared Function GetListArr() As ArrayList

@@ -8,8 +8,8 @@ Imports EntityTier
 Public Class AccDt1Dt2BalanceBus
 
 #Region "Variables"
-    Private Shared obj As AccDt1Dt2BalanceEntity
-    Private Shared str As String = String.Empty
+    <ThreadStatic()> Private Shared obj As AccDt1Dt2BalanceEntity
+    <ThreadStatic()> Private Shared str As String = String.Empty
 #End Region
  
 

@@ -6,8 +6,8 @@ Imports EntityTier, DataAccessTier
 Public Class AccountBus
    
 #Region "Declare Variables"
-    Shared _strKey As String = String.Empty
-    Shared __AccountEntity As AccountEntity
+    <ThreadStatic()> Shared _strKey As String = String.Empty
+    <ThreadStatic()> Shared __AccountEntity As AccountEntity
 #End Region
 
 #Region "Get Methods"

@@ -6,8 +6,8 @@ Imports System.Data.SqlClient
 ''' procedure through ApportionToolDataAccess.
 ''' </summary>
 Public Class ApportionToolBus
-    Private Shared _objEntity As ApportionToolEntity
-    Private Shared sprocName As String = String.Empty
+    <ThreadStatic()> Private Shared _objEntity As ApportionToolEntity
+    <ThreadStatic()> Private Shared sprocName As String = String.Empty
 
 #Region "Basic Operations"
 

@@ -5,8 +5,8 @@ Imports System.Data.SqlClient
 ''' Same operations as ApportionToolBus, for apportionment types, through ApportionTypeDataAccess.
 ''' </summary>
 Public Class ApportionTypeBus
-    Private Shared _objEntity As ApportionTypeEntity
-    Private Shared sprocName As String = String.Empty
+    <ThreadStatic()> Private Shared _objEntity As ApportionTypeEntity
+    <ThreadStatic()> Private Shared sprocName As String = String.Empty
 
 #Region "Basic Operations"
 

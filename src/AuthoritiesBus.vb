@@ -4,8 +4,8 @@ Imports EntityTier
 ''' Business operations for per-user permission rows, keyed by user ID and item ID.
 ''' </summary>
 Public Class AuthoritiesBus
-    Private Shared _objEntity As AuthoritiesEntity
-    Private Shared sprocName As String = String.Empty
+    <ThreadStatic()> Private Shared _objEntity As AuthoritiesEntity
+    <ThreadStatic()> Private Shared sprocName As String = String.Empty
 
 #Region "Basic Oprators"
 

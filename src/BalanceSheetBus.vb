@@ -5,8 +5,8 @@ Imports System.Data.SqlClient
 ''' Business operations for balance-sheet lines, keyed by an Integer ID.
 ''' </summary>
 Public Class BalanceSheetBus
-    Private Shared _objEntity As BalanceSheetEntity
-    Private Shared sprocName As String = String.Empty
+    <ThreadStatic()> Private Shared _objEntity As BalanceSheetEntity
+    <ThreadStatic()> Private Shared sprocName As String = String.Empty
 
 #Region "Basic Operations"
 

@@ -8,8 +8,8 @@ Imports System.Data.SqlClient
 ''' Static access to bill-of-materials rows, keyed by the pair productID and product2ID.
 ''' </summary>
 Public Class BomBus
-    Private Shared mEntity As BomEntity
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Private Shared mEntity As BomEntity
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Get List  "
     Public Shared Function GetListArr() As ArrayList

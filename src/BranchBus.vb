@@ -8,8 +8,8 @@ Imports System.Data.SqlClient
 ''' Static access to branch rows, keyed by the string ID.
 ''' </summary>
 Public Class BranchBus
-    Private Shared mEntity As BranchEntity
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Private Shared mEntity As BranchEntity
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Get List  "
     Public Shared Function GetListArr() As ArrayList

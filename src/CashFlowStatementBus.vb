@@ -8,8 +8,8 @@ Imports System.Data.SqlClient
 ''' Static access to cash flow statement lines, keyed by an integer ID.
 ''' </summary>
 Public Class CashFlowStatementBus
-    Private Shared mEntity As CashFlowStatementEntity
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Private Shared mEntity As CashFlowStatementEntity
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Get List  "
     Public Shared Function GetListArr() As ArrayList

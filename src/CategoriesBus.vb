@@ -8,8 +8,8 @@ Imports System.Data.SqlClient
 ''' Static access to category rows, keyed by the string ID.
 ''' </summary>
 Public Class CategoriesBus
-    Private Shared mEntity As CategoriesEntity
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Private Shared mEntity As CategoriesEntity
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Get List  "
     Public Shared Function GetListArr() As ArrayList

@@ -10,7 +10,7 @@ Imports System.Data.SqlClient
 ''' </summary>
 Public Class CheckKeepBussinessAccountBus
 
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Search  "
     Public Shared Function SearchAll() As DataTable

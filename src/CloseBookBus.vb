@@ -8,8 +8,8 @@ Imports System.Data.SqlClient
 ''' Static access to period closings, keyed by month and year.
 ''' </summary>
 Public Class CloseBookBus
-    Private Shared mEntity As CloseBookEntity
-    Shared mStrSQL As String = String.Empty
+    <ThreadStatic()> Private Shared mEntity As CloseBookEntity
+    <ThreadStatic()> Shared mStrSQL As String = String.Empty
 
 #Region "  Get List  "
     Public Shared Function GetListArr() As ArrayList

@@ -3,12 +3,12 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 ''' <summary>
-''' Every member is Shared, and the da and sql fields are shared by all callers. Each method sets
+''' Every member is Shared; each thread has its own da and sql fields. Each method sets
 ''' sql itself before it calls the data layer.
 ''' </summary>
 Public Class CloseEntriesBus
-    Private Shared da As CloseEntriesEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As CloseEntriesEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[CloseEntries_GetAll]"

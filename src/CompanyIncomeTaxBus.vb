@@ -3,11 +3,11 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 ''' <summary>
-''' Every member is Shared, and the da and sql fields are shared by all callers.
+''' Every member is Shared; each thread has its own da and sql fields.
 ''' </summary>
 Public Class CompanyIncomeTaxBus
-    Private Shared da As CompanyIncomeTaxEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As CompanyIncomeTaxEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[CompanyIncomeTax_GetAll]"

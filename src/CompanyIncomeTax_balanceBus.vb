@@ -7,8 +7,8 @@ Imports System.Collections
 ''' take a year.
 ''' </summary>
 Public Class CompanyIncomeTax_balanceBus
-    Private Shared da As CompanyIncomeTax_balanceEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As CompanyIncomeTax_balanceEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[CompanyIncomeTax_balance_GetAll]"

@@ -3,8 +3,8 @@ Imports DataAccessTier
 Imports System
 Imports System.Collections
 Public Class ConfigBus
-    Private Shared da As ConfigEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As ConfigEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[Config_GetAll]"

@@ -4,8 +4,8 @@ Imports System
 Imports System.Collections
 
 Public Class ControlTextBus
-    Private Shared sql As String
-    Private Shared da As ControlTextEntity
+    <ThreadStatic()> Private Shared sql As String
+    <ThreadStatic()> Private Shared da As ControlTextEntity
 
     Public Shared Function GetListArr() As ArrayList
         sql = "ControlText_GetAll"

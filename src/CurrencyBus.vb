@@ -3,8 +3,8 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 Public Class CurrencyBus
-    Private Shared da As CurrencyEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As CurrencyEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[Status_GetAll]"

@@ -3,8 +3,8 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 Public Class CustomerTypeBus
-    Private Shared da As CustomerTypeEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared da As CustomerTypeEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         sql = "[CustomerType_GetAll]"

@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class DE_balanceBus
 
-    Private Shared keyItem As DE_balanceEntity
-    Private Shared sqlAction As String = String.Empty
+    <ThreadStatic()> Private Shared keyItem As DE_balanceEntity
+    <ThreadStatic()> Private Shared sqlAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim res As New ArrayList

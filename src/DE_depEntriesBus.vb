@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class DE_depEntriesBus
 
-    Private Shared keyItem As DE_depEntriesEntity
-    Private Shared sqlAction As String = String.Empty
+    <ThreadStatic()> Private Shared keyItem As DE_depEntriesEntity
+    <ThreadStatic()> Private Shared sqlAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim res As New ArrayList

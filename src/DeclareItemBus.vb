@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class DeclareItemBus
 
-    Private Shared keyItem As DeclareItemEntity
-    Private Shared sqlAction As String = String.Empty
+    <ThreadStatic()> Private Shared keyItem As DeclareItemEntity
+    <ThreadStatic()> Private Shared sqlAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim res As New ArrayList

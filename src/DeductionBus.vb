@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class DeductionBus
 
-    Private Shared keyItem As DeductionEntity
-    Private Shared sqlAction As String = String.Empty
+    <ThreadStatic()> Private Shared keyItem As DeductionEntity
+    <ThreadStatic()> Private Shared sqlAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim res As New ArrayList

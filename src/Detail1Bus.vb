@@ -10,15 +10,15 @@ Public Class Detail1Bus
 #Region "Private member vars"
 
     ''' <summary>
-    ''' Shared across all callers and rebuilt by every lookup or search before it is passed to the
+    ''' One per thread, rebuilt by every lookup or search before it is passed to the
     ''' data layer, so its contents only matter during the call that just set it.
     ''' </summary>
-    Private Shared _detail1Entity As Detail1Entity
+    <ThreadStatic()> Private Shared _detail1Entity As Detail1Entity
     ''' <summary>
     ''' Holds the procedure name of the most recent call. Methods that read it always set it first,
     ''' so a value left over from an earlier call is never used.
     ''' </summary>
-    Private Shared Key As String = [String].Empty
+    <ThreadStatic()> Private Shared Key As String = [String].Empty
 #End Region
 
 #Region "Constructors"

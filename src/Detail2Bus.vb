@@ -4,8 +4,8 @@ Imports DataAccessTier
 Imports EntityTier
 
 Public Class Detail2Bus
-    Private Shared Sqr As String = String.Empty
-    Private Shared t As Detail2Entity
+    <ThreadStatic()> Private Shared Sqr As String = String.Empty
+    <ThreadStatic()> Private Shared t As Detail2Entity
     ''' <summary>
     ''' Get list
     ''' </summary>

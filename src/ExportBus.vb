@@ -3,10 +3,10 @@ Imports DataAccessTier
 Public Class ExportBus
     ''' <summary>
     ''' This entity and the procedure name below are shared by every method and overwritten at the
-    ''' start of each call. Calls running at the same time see each other's values.
+    ''' start of each call. Each thread has its own, so calls running at the same time do not mix.
     ''' </summary>
-    Shared el As ExportEntity
-    Shared ek As String = String.Empty
+    <ThreadStatic()> Shared el As ExportEntity
+    <ThreadStatic()> Shared ek As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim ar As New ArrayList()

@@ -9,13 +9,13 @@ Imports DataAccessTier
 ''' </summary>
 Public Class ExportDetailBus
     ''' <summary>
-    ''' Scratch entity used by the key lookups. It is Shared, so every call overwrites it.
+    ''' Scratch entity used by the key lookups, one per thread; every call overwrites it.
     ''' </summary>
-    Private Shared en As ExportDetailEntity
+    <ThreadStatic()> Private Shared en As ExportDetailEntity
     ''' <summary>
     ''' Name of the last action requested. It is set before each data access call.
     ''' </summary>
-    Private Shared em As String = String.Empty
+    <ThreadStatic()> Private Shared em As String = String.Empty
 
     ''' <summary>
     ''' Wraps each row of the first returned table in an ExportDetailEntity. If no data set comes

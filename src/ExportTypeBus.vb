@@ -8,8 +8,8 @@ Imports DataAccessTier
 ''' name string.
 ''' </summary>
 Public Class ExportTypeBus
-    Private Shared ep As ExportTypeEntity
-    Private Shared eo As String = String.Empty
+    <ThreadStatic()> Private Shared ep As ExportTypeEntity
+    <ThreadStatic()> Private Shared eo As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList

@@ -10,8 +10,8 @@ Imports DataAccessTier
 ''' the returned DataSet into entities, a table or a flag.
 ''' </summary>
 Public Class FACostAdjustedReasonBus
-    Private Shared emp As FACostAdjustedReasonEntity
-    Private Shared _cmdText As String = String.Empty
+    <ThreadStatic()> Private Shared emp As FACostAdjustedReasonEntity
+    <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList

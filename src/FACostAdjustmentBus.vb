@@ -10,8 +10,8 @@ Imports DataAccessTier
 ''' totals adjustment increases and decreases per asset.
 ''' </summary>
 Public Class FACostAdjustmentBus
-    Private Shared emp As FACostAdjustmentEntity
-    Private Shared _cmdText As String = String.Empty
+    <ThreadStatic()> Private Shared emp As FACostAdjustmentEntity
+    <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList

@@ -10,8 +10,8 @@ Imports DataAccessTier
 ''' search actions on asset increase reasons.
 ''' </summary>
 Public Class FAIncreasedReasonBus
-    Private Shared emp As FAIncreasedReasonEntity
-    Private Shared _cmdText As String = String.Empty
+    <ThreadStatic()> Private Shared emp As FAIncreasedReasonEntity
+    <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList

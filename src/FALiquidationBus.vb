@@ -10,8 +10,8 @@ Imports DataAccessTier
 ''' asset (FAID) or by number.
 ''' </summary>
 Public Class FALiquidationBus
-    Private Shared emp As FALiquidationEntity
-    Private Shared _cmdText As String = String.Empty
+    <ThreadStatic()> Private Shared emp As FALiquidationEntity
+    <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList

@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' Fixed-asset balance rows, identified by asset ID and year together.
 ''' </summary>
 Public Class FA_balanceBus
-    Private Shared er As FA_balanceEntity
-    Private Shared eq As String = String.Empty
+    <ThreadStatic()> Private Shared er As FA_balanceEntity
+    <ThreadStatic()> Private Shared eq As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList

@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' Depreciation entries. In the hash they are keyed by ID, month and year together.
 ''' </summary>
 Public Class FA_depEntriesBus
-    Private Shared et As FA_depEntriesEntity
-    Private Shared es As String = String.Empty
+    <ThreadStatic()> Private Shared et As FA_depEntriesEntity
+    <ThreadStatic()> Private Shared es As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList

@@ -5,13 +5,13 @@ Imports System.Data.SqlClient
 Imports EntityTier
 Imports DataAccessTier
 ''' <summary>
-''' Business wrapper over the financial interpretation stored procedures. Every member is Shared, so
-''' the procedure name and key entity fields are common to all callers and each method sets them
+''' Business wrapper over the financial interpretation stored procedures. Every member is Shared;
+''' the procedure name and key entity fields are one per thread and each method sets them
 ''' just before the call that uses them.
 ''' </summary>
 Public Class FinancialInterpretationBus
-    Private Shared _objFinancialInterpretationEntity As FinancialInterpretationEntity
-    Private Shared _sql_cmd As String = String.Empty
+    <ThreadStatic()> Private Shared _objFinancialInterpretationEntity As FinancialInterpretationEntity
+    <ThreadStatic()> Private Shared _sql_cmd As String = String.Empty
 
     ''' <summary>
     ''' Returns an empty list when the data access call gives back Nothing. Otherwise it builds one

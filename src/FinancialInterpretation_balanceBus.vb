@@ -9,8 +9,8 @@ Imports DataAccessTier
 ''' together with Year.
 ''' </summary>
 Public Class FinancialInterpretation_balanceBus
-    Private Shared emp As FinancialInterpretation_balanceEntity
-    Private Shared _cmdText As String = String.Empty
+    <ThreadStatic()> Private Shared emp As FinancialInterpretation_balanceEntity
+    <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList
         Dim mylist As New ArrayList

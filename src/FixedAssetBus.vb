@@ -9,8 +9,8 @@ Imports DataAccessTier
 ''' sets the shared procedure name right before using it.
 ''' </summary>
 Public Class FixedAssetBus
-    Private Shared _objFixedAssetEntity As FixedAssetEntity
-    Private Shared _sql_cmd As String = String.Empty
+    <ThreadStatic()> Private Shared _objFixedAssetEntity As FixedAssetEntity
+    <ThreadStatic()> Private Shared _sql_cmd As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList

@@ -9,8 +9,8 @@ Imports DataAccessTier
 ''' month together.
 ''' </summary>
 Public Class ForeignExchangeBus
-    Private Shared _objForeignExchangeEntity As ForeignExchangeEntity
-    Private Shared _sql_cmd As String = String.Empty
+    <ThreadStatic()> Private Shared _objForeignExchangeEntity As ForeignExchangeEntity
+    <ThreadStatic()> Private Shared _sql_cmd As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList

@@ -9,8 +9,8 @@ Imports DataAccessTier
 ''' shared procedure name before each call.
 ''' </summary>
 Public Class FreeInvoiceBus
-    Private Shared _objFreeInvoiceEntity As FreeInvoiceEntity
-    Private Shared _sql_cmd As String = String.Empty
+    <ThreadStatic()> Private Shared _objFreeInvoiceEntity As FreeInvoiceEntity
+    <ThreadStatic()> Private Shared _sql_cmd As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList

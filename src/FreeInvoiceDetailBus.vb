@@ -5,8 +5,8 @@ Imports DataAccessTier
 ''' "FreeInvoiceDetail.GetList".
 ''' </summary>
 Public Class FreeInvoiceDetailBus
-    Shared adeo As FreeInvoiceDetailEntity
-    Shared acfl As String = String.Empty
+    <ThreadStatic()> Shared adeo As FreeInvoiceDetailEntity
+    <ThreadStatic()> Shared acfl As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim vreturn As New ArrayList
         acfl = "FreeInvoiceDetail.GetList"

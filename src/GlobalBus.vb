@@ -8,12 +8,12 @@ Imports DataAccessTier
 ''' </summary>
 Public Class GlobalBus
     ''' <summary>
-    ''' Shared state. Each method overwrites strStore, and the GetAction callers also overwrite
+    ''' Per-thread state. Each method overwrites strStore, and the GetAction callers also overwrite
     ''' these arrays, right before the data-layer call. Names and values are paired by position, so
     ''' both arrays must have the same length and order.
     ''' </summary>
-    Private Shared strParamName() As String, objValue() As Object
-    Private Shared strStore As String = String.Empty
+    <ThreadStatic()> Private Shared strParamName() As String, objValue() As Object
+    <ThreadStatic()> Private Shared strStore As String = String.Empty
 
     ''' <summary>
     ''' The first cell is converted to Double implicitly, so it must hold a number or the conversion

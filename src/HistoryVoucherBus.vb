@@ -12,7 +12,7 @@ Public Class HistoryVoucherBus
     ''' Every method below uses this shared field and assigns it before the data-access call, so
     ''' a value left by an earlier call is never read.
     ''' </summary>
-    Private Shared fr As String = String.Empty
+    <ThreadStatic()> Private Shared fr As String = String.Empty
     ''' <summary>
     ''' Returns the first result set of GET_SQ_ACT_SEARCH for one month and year. Month and year
     ''' are passed on unchecked, so a month of 0 or 13 goes out as given.

@@ -8,8 +8,8 @@ Public Class ImportBus
     ''' These shared fields are used by every method in the class. Each call overwrites them before
     ''' use, so they carry nothing from one call to the next.
     ''' </summary>
-    Private Shared objInfo As ImportEntity
-    Private Shared sp As String = String.Empty
+    <ThreadStatic()> Private Shared objInfo As ImportEntity
+    <ThreadStatic()> Private Shared sp As String = String.Empty
 #End Region
 
     ''' <summary>

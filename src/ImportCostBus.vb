@@ -2,12 +2,12 @@ Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
 ''' All members are Shared, so the class is used without an instance. objImportCost and
-''' resultMsg are shared by every caller, and each method overwrites resultMsg with the
+''' resultMsg are one per thread, and each method overwrites resultMsg with the
 ''' procedure it runs.
 ''' </summary>
 Public Class ImportCostBus
-    Private Shared objImportCost As ImportCostEntity
-    Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared objImportCost As ImportCostEntity
+    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
     ''' <summary>
     ''' Builds one ImportCostEntity per row of the first result table. When GetAction returns
     ''' Nothing, the list comes back empty rather than Nothing.

@@ -1,12 +1,12 @@
 Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
-''' All members are Shared. objImportDetail and resultMsg are shared by every caller and
+''' All members are Shared. objImportDetail and resultMsg are one per thread and
 ''' overwritten on each call.
 ''' </summary>
 Public Class ImportDetailBus
-    Private Shared objImportDetail As ImportDetailEntity
-    Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared objImportDetail As ImportDetailEntity
+    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
     ''' <summary>
     ''' One ImportDetailEntity per row of the first table. The list is empty, not Nothing, when
     ''' GetAction returns Nothing.

@@ -1,12 +1,12 @@
 Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
-''' All members are Shared. objImportTax and resultMsg are shared by every caller and
+''' All members are Shared. objImportTax and resultMsg are one per thread and
 ''' overwritten on each call.
 ''' </summary>
 Public Class ImportTaxBus
-    Private Shared objImportTax As ImportTaxEntity
-    Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared objImportTax As ImportTaxEntity
+    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
     ''' <summary>
     ''' One ImportTaxEntity per row of the first table. The list is empty, not Nothing, when
     ''' GetAction returns Nothing.

@@ -5,8 +5,8 @@ Imports System.Data
 
 Public Class ImportTypeBus
 
-    Private Shared objEntity As ImportTypeEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared objEntity As ImportTypeEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
 #Region "List Function"
     Public Shared Function [GetListArr]() As ArrayList
         Dim tbl As New ArrayList

@@ -5,8 +5,8 @@ Imports System.Data
 
 Public Class IncomeStatementBus
 
-    Private Shared objEntity As IncomeStatementEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared objEntity As IncomeStatementEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
 #Region "List Function"
     Public Shared Function [GetListArr]() As ArrayList
         Dim tbl As New ArrayList

@@ -6,8 +6,8 @@ Public Class InnerImExportBus
     ''' All members are Shared. _Entity and strSQL are overwritten by every call and carry nothing
     ''' from one call to the next.
     ''' </summary>
-    Shared Private _Entity As InnerImExportEntity
-    Shared strSQL As String = String.Empty
+    <ThreadStatic()> Shared Private _Entity As InnerImExportEntity
+    <ThreadStatic()> Shared strSQL As String = String.Empty
 
     Shared Function GetListArr() As ArrayList
         Dim ArrList = New ArrayList

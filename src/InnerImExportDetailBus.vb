@@ -7,8 +7,8 @@ Imports EntityTier
 ''' a value left by an earlier call.
 ''' </summary>
 Public Class InnerImExportDetailBus
-    Private Shared _innerImExportDetailEntity As InnerImExportDetailEntity
-    Private Shared _actionName As String = String.Empty
+    <ThreadStatic()> Private Shared _innerImExportDetailEntity As InnerImExportDetailEntity
+    <ThreadStatic()> Private Shared _actionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList
         _actionName = "getList"

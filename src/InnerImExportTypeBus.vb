@@ -5,8 +5,8 @@ Imports EntityTier
 ''' Same pattern as InnerImExportDetailBus, for transfer types, with no period or sum queries.
 ''' </summary>
 Public Class InnerImExportTypeBus
-    Private Shared _innerImExportTypeEntity As InnerImExportTypeEntity
-    Private Shared _actionName As String = String.Empty
+    <ThreadStatic()> Private Shared _innerImExportTypeEntity As InnerImExportTypeEntity
+    <ThreadStatic()> Private Shared _actionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList
         _actionName = "getList"

@@ -5,8 +5,8 @@ Imports EntityTier
 ''' Stock levels are identified by store, product and year together. There is no single ID.
 ''' </summary>
 Public Class InventoriesBus
-    Private Shared _inventoriesEntity As InventoriesEntity
-    Private Shared _actionName As String = String.Empty
+    <ThreadStatic()> Private Shared _inventoriesEntity As InventoriesEntity
+    <ThreadStatic()> Private Shared _actionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList
         _actionName = "getList"

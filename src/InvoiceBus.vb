@@ -6,8 +6,8 @@ Imports EntityTier
 ''' Each key-based call rebuilds the shared cust field.
 ''' </summary>
 Public Class InvoiceBus
-    Private Shared cust As InvoiceEntity
-    Private Shared sqlStr As String = String.Empty
+    <ThreadStatic()> Private Shared cust As InvoiceEntity
+    <ThreadStatic()> Private Shared sqlStr As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lstInvoice As New ArrayList()
         sqlStr = SqlAction.SELECT_ALL

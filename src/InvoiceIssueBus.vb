@@ -7,8 +7,8 @@ Imports EntityTier
 ''' InvoiceIssueDataAccess.
 ''' </summary>
 Public Class InvoiceIssueBus
-    Private Shared cust As InvoiceIssueEntity
-    Private Shared strSql As String = String.Empty
+    <ThreadStatic()> Private Shared cust As InvoiceIssueEntity
+    <ThreadStatic()> Private Shared strSql As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lstInvoice As New ArrayList()

@@ -2,13 +2,13 @@ Imports EntityTier
 Imports DataAccessTier
 
 ''' <summary>
-''' All members are Shared, and _entity and _action are shared by every caller. Each method sets
+''' All members are Shared, and _entity and _action are one per thread. Each method sets
 ''' _action to the action name that the data access layer maps to its operation.
 ''' </summary>
 Public Class InvoiceIssueDetailBus
 
-    Private Shared _entity As InvoiceIssueDetailEntity
-    Private Shared _action As String = String.Empty
+    <ThreadStatic()> Private Shared _entity As InvoiceIssueDetailEntity
+    <ThreadStatic()> Private Shared _action As String = String.Empty
 
     Public Sub New()
     End Sub

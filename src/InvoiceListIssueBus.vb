@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class InvoiceListIssueBus
 
-    Private Shared _entity As InvoiceListIssueEntity
-    Private Shared _action As String = String.Empty
+    <ThreadStatic()> Private Shared _entity As InvoiceListIssueEntity
+    <ThreadStatic()> Private Shared _action As String = String.Empty
 
     Public Sub New()
     End Sub

@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class InvoicePageBus
 
-    Private Shared _entity As InvoicePageEntity
-    Private Shared _action As String = String.Empty
+    <ThreadStatic()> Private Shared _entity As InvoicePageEntity
+    <ThreadStatic()> Private Shared _action As String = String.Empty
 
     Public Sub New()
     End Sub

@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class InvoiceTypeBus
 
-    Private Shared _entity As InvoiceTypeEntity
-    Private Shared _action As String = String.Empty
+    <ThreadStatic()> Private Shared _entity As InvoiceTypeEntity
+    <ThreadStatic()> Private Shared _action As String = String.Empty
 
     Public Sub New()
     End Sub

@@ -6,8 +6,8 @@ Imports EntityTier
 ''' tax-rate lookups tied to a voucher ID.
 ''' </summary>
 Public Class Invoice_VoucherBus
-    Private Shared Invoice_Voucher As Invoice_VoucherEntity
-    Private Shared strSql As String = String.Empty
+    <ThreadStatic()> Private Shared Invoice_Voucher As Invoice_VoucherEntity
+    <ThreadStatic()> Private Shared strSql As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lstInvoice_Voucher As New ArrayList()

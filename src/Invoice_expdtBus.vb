@@ -6,8 +6,8 @@ Imports EntityTier
 ''' ExportDetailID.
 ''' </summary>
 Public Class Invoice_expdtBus
-    Private Shared _invoice_expdtEntity As Invoice_expdtEntity
-    Private Shared _actionName As String = String.Empty
+    <ThreadStatic()> Private Shared _invoice_expdtEntity As Invoice_expdtEntity
+    <ThreadStatic()> Private Shared _actionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList
         _actionName = "getList"

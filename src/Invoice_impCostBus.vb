@@ -5,8 +5,8 @@ Imports EntityTier
 ''' Links invoices to import costs. A link is identified by the pair InvoiceID and ImportCostID.
 ''' </summary>
 Public Class Invoice_impCostBus
-    Private Shared _invoice_impCostEntity As Invoice_impCostEntity
-    Private Shared _actionName As String = String.Empty
+    <ThreadStatic()> Private Shared _invoice_impCostEntity As Invoice_impCostEntity
+    <ThreadStatic()> Private Shared _actionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList
         _actionName = "getList"

@@ -8,8 +8,8 @@ Imports EntityTier
 ''' goes through Invoice_impdtDataAccess.
 ''' </summary>
 Public Class Invoice_impdtBus
-    Private Shared _imp As Invoice_impdtEntity
-    Private Shared strSql As String = String.Empty
+    <ThreadStatic()> Private Shared _imp As Invoice_impdtEntity
+    <ThreadStatic()> Private Shared strSql As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim lstInvoice As New ArrayList()

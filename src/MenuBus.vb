@@ -6,8 +6,8 @@ Public Class MenuBus
     ''' Shared fields: every call overwrites _MenuEntity and _functionName, so their values only
     ''' matter within the call that set them.
     ''' </summary>
-    Shared _MenuEntity As EntityTier.MenuEntity
-    Shared _functionName As String = String.Empty
+    <ThreadStatic()> Shared _MenuEntity As EntityTier.MenuEntity
+    <ThreadStatic()> Shared _functionName As String = String.Empty
 
     ''' <summary>
     ''' Returns child items keyed by itemID. A null dataset gives an empty Hashtable. Any exception,

@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports DataAccessTier
 Public Class NewYearRewardBus
-    Shared _Entity As EntityTier.NewYearRewardEntity
-    Shared _functionName As String = String.Empty
+    <ThreadStatic()> Shared _Entity As EntityTier.NewYearRewardEntity
+    <ThreadStatic()> Shared _functionName As String = String.Empty
 
     ''' <summary>
     ''' A null dataset gives an empty list, but a dataset with no tables throws at Tables(0).

@@ -1,8 +1,8 @@
 Imports System.Data.SqlClient
 Imports DataAccessTier
 Public Class ObjectGroupBus
-    Shared _Entity As EntityTier.ObjectGroupEntity
-    Shared _functionName As String = String.Empty
+    <ThreadStatic()> Shared _Entity As EntityTier.ObjectGroupEntity
+    <ThreadStatic()> Shared _functionName As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim res As New ArrayList

@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class OffBalanceItemBus
 
-    Private Shared Item As OffBalanceItemEntity
-    Private Shared sp As String = String.Empty
+    <ThreadStatic()> Private Shared Item As OffBalanceItemEntity
+    <ThreadStatic()> Private Shared sp As String = String.Empty
 
     ''' <summary>
     ''' Returns one OffBalanceItemEntity per row, or an empty list when the data layer returns

@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class OffBalanceItemDetailBus
 
-    Private Shared Item As OffBalanceItemDetailEntity
-    Private Shared sp As String = String.Empty
+    <ThreadStatic()> Private Shared Item As OffBalanceItemDetailEntity
+    <ThreadStatic()> Private Shared sp As String = String.Empty
 
     ''' <summary>
     ''' Builds one detail entity per row. A returned DataSet must hold at least one table.

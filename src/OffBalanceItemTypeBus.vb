@@ -6,8 +6,8 @@ Imports EntityTier
 ''' the data access layer.
 ''' </summary>
 Public Class OffBalanceItemTypeBus
-    Private Shared entity As OffBalanceItemTypeEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared entity As OffBalanceItemTypeEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList()
         sql = SQLConst.GET_LIST

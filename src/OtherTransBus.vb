@@ -11,12 +11,12 @@ Public Class OtherTransBus
     ''' Scratch object rebuilt by the key lookups and by IsExistNumber and UpdateStatus to carry
     ''' their parameters.
     ''' </summary>
-    Private Shared entity As OtherTransEntity
+    <ThreadStatic()> Private Shared entity As OtherTransEntity
     ''' <summary>
     ''' Overwritten by each method before its call. GetListHash, GetItemByKey, GetItemByAppVoucherID
     ''' and UpdateStatus pass the name as a literal instead.
     ''' </summary>
-    Private Shared spName As String = String.Empty
+    <ThreadStatic()> Private Shared spName As String = String.Empty
 #End Region
     '''<summary>
     ''' Get Entire List

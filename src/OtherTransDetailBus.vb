@@ -8,15 +8,15 @@ Imports DataAccessTier
 Public Class OtherTransDetailBus
 
     ''' <summary>
-    ''' Each method sets this to the procedure it runs. Because it is Shared, it holds whatever
-    ''' name the latest call in this class assigned.
+    ''' Each method sets this to the procedure it runs. One per thread, it holds whatever
+    ''' name the latest call in this class on that thread assigned.
     ''' </summary>
-    Private Shared sqlCommand As String = String.Empty
+    <ThreadStatic()> Private Shared sqlCommand As String = String.Empty
     ''' <summary>
     ''' The lookup methods fill this to carry their parameters to the data access call. Methods
     ''' whose parameter is also named obj use that parameter, which hides this field.
     ''' </summary>
-    Private Shared obj As OtherTransDetailEntity
+    <ThreadStatic()> Private Shared obj As OtherTransDetailEntity
 
 #Region "ListAsArrayList"
     ''' <summary>

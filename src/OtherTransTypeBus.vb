@@ -6,8 +6,8 @@ Imports DataAccessTier
 ''' as Object.
 ''' </summary>
 Public Class OtherTransTypeBus
-    Private Shared sqlCommand As String = String.Empty
-    Private Shared obj As OtherTransTypeEntity
+    <ThreadStatic()> Private Shared sqlCommand As String = String.Empty
+    <ThreadStatic()> Private Shared obj As OtherTransTypeEntity
 
 #Region "ListAsArrayList"
     Public Shared Function GetListArr() As ArrayList

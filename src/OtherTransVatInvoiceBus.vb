@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class OtherTransVatInvoiceBus
 
-    Private Shared sqlCommand As String = String.Empty
-    Private Shared obj As OtherTransVatInvoiceEntity
+    <ThreadStatic()> Private Shared sqlCommand As String = String.Empty
+    <ThreadStatic()> Private Shared obj As OtherTransVatInvoiceEntity
 
 #Region "ListAsArrayList"
     Public Shared Function GetListArr() As ArrayList

@@ -7,8 +7,8 @@ Imports DataAccessTier.MySQL
 ''' link is identified by the pair ImexpDetailID and OtherTransID.
 ''' </summary>
 Public Class OtherTrans_imexpdtBus
-    Private Shared entity As OtherTrans_imexpdtEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared entity As OtherTrans_imexpdtEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList()
         sql = SQLConst.GET_LIST

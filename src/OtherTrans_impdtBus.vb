@@ -7,8 +7,8 @@ Imports DataAccessTier.MySQL
 ''' identified by the pair ImportDetailID and OtherTransID.
 ''' </summary>
 Public Class OtherTrans_impdtBus
-    Private Shared entity As OtherTrans_impdtEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared entity As OtherTrans_impdtEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim list As New ArrayList()
         sql = SQLConst.GET_LIST

@@ -7,8 +7,8 @@ Imports DataAccessTier
 ''' </summary>
 Public Class PayrollBus
 
-    Private Shared sqlCommand As String = String.Empty
-    Private Shared obj As PayrollEntity
+    <ThreadStatic()> Private Shared sqlCommand As String = String.Empty
+    <ThreadStatic()> Private Shared obj As PayrollEntity
 
 #Region "ListAsArrayList"
     Public Shared Function GetListArr() As ArrayList

@@ -6,11 +6,11 @@ Imports EntityTier
 
 Public Class PayVacationBus
     ''' <summary>
-    ''' These are shared by every call. Each method overwrites _pobj or _sql, so they only ever hold
-    ''' the latest request's values.
+    ''' One of each per thread. Each method overwrites _pobj or _sql, so they only ever hold
+    ''' the thread's latest request's values.
     ''' </summary>
-    Private Shared _pobj As PayVacationEntity
-    Private Shared _sql As String = String.Empty
+    <ThreadStatic()> Private Shared _pobj As PayVacationEntity
+    <ThreadStatic()> Private Shared _sql As String = String.Empty
 #Region "Standard Function"
 
     ''' <summary>

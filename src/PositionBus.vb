@@ -5,8 +5,8 @@ Imports DataAccessTier
 Imports EntityTier
 
 Public Class PositionBus
-    Private Shared _pobj As PositionEntity
-    Private Shared _sql As String = String.Empty
+    <ThreadStatic()> Private Shared _pobj As PositionEntity
+    <ThreadStatic()> Private Shared _sql As String = String.Empty
 #Region "Standard Function"
 
     Public Shared Function GetListArr() As ArrayList

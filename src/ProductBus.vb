@@ -6,11 +6,11 @@ Imports EntityTier
 
 Public Class ProductBus
     ''' <summary>
-    ''' These are shared by all calls. Each method overwrites _pobj or _sql, so they only ever hold
-    ''' the latest request.
+    ''' One of each per thread. Each method overwrites _pobj or _sql, so they only ever hold
+    ''' the thread's latest request.
     ''' </summary>
-    Private Shared _pobj As ProductEntity
-    Private Shared _sql As String = String.Empty
+    <ThreadStatic()> Private Shared _pobj As ProductEntity
+    <ThreadStatic()> Private Shared _sql As String = String.Empty
 #Region "Standard Function"
 
     ''' <summary>

@@ -9,12 +9,12 @@ Imports EntityTier
 Public Class ProductSheetBus
 #Region "Declare"
     ''' <summary>
-    ''' Shared by every call in the process, and methods overwrite it just before passing it on.
+    ''' One per thread, and methods overwrite it just before passing it on.
     ''' AddNew, Update, Save and Delete declare a parameter with the same name that hides this
     ''' field.
     ''' </summary>
-    Private Shared obj As ProductSheetEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared obj As ProductSheetEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #End Region
 

@@ -8,11 +8,11 @@ Imports System.Data
 Public Class ProductSheetDetailBus
 #Region "Declare"
     ''' <summary>
-    ''' Shared across all calls and overwritten by each filter method. The non-query methods use
+    ''' One per thread and overwritten by each filter method. The non-query methods use
     ''' their own obj parameter instead.
     ''' </summary>
-    Private Shared obj As ProductSheetDetailEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared obj As ProductSheetDetailEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #End Region
 

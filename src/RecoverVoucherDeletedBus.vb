@@ -7,7 +7,7 @@ Public Class RecoverVoucherDeletedBus
     ''' Overwritten with the procedure name at the start of every method and read right after by the
     ''' data-access call in that same method. No value carries over between calls.
     ''' </summary>
-    Private Shared it As String = String.Empty
+    <ThreadStatic()> Private Shared it As String = String.Empty
 
     ''' <summary>
     ''' Lists every deleted voucher for one month and year, across all voucher kinds. Month and year

@@ -2,7 +2,7 @@ Imports EntityTier
 Imports DataAccessTier.ReportDataAccess
 Public Class ReportBus
 #Region " Private "
-    Private Shared actionOnRecord As String = String.Empty
+    <ThreadStatic()> Private Shared actionOnRecord As String = String.Empty
 #End Region
 
 #Region " Public "

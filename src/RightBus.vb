@@ -1,7 +1,7 @@
 Imports EntityTier
 Imports DataAccessTier
 Public Class RightBus
-    Private Shared sql As String
+    <ThreadStatic()> Private Shared sql As String
     Public Shared Function getItemRightByValue(ByVal value As Integer) As RightEntity
         Return New RightEntity(value)
     End Function

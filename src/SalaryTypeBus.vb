@@ -2,11 +2,11 @@ Imports EntityTier
 Imports DataAccessTier
 Public Class SalaryTypeBus
     ''' <summary>
-    ''' Shared by all callers and overwritten on each lookup or search, so it carries nothing
+    ''' One per thread and overwritten on each lookup or search, so it carries nothing
     ''' between calls.
     ''' </summary>
-    Private Shared objInfo As SalaryTypeEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared objInfo As SalaryTypeEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     ''' <summary>
     ''' A null DataSet yields an empty list. Any DataSet that comes back must hold at least one
     ''' table.

@@ -2,11 +2,11 @@ Imports EntityTier
 Imports DataAccessTier
 Public Class SaleReturnBus
     ''' <summary>
-    ''' Shared by all callers and overwritten by each lookup, so it holds nothing worth reading
+    ''' One per thread and overwritten by each lookup, so it holds nothing worth reading
     ''' between calls.
     ''' </summary>
-    Private Shared objInfo As SaleReturnEntity
-    Private Shared sql As String = String.Empty
+    <ThreadStatic()> Private Shared objInfo As SaleReturnEntity
+    <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lstArr As New ArrayList
         sql = "select * From Table_Sys_SaleReturn"

@@ -3,14 +3,14 @@ Imports EntityTier
 
 
 ''' <summary>
-''' Every member is Shared, so this class keeps one copy of objDtl and sqlStr for the whole process.
-''' Each call overwrites them for all other callers, and objDtl holds the last entity a lookup
+''' Every member is Shared; this class keeps one copy of objDtl and sqlStr per thread.
+''' Each call overwrites them, and objDtl holds the last entity a lookup on that thread
 ''' built.
 ''' </summary>
 Public Class SaleReturnDetailBus
 
-    Private Shared objDtl As SaleReturnDetailEntity
-    Private Shared sqlStr As String = String.Empty
+    <ThreadStatic()> Private Shared objDtl As SaleReturnDetailEntity
+    <ThreadStatic()> Private Shared sqlStr As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As New ArrayList

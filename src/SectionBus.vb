@@ -3,13 +3,13 @@ Imports EntityTier
 
 
 ''' <summary>
-''' objDtl and sqlStr are Shared, so every call overwrites them for all callers, and objDtl keeps
-''' the last entity built by a lookup or search.
+''' objDtl and sqlStr are one per thread, so every call overwrites them, and objDtl keeps
+''' the last entity built by a lookup or search on that thread.
 ''' </summary>
 Public Class SectionBus
 
-    Private Shared objDtl As SectionEntity
-    Private Shared sqlStr As String = String.Empty
+    <ThreadStatic()> Private Shared objDtl As SectionEntity
+    <ThreadStatic()> Private Shared sqlStr As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As New ArrayList

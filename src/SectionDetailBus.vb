@@ -4,12 +4,11 @@ Imports EntityTier
 
 Public Class SectionDetailBus
 
-    Private Shared objDtl As SectionDetailEntity
-    Private Shared sqlStr As String = String.Empty
+    <ThreadStatic()> Private Shared objDtl As SectionDetailEntity
+    <ThreadStatic()> Private Shared sqlStr As String = String.Empty
 
     ''' <summary>
-    ''' This class is Shared-only like SectionBus, and a call may overwrite objDtl while another is
-    ''' still using it.
+    ''' This class is Shared-only like SectionBus, with objDtl and sqlStr one per thread.
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim arr As New ArrayList
@@ -112,7 +111,7 @@ Public Class SectionDetailBus
     Public Shared Function GetMaxID() As Integer
         Dim arr As New ArrayList
         sqlStr = "GetMaxID"
-        ' GetMaxID sends the shared objDtl as the last call in this class left it, or Nothing
+        ' GetMaxID sends the shared objDtl as the last call in this class on this thread left it, or Nothing
         ' before any call. The first cell converts to Integer, so no rows or a DBNull throws. 0
         ' means only that no data set came back.
         Dim ds As DataSet = SectionDetailDataAccess.GetAction(sqlStr, objDtl)

@@ -8,8 +8,8 @@ Public Class SenioritiesBus
     ''' AddNew, Update, Save and Delete take a parameter also named obj, which hides this field.
     ''' Those methods send the caller's entity and leave the field alone.
     ''' </summary>
-    Private Shared obj As SenioritiesEntity
-    Private Shared sqlStr As String = String.Empty
+    <ThreadStatic()> Private Shared obj As SenioritiesEntity
+    <ThreadStatic()> Private Shared sqlStr As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As New ArrayList
@@ -56,8 +56,6 @@ Public Class SenioritiesBus
 
     Public Shared Function GetItemByKey(ID As Integer) As SenioritiesEntity
         obj = New SenioritiesEntity()
-        ' GetItemByKey, SearchByID and SearchByName write this shared field, so concurrent calls
-        ' see each other's entity.
         obj.ID = ID
         Dim ds As DataSet = SenioritiesDataAccess.GetAction("GetItemByKey", obj)
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then

@@ -5,7 +5,7 @@ Imports DataAccessTier
 
 Public Class SortVoucherNumberBus
 
-    Private Shared ProcName As String = String.Empty
+    <ThreadStatic()> Private Shared ProcName As String = String.Empty
 
     ''' <summary>
     ''' Renumbers receipts for the month. Exceptions from the data access call propagate to the

@@ -8,7 +8,7 @@ Imports DataAccessTier
 ''' </summary>
 Public Class SortVoucherNumberOtherTransBus
 
-    Private Shared ProcName As String = String.Empty
+    <ThreadStatic()> Private Shared ProcName As String = String.Empty
 
     Public Shared Sub SortVoucherNumberOtherTrans(ByVal month As Integer, ByVal year As Integer, ByVal transTypeID As Integer)
         Try

@@ -13,8 +13,8 @@ Public Class StockTransferBus
     ''' These shared fields are reassigned by each method before use, and no method reads a value
     ''' left behind by another call.
     ''' </summary>
-    Private Shared obj As StockTransferEntity
-    Private Shared ProcName As String = String.Empty
+    <ThreadStatic()> Private Shared obj As StockTransferEntity
+    <ThreadStatic()> Private Shared ProcName As String = String.Empty
 
     ' Lay tat ca stockTransfer
     Public Shared Function GetListArr() As ArrayList

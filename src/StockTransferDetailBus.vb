@@ -5,12 +5,12 @@ Imports System.Data
 
 ''' <summary>
 ''' Static front over StockTransferDetailDataAccess. Every method writes the Shared actionName, and
-''' some also currentEntity, so these fields hold only the values of the most recent call from any
-''' caller.
+''' some also currentEntity, so these fields hold only the values of the most recent call on the
+''' thread.
 ''' </summary>
 Public Class StockTransferDetailBus
-    Private Shared currentEntity As StockTransferDetailEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared currentEntity As StockTransferDetailEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #Region "Getter methods"
     ''' <summary>

@@ -6,8 +6,8 @@ Imports System.Data
 ''' Strict On, so implicit narrowing conversions compile here.
 ''' </summary>
 Public Class StopApportionToolBus
-    Private Shared currentEntity As StopApportionToolEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared currentEntity As StopApportionToolEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #Region "Getter methods"
     ''' <summary>

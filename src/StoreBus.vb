@@ -8,8 +8,8 @@ Imports System.Data
 ''' by every call.
 ''' </summary>
 Public Class StoreBus
-    Private Shared currentEntity As StoreEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared currentEntity As StoreEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #Region "Getter methods"
     Public Shared Function GetListArr() As ArrayList

@@ -9,8 +9,8 @@ Imports System.Data
 ''' last call's values.
 ''' </summary>
 Public Class SummaryStoreBus
-    Private Shared currentEntity As SummaryStoreEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared currentEntity As SummaryStoreEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #Region "Getter methods"
     Public Shared Function GetListArr() As ArrayList

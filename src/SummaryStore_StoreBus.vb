@@ -8,8 +8,8 @@ Imports System.Data
 ''' key.
 ''' </summary>
 Public Class SummaryStore_StoreBus
-    Private Shared currentEntity As SummaryStore_StoreEntity
-    Private Shared actionName As String = String.Empty
+    <ThreadStatic()> Private Shared currentEntity As SummaryStore_StoreEntity
+    <ThreadStatic()> Private Shared actionName As String = String.Empty
 
 #Region "Getter methods"
     Public Shared Function GetListArr() As ArrayList

@@ -11,8 +11,8 @@ Imports EntityTier
 ''' </summary>
 Public Class TaxDeclareReportBus
 
-    Private Shared Ent As TaxDeclareReportEntity
-    Private Shared _functionName As String = String.Empty
+    <ThreadStatic()> Private Shared Ent As TaxDeclareReportEntity
+    <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         Dim prj As TaxDeclareReportEntity

@@ -15,8 +15,8 @@ Public Class TaxDeclareReport_balanceBus
     ''' These Shared fields are overwritten by every call on the class. They carry no state between
     ''' calls that a caller can rely on.
     ''' </summary>
-    Private Shared Ent As TaxDeclareReport_balanceEntity
-    Private Shared _functionName As String = String.Empty
+    <ThreadStatic()> Private Shared Ent As TaxDeclareReport_balanceEntity
+    <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         Dim prj As TaxDeclareReport_balanceEntity

@@ -10,8 +10,8 @@ Imports EntityTier
 ''' </summary>
 Public Class TaxRateBus
 
-    Private Shared Ent As TaxRateEntity
-    Private Shared _functionName As String = String.Empty
+    <ThreadStatic()> Private Shared Ent As TaxRateEntity
+    <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
         Dim prj As TaxRateEntity

@@ -8,8 +8,8 @@ Imports DataAccessTier
 Public Class TimeSheetBus
 
 
-    Shared objTimeSheetEntity As TimeSheetEntity
-    Private Shared _process As String = String.Empty
+    <ThreadStatic()> Shared objTimeSheetEntity As TimeSheetEntity
+    <ThreadStatic()> Private Shared _process As String = String.Empty
 
     ''' <summary>
     ''' Assumes a returned data set has at least one table. An empty first table gives an empty

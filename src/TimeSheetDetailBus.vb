@@ -8,8 +8,8 @@ Imports DataAccessTier
 Public Class TimeSheetDetailBus
 
 
-    Shared objTimeSheetDetailEntity As TimeSheetDetailEntity
-    Private Shared _process As String = String.Empty
+    <ThreadStatic()> Shared objTimeSheetDetailEntity As TimeSheetDetailEntity
+    <ThreadStatic()> Private Shared _process As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim _list As New ArrayList

@@ -7,8 +7,8 @@ Imports DataAccessTier
 Public Class ToolBus
 
 
-	Shared objToolEntity As ToolEntity
-	Private Shared _process As String = String.Empty
+	<ThreadStatic()> Shared objToolEntity As ToolEntity
+	<ThreadStatic()> Private Shared _process As String = String.Empty
 
 	Public Shared Function GetListArr() As ArrayList
 		Dim _list As New ArrayList

@@ -7,8 +7,8 @@ Imports System.Data
 ''' fields.
 ''' </summary>
 Public Class ToolEntriesBus
-    Private Shared item As ToolEntriesEntity
-    Private Shared mStrQuery As String = String.Empty
+    <ThreadStatic()> Private Shared item As ToolEntriesEntity
+    <ThreadStatic()> Private Shared mStrQuery As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
 

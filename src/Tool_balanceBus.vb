@@ -7,8 +7,8 @@ Imports DataAccessTier
 Public Class Tool_balanceBus
 
 
-	Shared objTool_balanceEntity As Tool_balanceEntity
-	Private Shared _process As String = String.Empty
+	<ThreadStatic()> Shared objTool_balanceEntity As Tool_balanceEntity
+	<ThreadStatic()> Private Shared _process As String = String.Empty
 
 	Public Shared Function GetListArr() As ArrayList
 		Dim _list As New ArrayList

@@ -7,8 +7,8 @@ Imports System.Data
 ''' mStrQuery fields.
 ''' </summary>
 Public Class UseCaseGoodsAndServiceBus
-    Private Shared item As UseCaseGoodsAndServiceEntity
-    Private Shared mStrQuery As String = String.Empty
+    <ThreadStatic()> Private Shared item As UseCaseGoodsAndServiceEntity
+    <ThreadStatic()> Private Shared mStrQuery As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
         mStrQuery = AppConstants.SELECT_ALL

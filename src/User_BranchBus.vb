@@ -7,8 +7,8 @@ Imports System.Data
 ''' mStrQuery fields.
 ''' </summary>
 Public Class User_BranchBus
-    Private Shared item As User_BranchEntity
-    Private Shared mStrQuery As String = String.Empty
+    <ThreadStatic()> Private Shared item As User_BranchEntity
+    <ThreadStatic()> Private Shared mStrQuery As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
 

@@ -6,8 +6,8 @@ Imports System.Data
 ''' Business access to vendor types. Every call overwrites the shared item and mStrQuery fields.
 ''' </summary>
 Public Class VendorTypeBus
-    Private Shared item As VendorTypeEntity
-    Private Shared mStrQuery As String = String.Empty
+    <ThreadStatic()> Private Shared item As VendorTypeEntity
+    <ThreadStatic()> Private Shared mStrQuery As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
 

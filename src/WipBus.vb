@@ -8,8 +8,8 @@ Imports System.Data
 ''' </summary>
 Public Class WipBus
 
-    Private Shared item As WipEntity
-    Private Shared mStrQuery As String = String.Empty
+    <ThreadStatic()> Private Shared item As WipEntity
+    <ThreadStatic()> Private Shared mStrQuery As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
         mStrQuery = AppConstants.SELECT_ALL

@@ -7,8 +7,8 @@ Imports System.Data
 ''' </summary>
 Public Class UserBus
 
-    Private Shared mStrQuery As String
-    Private Shared item As UserEntity
+    <ThreadStatic()> Private Shared mStrQuery As String
+    <ThreadStatic()> Private Shared item As UserEntity
 
     Public Shared Sub AddNew(ByVal obj As UserEntity)
 
