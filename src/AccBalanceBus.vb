@@ -48,10 +48,9 @@ Public Class AccBalanceBus
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim item As New AccBalanceEntity(dr)
-                ' Hashtable.Add throws ArgumentException on a duplicate key, and the key is
-                ' AccountID alone, so two rows for one account (other currency or year) make the
-                ' whole call fail.
-                result.Add(item.AccountID, item)
+                ' Keyed by account, currency and year, a tab between each: one account has a row
+                ' for each currency and year.
+                result.Add(item.AccountID & vbTab & item.CurrencyID & vbTab & item.Year, item)
             Next
         End If
         Return result
@@ -191,9 +190,8 @@ Public Class AccDt1BalanceBus
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim item As New AccDt1BalanceEntity(dr)
-                ' Keyed by AccountID only, so two rows for one account (other detail, currency or
-                ' year) make Hashtable.Add throw ArgumentException.
-                result.Add(item.AccountID, item)
+                ' Keyed by account, detail, currency and year, a tab between each.
+                result.Add(item.AccountID & vbTab & item.Detail1ID & vbTab & item.CurrencyID & vbTab & item.Year, item)
             Next
         End If
         Return result

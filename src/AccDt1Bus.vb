@@ -8,8 +8,8 @@ Imports EntityTier
 Public Class AccDt1Bus
 
 #Region "Variables"
-    Private Shared obj As AccDt1Entity
-    Private Shared str As String = String.Empty
+    <ThreadStatic()> Private Shared obj As AccDt1Entity
+    <ThreadStatic()> Private Shared str As String = String.Empty
 #End Region
 
 #Region "Get"
@@ -54,9 +54,8 @@ Public Class AccDt1Bus
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim temp As New AccDt1Entity(dr)
-                ' Keyed by AccountID alone. An account linked to two details makes Hashtable.Add
-                ' throw on the second row.
-                hash.Add(temp.AccountID, temp)
+                ' Keyed by the account and detail-1 pair, a tab between them.
+                hash.Add(temp.AccountID & vbTab & temp.Detail1ID, temp)
             Next
         End If
         Return hash

@@ -54,9 +54,8 @@ Public Class AccDt1Dt2BalanceBus
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim temp As New AccDt1Dt2BalanceEntity(dr)
-                ' Keyed by AccountID alone, so Hashtable.Add throws if two balance rows share an
-                ' account, for example the same account in two years.
-                hash.Add(temp.AccountID, temp)
+                ' Keyed by account, both details, currency and year, a tab between each.
+                hash.Add(temp.AccountID & vbTab & temp.Detail1ID & vbTab & temp.Detail2ID & vbTab & temp.CurrencyID & vbTab & temp.Year, temp)
             Next
         End If
         Return hash

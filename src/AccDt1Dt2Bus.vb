@@ -9,13 +9,13 @@ Public Class AccDt1Dt2Bus
     ''' Shared by all methods. Each call overwrites it with its own command key before calling the
     ''' data layer.
     ''' </summary>
-    Shared _strKey As String = String.Empty
+    <ThreadStatic()> Shared _strKey As String = String.Empty
 
     ''' <summary>
     ''' Shared filter entity. Each lookup replaces it with a fresh instance and sets only the fields
     ''' that command needs, so the rest keep their defaults.
     ''' </summary>
-    Shared _entity As AccDt1Dt2Entity
+    <ThreadStatic()> Shared _entity As AccDt1Dt2Entity
     
     Public Shared Function GetListArr() As ArrayList
         Dim arrObj As New ArrayList
@@ -53,11 +53,10 @@ Public Class AccDt1Dt2Bus
         Dim ds As DataSet = AccDt1Dt2DataAccess.GetAction("AccDt1Dt2.GetList", Nothing)
         If Not (ds Is Nothing) Then
             Dim dr As DataRow
-            ' Hashtable.Add throws on a repeated key. The list must hold each AccountID once, or a
-            ' second link for the same account stops the load.
+            ' Keyed by the account, detail-1 and detail-2 of the link, a tab between each.
             For Each dr In ds.Tables(0).Rows
                 Dim obj As New AccDt1Dt2Entity(dr)
-                har.Add(obj.AccountID, obj)
+                har.Add(obj.AccountID & vbTab & obj.Detail1ID & vbTab & obj.Detail2ID, obj)
             Next
         End If
         Return har

@@ -82,10 +82,8 @@ Public Class BomBus
         If Not dsResult Is Nothing Then
             For Each row As DataRow In dsResult.Tables(0).Rows
                 obj = New BomEntity(row)
-                ' The key is the two IDs joined with no separator, so "AB"+"C" and "A"+"BC" both
-                ' give "ABC". Hashtable.Add throws ArgumentException on a repeated key, so one
-                ' such collision makes the whole load fail.
-                arrResult.Add(obj.productID + obj.product2ID, obj)
+                ' The key is the two IDs with a tab between them, so "AB"+"C" and "A"+"BC" differ.
+                arrResult.Add(obj.productID + vbTab + obj.product2ID, obj)
             Next
         End If
         Return arrResult
@@ -144,7 +142,7 @@ Public Class BomBus
         hasKey = GetListHash()
         ' The key must be built exactly as in GetListHash. The full list is reloaded from the
         ' database on every call.
-        If hasKey.ContainsKey(productID + product2ID) Then
+        If hasKey.ContainsKey(productID + vbTab + product2ID) Then
             Return True
         Else
             Return False
@@ -161,6 +159,7 @@ Public Class BomBus
 
         mStrSQL = f.ao(-564472139)
         mEntity = New BomEntity
+        mEntity.productID = ID
 
         dsResult = BomDataAccess.GetAction(mStrSQL, mEntity)
         If Not dsResult Is Nothing Then

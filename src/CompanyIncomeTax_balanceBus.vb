@@ -32,9 +32,8 @@ Public Class CompanyIncomeTax_balanceBus
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CompanyIncomeTax_balanceEntity(r)
-                ' Keyed by ID alone. If the same ID appears in more than one year, Hashtable.Add
-                ' throws ArgumentException.
-                hs.Add(en.ID, en)
+                ' Keyed by ID and year, a tab between them: one ID has a row each year.
+                hs.Add(en.ID & vbTab & en.Year, en)
             Next
         End If
         Return hs

@@ -42,10 +42,10 @@ Public Class DE_depEntriesBus
         If Not ds Is Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim item As New DE_depEntriesEntity(row)
-                ' The key joins ID, month and year as text with no separators or padding. For
-                ' example, ID "7", month 3 and year 2015 give "732015". isExist must build it in
-                ' the same order.
-                res.Add(item.ID.ToString & item.Month.ToString & item.Year.ToString, item)
+                ' The key joins ID, month and year as text with a tab between each. For
+                ' example, ID "7", month 3 and year 2015 give "7<tab>3<tab>2015". isExist must build
+                ' it in the same order.
+                res.Add(item.ID.ToString & vbTab & item.Month.ToString & vbTab & item.Year.ToString, item)
             Next
         End If
         Return res
@@ -91,7 +91,7 @@ Public Class DE_depEntriesBus
         Dim found As Boolean = False
         Dim lstHash As Hashtable = GetListHash()
         ' Each call reloads every entry to test one key.
-        If lstHash.ContainsKey(ID.ToString & month.ToString & year.ToString) Then
+        If lstHash.ContainsKey(ID.ToString & vbTab & month.ToString & vbTab & year.ToString) Then
             Return True
         End If
         Return found

@@ -50,9 +50,10 @@ Public Class FA_depEntriesBus
             Dim it As FA_depEntriesEntity
             For Each rw In ds.Tables(0).Rows
                 it = New FA_depEntriesEntity(rw)
-                ' The key is ID, month and year joined as text. For example, ID 7, month 3 and
-                ' year 2021 give "732021". isExist must build the key the same way.
-                h.Add(it.ID.ToString + it.Month.ToString + it.Year.ToString, it)
+                ' The key is ID, month and year joined as text, a tab between each. For example, ID
+                ' 7, month 3 and year 2021 give "7<tab>3<tab>2021". isExist must build the key the
+                ' same way.
+                h.Add(it.ID.ToString + vbTab + it.Month.ToString + vbTab + it.Year.ToString, it)
             Next
         End If
         Return h
@@ -100,7 +101,7 @@ Public Class FA_depEntriesBus
     End Function
 
     Public Shared Function isExist(ByVal ID As Integer, ByVal month As Integer, ByVal year As Integer) As Boolean
-        If GetListHash().ContainsKey(ID.ToString & month.ToString & year.ToString) Then
+        If GetListHash().ContainsKey(ID.ToString & vbTab & month.ToString & vbTab & year.ToString) Then
             Return True
         Else
             Return False

@@ -43,9 +43,8 @@ Public Class FinancialInterpretation_balanceBus
             Dim item As FinancialInterpretation_balanceEntity
             For Each dr In ds.Tables(0).Rows
                 item = New FinancialInterpretation_balanceEntity(dr)
-                ' The hash is keyed by ID alone. If one ID comes back for two years, Add throws
-                ' ArgumentException.
-                myhash.Add(item.ID, item)
+                ' The hash is keyed by ID and year, a tab between them: one ID has a row each year.
+                myhash.Add(item.ID & vbTab & item.Year, item)
             Next
         End If
         Return myhash

@@ -60,7 +60,7 @@ Public Class Invoice_expdtBus
             Dim _item As Invoice_expdtEntity
             For Each _row In ds.Tables(0).Rows
                 _item = New Invoice_expdtEntity(_row)
-                list.Add(_item.InvoiceID + _item.ExportDetailID, _item)
+                list.Add(_item.InvoiceID + vbTab + _item.ExportDetailID, _item)
             Next
         End If
         Return list
@@ -122,7 +122,7 @@ Public Class Invoice_expdtBus
     ''' </summary>
     Public Shared Function isExist(ByVal invoiceID As String, ByVal ExportDetailID As String) As Boolean
 
-        If GetListHash.ContainsKey(invoiceID + ExportDetailID) Then
+        If GetListHash.ContainsKey(invoiceID + vbTab + ExportDetailID) Then
 
             Return True
         Else

@@ -59,7 +59,7 @@ Public Class Invoice_impCostBus
             Dim _item As Invoice_impCostEntity
             For Each _row In ds.Tables(0).Rows
                 _item = New Invoice_impCostEntity(_row)
-                list.Add(_item.InvoiceID + _item.ImportCostID, _item)
+                list.Add(_item.InvoiceID + vbTab + _item.ImportCostID, _item)
             Next
         End If
         Return list
@@ -121,7 +121,7 @@ Public Class Invoice_impCostBus
     ''' </summary>
     Public Shared Function isExist(ByVal invoiceID As String, ByVal importCostID As String) As Boolean
 
-        If GetListHash.ContainsKey(invoiceID + importCostID) Then
+        If GetListHash.ContainsKey(invoiceID + vbTab + importCostID) Then
 
             Return True
         Else

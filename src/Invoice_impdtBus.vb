@@ -73,7 +73,7 @@ Public Class Invoice_impdtBus
         If ds IsNot Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim obj As New Invoice_impdtEntity(row)
-                ht.Add(obj.InvoiceID + obj.ImportDetailID, obj)
+                ht.Add(obj.InvoiceID + vbTab + obj.ImportDetailID, obj)
             Next
         End If
         Return ht
@@ -139,10 +139,10 @@ Public Class Invoice_impdtBus
 
     ''' <summary>
     ''' Reads every link row on each call. With the String arguments "INV1" and "D2" the key
-    ''' looked up is "INV1D2".
+    ''' looked up is "INV1", a tab, "D2".
     ''' </summary>
     Public Shared Function isExist(ByVal invoiceID As String, ByVal importDetailID As String) As Boolean
-        If GetListHash.ContainsKey(invoiceID + importDetailID) Then
+        If GetListHash.ContainsKey(invoiceID + vbTab + importDetailID) Then
             Return True
         End If
         Return False

@@ -46,9 +46,9 @@ Public Class TaxDeclareReport_balanceBus
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
                 prj = New TaxDeclareReport_balanceEntity(row)
-                ' Hashtable.Add throws ArgumentException when two rows share an ID. A balance row
-                ' is looked up by ID, month and year, so the same ID in two months fails here.
-                lst.Add(prj.ID, prj)
+                ' A balance row is looked up by ID, month and year, so all three make the key, a tab
+                ' between each.
+                lst.Add(prj.ID & vbTab & prj.Month & vbTab & prj.Year, prj)
             Next
         End If
         Return lst

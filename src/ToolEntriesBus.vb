@@ -51,10 +51,9 @@ Public Class ToolEntriesBus
 
             For Each row As DataRow In reader.Tables(0).Rows
                 item = New ToolEntriesEntity(row)
-                ' The key is ID, month and year as text joined with no separator. For example, ID
-                ' 7, month 3 and year 2024 give "732024". A second row with the same key makes
-                ' Hashtable.Add throw ArgumentException.
-                dictiory.Add(item.ID.ToString + item.Month.ToString + item.Year.ToString, item)
+                ' The key is ID, month and year as text with a tab between each. For example, ID
+                ' 7, month 3 and year 2024 give "7<tab>3<tab>2024".
+                dictiory.Add(item.ID.ToString + vbTab + item.Month.ToString + vbTab + item.Year.ToString, item)
             Next
 
 
@@ -111,7 +110,7 @@ Public Class ToolEntriesBus
     ''' </summary>
     Public Shared Function isExist(ByVal ID As String, ByVal month As Integer, ByVal year As Integer) As Boolean
         Dim myHash = GetListHash()
-        If myHash.ContainsKey(ID.ToString + month.ToString + year.ToString) Then
+        If myHash.ContainsKey(ID.ToString + vbTab + month.ToString + vbTab + year.ToString) Then
             Return True
         Else
             Return False

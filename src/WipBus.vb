@@ -51,10 +51,9 @@ Public Class WipBus
 
             For Each row As DataRow In reader.Tables(0).Rows
                 item = New WipEntity(row)
-                ' The key is store, product and year joined with no separator. For example, "S01"
-                ' + "P7" + 2023 gives "S01P72023". If two rows yield the same key, Hashtable.Add
-                ' throws ArgumentException.
-                dictiory.Add(item.StoreID + item.ProductID + item.Year.ToString, item)
+                ' The key is store, product and year with a tab between each. For example, "S01",
+                ' "P7" and 2023 give "S01<tab>P7<tab>2023".
+                dictiory.Add(item.StoreID + vbTab + item.ProductID + vbTab + item.Year.ToString, item)
             Next
         End If
 
@@ -109,7 +108,7 @@ Public Class WipBus
     ''' </summary>
     Public Shared Function isExist(ByVal storeID As String, ByVal productID As String, ByVal year As Integer) As Boolean
         Dim myHash = GetListHash()
-        If myHash.ContainsKey(storeID + productID + year.ToString) Then
+        If myHash.ContainsKey(storeID + vbTab + productID + vbTab + year.ToString) Then
             Return True
         Else
             Return False

@@ -43,6 +43,16 @@ Public Class AccDt1Tests
     End Sub
 
     <Fact>
+    Public Sub HashesKeyEachLinkWhenAnAccountHasSeveralDetails()
+        Dim links As Hashtable = AccDt1Bus.GetListHash()
+        Assert.Equal(3, links.Count)
+        Assert.Equal("C02", CType(links("131" & vbTab & "C02"), AccDt1Entity).Detail1ID)
+        Dim links2 As Hashtable = AccDt1Dt2Bus.GetListHash()
+        Assert.Equal(3, links2.Count)
+        Assert.True(links2.ContainsKey("131" & vbTab & "C01" & vbTab & "P2"))
+    End Sub
+
+    <Fact>
     Public Sub AccDt1SearchesMatchPartOfTheIDOrTheObjectName()
         Assert.Equal({"331/C01"}, Links(AccDt1Bus.SearchByAccountID("33")))
         Assert.Equal({"131/C02"}, Links(AccDt1Bus.SearchByDetail1ID("02")))

@@ -53,6 +53,15 @@ Public Class BalanceTests
     End Sub
 
     <Fact>
+    Public Sub BalanceHashesKeepARowPerAccountCurrencyAndYear()
+        Dim accounts As Hashtable = AccBalanceBus.GetListHash()
+        Assert.Equal(4, accounts.Count)
+        Assert.Equal(9999, CType(accounts("131" & vbTab & "VND" & vbTab & "2024"), AccBalanceEntity).OpenDebitVND)
+        Assert.True(AccDt1BalanceBus.GetListHash().ContainsKey("131" & vbTab & "C02" & vbTab & "VND" & vbTab & "2025"))
+        Assert.Equal(2, AccDt1Dt2BalanceBus.GetListHash().Count)
+    End Sub
+
+    <Fact>
     Public Sub OpeningSumsPerYearAndCurrency()
         Dim account As New AccBalanceEntity With {.AccountID = "131", .CurrencyID = "USD", .Year = 2025}
         Assert.Equal(3300000, AccBalanceBus.GetOpenDebitVND(account))

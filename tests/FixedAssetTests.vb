@@ -90,6 +90,11 @@ Public Class FixedAssetTests
         Assert.Equal(1500000.0, FA_depEntriesBus.GetItemByKey(3, 2, 2025).Amount)
         FA_depEntriesBus.Delete(New FA_depEntriesEntity With {.ID = "3"})
         Assert.Empty(FA_depEntriesBus.GetListHash())
+        ' Entry 1 of November and entry 11 of January join to the same text without a separator.
+        FA_depEntriesBus.Save(New FA_depEntriesEntity With {.ID = "1", .Month = 11, .Year = 2025, .FAID = "TS01"})
+        FA_depEntriesBus.Save(New FA_depEntriesEntity With {.ID = "11", .Month = 1, .Year = 2025, .FAID = "TS01"})
+        Assert.Equal(2, FA_depEntriesBus.GetListHash().Count)
+        Assert.False(FA_depEntriesBus.isExist(1, 1, 2025))
     End Sub
 
     <Fact>

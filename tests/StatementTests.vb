@@ -76,5 +76,6 @@ Public Class StatementTests
         Assert.Equal(25.0, FinancialInterpretation_balanceBus.GetItemByKey(5, 2025).Amount)
         Assert.Equal("Joint stock", FinancialInterpretation_balanceBus.GetItemByKey(2, 2026).Content)
         Assert.Equal(4, FinancialInterpretation_balanceBus.GetListTable().Rows.Count)
+        Assert.Equal(7.0, CType(FinancialInterpretation_balanceBus.GetListHash()("4" & vbTab & "2025"), FinancialInterpretation_balanceEntity).Amount)
     End Sub
 End Class

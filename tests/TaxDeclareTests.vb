@@ -88,6 +88,16 @@ Public Class TaxDeclareTests
     End Sub
 
     <Fact>
+    Public Sub BalanceHashesKeepALineInEveryPeriod()
+        Dim monthly As Hashtable = TaxDeclareReport_balanceBus.GetListHash()
+        Assert.Equal(4, monthly.Count)
+        Assert.Equal(150.0, CType(monthly("1" & vbTab & "2" & vbTab & "2026"), TaxDeclareReport_balanceEntity).Amount)
+        Dim yearly As Hashtable = CompanyIncomeTax_balanceBus.GetListHash()
+        Assert.Equal(3, yearly.Count)
+        Assert.Equal(400.0, CType(yearly("1" & vbTab & "2025"), CompanyIncomeTax_balanceEntity).Amount)
+    End Sub
+
+    <Fact>
     Public Sub CompanyIncomeTaxAmountsAreKeptAndRenumberedByYear()
         CompanyIncomeTax_balanceBus.Update(New CompanyIncomeTax_balanceEntity With {.ID = 2, .Year = 2026, .Amount = 120})
         CompanyIncomeTax_balanceBus.Save(New CompanyIncomeTax_balanceEntity With {.ID = 2, .Year = 2025, .Amount = 80})

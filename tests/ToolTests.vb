@@ -170,6 +170,19 @@ Public Class ToolTests
     End Sub
 
     <Fact>
+    Public Sub EntryKeysKeepTheIDApartFromTheMonth()
+        ' "T1" in November and "T11" in January join to the same text without a separator.
+        ToolEntriesBus.Save(New ToolEntriesEntity With {.ID = "T1", .Month = 11, .Year = 2024, .Amount = 1})
+        ToolEntriesBus.Save(New ToolEntriesEntity With {.ID = "T11", .Month = 1, .Year = 2024, .Amount = 2})
+        Assert.Equal(2, ToolEntriesBus.GetListHash().Count)
+        Assert.False(ToolEntriesBus.isExist("T1", 1, 2024))
+        DE_depEntriesBus.Save(New DE_depEntriesEntity With {.ID = "D1", .Month = 11, .Year = 2024, .Amount = 1})
+        DE_depEntriesBus.Save(New DE_depEntriesEntity With {.ID = "D11", .Month = 1, .Year = 2024, .Amount = 2})
+        Assert.Equal(2, DE_depEntriesBus.GetListHash().Count)
+        Assert.False(DE_depEntriesBus.isExist("D1", 1, 2024))
+    End Sub
+
+    <Fact>
     Public Sub DeferredExpenseEntriesAreKeyedByExpenseMonthAndYear()
         For month As Integer = 1 To 2
             DE_depEntriesBus.AddNew(New DE_depEntriesEntity With {.ID = "D1", .Month = month, .Year = 2024, .Amount = 100 * month})
