@@ -312,18 +312,20 @@ END //
 CREATE PROCEDURE Invoice_UpdateStatus(p_ID VARCHAR(50), p_Status INT)
   UPDATE Invoice SET Status = p_Status WHERE ID = p_ID //
 -- The purchase lines that the invoices of the declaration item and month cover, with the invoice.
-CREATE PROCEDURE Invoice_SelectAllImportProduct(p_DeclareItem INT, p_Month INT, p_Year INT)
+CREATE PROCEDURE Invoice_SelectAllImportProduct(p_DeclareItem INT, p_Month INT, p_Year INT, p_Search VARCHAR(255))
   SELECT i.ID AS InvoiceID, i.Serial, i.InvoiceNumber, i.Date, i.ObjectName, i.TaxCode,
          d.ID AS ImportDetailID, d.ImportID, d.ProductID, d.Quantity, d.Price, d.Amount, d.TaxAmount, d.Description
   FROM Invoice i JOIN Invoice_impdt l ON l.InvoiceID = i.ID JOIN ImportDetail d ON d.ID = l.ImportDetailID
   WHERE i.DeclareItemID = p_DeclareItem AND MONTH(i.Date) = p_Month AND YEAR(i.Date) = p_Year
+    AND CONCAT_WS(' ', i.InvoiceNumber, i.ObjectName, i.TaxCode, d.ProductID, d.Description) LIKE CONCAT('%', COALESCE(p_Search, ''), '%')
   ORDER BY i.Date, i.InvoiceNumber, d.ID //
 -- The sale lines that the invoices of the declaration item and month cover, with the invoice.
-CREATE PROCEDURE Invoice_SelectAllExportProduct(p_DeclareItem INT, p_Month INT, p_Year INT)
+CREATE PROCEDURE Invoice_SelectAllExportProduct(p_DeclareItem INT, p_Month INT, p_Year INT, p_Search VARCHAR(255))
   SELECT i.ID AS InvoiceID, i.Serial, i.InvoiceNumber, i.Date, i.ObjectName, i.TaxCode,
          d.ID AS ExportDetailID, d.ExportID, d.ProductID, d.Quantity, d.Price, d.Amount, d.TaxAmount, d.Description
   FROM Invoice i JOIN Invoice_expdt l ON l.InvoiceID = i.ID JOIN ExportDetail d ON d.ID = l.ExportDetailID
   WHERE i.DeclareItemID = p_DeclareItem AND MONTH(i.Date) = p_Month AND YEAR(i.Date) = p_Year
+    AND CONCAT_WS(' ', i.InvoiceNumber, i.ObjectName, i.TaxCode, d.ProductID, d.Description) LIKE CONCAT('%', COALESCE(p_Search, ''), '%')
   ORDER BY i.Date, i.InvoiceNumber, d.ID //
 
 -- Invoice types.

@@ -204,6 +204,7 @@ Public Class InvoiceBus
         lst.Add(New SqlParamValueEntity("DeclareItem", declareItem))
         lst.Add(New SqlParamValueEntity("Month", month))
         lst.Add(New SqlParamValueEntity("Year", year))
+        lst.Add(New SqlParamValueEntity("Search", strSearch))
         Dim ds As DataSet = InvoiceDataAccess.GetActionByAr(sqlStr, lst)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
@@ -221,6 +222,7 @@ Public Class InvoiceBus
         lst.Add(New SqlParamValueEntity("DeclareItem", declareItem))
         lst.Add(New SqlParamValueEntity("Month", month))
         lst.Add(New SqlParamValueEntity("Year", year))
+        lst.Add(New SqlParamValueEntity("Search", strSearch))
         Dim ds As DataSet = InvoiceDataAccess.GetActionByAr(sqlStr, lst)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
