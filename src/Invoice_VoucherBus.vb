@@ -119,7 +119,7 @@ Public Class Invoice_VoucherBus
     End Function
 
     ''' <summary>
-    ''' Returns the first cell of the first row as text, or "" when no result set comes back.
+    ''' Returns the first cell of the first row as text, or "" when no row comes back.
     ''' Callers get no other status.
     ''' </summary>
     Public Shared Function CheckForPrintInvoice(ByVal voucherID As String, ByVal seriNumber As String, ByVal invoiceNumber As String, ByVal invoiceDate As Date) As String
@@ -133,7 +133,7 @@ Public Class Invoice_VoucherBus
         lst.Add(New SqlParamValueEntity("InvoiceNumber", invoiceNumber))
         lst.Add(New SqlParamValueEntity("InvoiceDate", invoiceDate))
         ds = Invoice_VoucherDataAccess.GetActionByAr(strSql, lst)
-        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
+        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             dt = ds.Tables(0)
             Return dt.Rows(0).Item(0) & String.Empty
         End If
@@ -160,7 +160,7 @@ Public Class Invoice_VoucherBus
 
     ''' <summary>
     ''' CInt rounds half to even, so a stored 7.5 reads as 8 and 8.5 also as 8. A DBNull cell
-    ''' throws InvalidCastException. 0 is returned when no result set comes back, which looks
+    ''' throws InvalidCastException. 0 is returned when no row comes back, which looks
     ''' the same as a real zero rate.
     ''' </summary>
     Public Shared Function GetTaxRateValue(ByVal voucherID As String, ByVal type As String) As Integer
@@ -171,7 +171,7 @@ Public Class Invoice_VoucherBus
         lst.Add(New SqlParamValueEntity("VoucherID", voucherID))
         lst.Add(New SqlParamValueEntity("TaxType", type))
         ds = Invoice_VoucherDataAccess.GetActionByAr(strSql, lst)
-        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
+        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             dt = ds.Tables(0)
             Return CInt(dt.Rows(0).Item(0))
         End If
@@ -179,7 +179,7 @@ Public Class Invoice_VoucherBus
     End Function
     ''' <summary>
     ''' Same shape as GetTaxRateValue: the first cell goes through CInt, and 0 is returned when
-    ''' no result set comes back.
+    ''' no row comes back.
     ''' </summary>
     Public Shared Function GetPrintNumberByVoucherID(ByVal voucherID As String) As Integer
         strSql = SqlAction.SelectParam
@@ -188,7 +188,7 @@ Public Class Invoice_VoucherBus
         Dim dt As New DataTable()
         lst.Add(New SqlParamValueEntity("VoucherID", voucherID))
         ds = Invoice_VoucherDataAccess.GetActionByAr(strSql, lst)
-        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
+        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 AndAlso ds.Tables(0).Rows.Count > 0 Then
             dt = ds.Tables(0)
             Return CInt(dt.Rows(0).Item(0))
         End If
