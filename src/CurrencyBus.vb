@@ -81,9 +81,8 @@ Public Class CurrencyBus
     End Function
     Public Shared Function isExist(ByVal ID As String) As Boolean
         Dim hs As Hashtable = GetListHash()
-        ' The ID is looked up as given, so it matches only when the caller passes it in upper
-        ' case.
-        If hs.ContainsKey(ID) Then
+        ' Upper-casing matches the keys built in GetListHash, as CustomerTypeBus does.
+        If hs.ContainsKey(ID.ToUpper) Then
             Return True
         Else
             Return False

@@ -214,9 +214,9 @@ Public Class SaleReturnBus
             Dim val As String = ds.Tables(0).Rows(0)(0).ToString
             Dim isAddMonthYear As Boolean = True
             ' The month/year suffix is appended unless the IsAddMonthYear setting holds
-            ' exactly "True". A missing setting keeps the suffix.
+            ' exactly "False". A missing setting keeps the suffix.
             If Not ConfigBus.GetItemByKey("IsAddMonthYear") Is Nothing Then
-                If ConfigBus.GetItemByKey("IsAddMonthYear").Value & String.Empty = "True" Then
+                If ConfigBus.GetItemByKey("IsAddMonthYear").Value & String.Empty = "False" Then
                     isAddMonthYear = False
                 End If
             End If

@@ -111,7 +111,7 @@ Public Class SectionDetailBus
     Public Shared Function GetMaxID() As Integer
         Dim arr As New ArrayList
         sqlStr = "GetMaxID"
-        ' GetMaxID sends the shared objDtl as the last call in this class on this thread left it, or Nothing
+        ' GetMaxID sends objDtl as the last call in this class on this thread left it, or Nothing
         ' before any call. The first cell converts to Integer, so no rows or a DBNull throws. 0
         ' means only that no data set came back.
         Dim ds As DataSet = SectionDetailDataAccess.GetAction(sqlStr, objDtl)

@@ -27,10 +27,10 @@ Public Class CurrencyTests
     End Sub
 
     <Fact>
-    Public Sub IsExistMatchesTheUpperCaseKeyOnly()
+    Public Sub IsExistMatchesTheIDInAnyCase()
         CurrencyBus.AddNew(New CurrencyEntity With {.ID = "eur", .Name = "Euro"})
         Assert.True(CurrencyBus.isExist("EUR"))
-        Assert.False(CurrencyBus.isExist("eur"))
+        Assert.True(CurrencyBus.isExist("eur"))
         Assert.False(CurrencyBus.isExist("GBP"))
     End Sub
 End Class

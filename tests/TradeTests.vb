@@ -101,7 +101,7 @@ Public Class TradeTests
         Assert.Equal("0001R1123", SaleReturnBus.GetNewNumberSaleReturn(11, 2023))
         ConfigBus.Save(New ConfigEntity With {.Name = "ExpenditureNumberContainsMonth", .Value = "0"})
         ConfigBus.Save(New ConfigEntity With {.Name = "allowNumberDuplicated", .Value = "0"})
-        ConfigBus.Save(New ConfigEntity With {.Name = "IsAddMonthYear", .Value = "True"})
+        ConfigBus.Save(New ConfigEntity With {.Name = "IsAddMonthYear", .Value = "False"})
         Assert.Equal("0043", ImportBus.GetNewNumberImport(1, 3, 2023))
         Assert.Equal("0000", ImportBus.GetNewNumberImport(1, 4, 2023))
         Assert.Equal("0008", ExportBus.GetNewNumberExport(1, 3, 2023))
