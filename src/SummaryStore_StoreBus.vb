@@ -38,8 +38,8 @@ Public Class SummaryStore_StoreBus
     End Function
 
     ''' <summary>
-    ''' The key is the two IDs joined with no separator. For example, "S1" &amp; "23" and "S12"
-    ''' &amp; "3" both give "S123". Such a collision, or a repeated pair, makes Hashtable.Add throw.
+    ''' The key is the two IDs joined with no separator, the form isExist takes. For example,
+    ''' "S1" &amp; "23" and "S12" &amp; "3" both give "S123"; such a collision keeps the later row.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
@@ -48,7 +48,7 @@ Public Class SummaryStore_StoreBus
         If Not ds Is Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim obj As New SummaryStore_StoreEntity(row)
-                result.Add(obj.SummaryStoreID & obj.StoreID, obj)
+                result(obj.SummaryStoreID & obj.StoreID) = obj
             Next
         End If
         Return result

@@ -49,9 +49,10 @@ Public Class User_BranchBus
 
             For Each row As DataRow In reader.Tables(0).Rows
                 item = New User_BranchEntity(row)
-                ' The key is UserID and BranchID joined with no separator. For example, "u12" and
-                ' "B3" give "u12B3". A repeated key makes Hashtable.Add throw ArgumentException.
-                dictiory.Add(item.UserID + item.BranchID, item)
+                ' The key is UserID and BranchID joined with no separator, the form isExist takes.
+                ' For example, "u12" and "B3" give "u12B3"; a pair that joins to the same text
+                ' keeps the later row.
+                dictiory(item.UserID + item.BranchID) = item
             Next
         End If
 

@@ -48,6 +48,10 @@ Public Class ProductTests
         SummaryStore_StoreBus.AddNew(New SummaryStore_StoreEntity With {.SummaryStoreID = "G1", .StoreID = "S2"})
         Assert.Equal(2, SummaryStore_StoreBus.ListBySummaryStoreID("G1").Count)
         Assert.True(SummaryStore_StoreBus.isExist("G1S2"))
+        ' "G1S" with "2" joins to the same text as "G1" with "S2".
+        SummaryStore_StoreBus.AddNew(New SummaryStore_StoreEntity With {.SummaryStoreID = "G1S", .StoreID = "2"})
+        Assert.True(SummaryStore_StoreBus.isExist("G1S2"))
+        SummaryStore_StoreBus.Delete(New SummaryStore_StoreEntity With {.SummaryStoreID = "G1S", .StoreID = "2"})
         SummaryStore_StoreBus.Delete(New SummaryStore_StoreEntity With {.SummaryStoreID = "G1", .StoreID = "S2"})
         Assert.Empty(SummaryStore_StoreBus.ListByStoreID("S2"))
         Assert.Equal("Yard", CType(StoreBus.SearchByName("ar")(0), StoreEntity).Name)

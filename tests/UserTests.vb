@@ -69,6 +69,9 @@ Public Class UserTests
         Assert.True(User_BranchBus.isExist("u1B2"))
         Assert.False(User_BranchBus.isExist("u2B1"))
         Assert.Equal(3, User_BranchBus.GetListArr().Count)
+        ' "u1B" with "2" joins to the same text as "u1" with "B2".
+        User_BranchBus.AddNew(New User_BranchEntity With {.UserID = "u1B", .BranchID = "2"})
+        Assert.True(User_BranchBus.isExist("u1B2"))
         Assert.Equal("User_Branch", User_BranchBus.GetListTable().TableName)
         Assert.Null(User_BranchBus.GetItemByKey("u2", "B1"))
     End Sub
