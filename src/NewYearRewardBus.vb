@@ -51,7 +51,7 @@ Public Class NewYearRewardBus
         End If
     End Function
     ''' <summary>
-    ''' The key is PositionID followed directly by SeniorityID, e.g. "P1" and 2 give "P12". isExist
+    ''' The key is PositionID, a tab and SeniorityID, e.g. "P1" and 2 give "P1<tab>2". isExist
     ''' builds the same form. Hashtable.Add throws on a repeated key, and nothing here catches it.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
@@ -62,7 +62,7 @@ Public Class NewYearRewardBus
         If ds IsNot Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim _Entity As New EntityTier.NewYearRewardEntity(dr)
-                responce.Add(_Entity.PositionID & _Entity.SeniorityID.ToString, _Entity)
+                responce.Add(_Entity.PositionID & vbTab & _Entity.SeniorityID.ToString, _Entity)
             Next
         End If
         Return responce
@@ -113,7 +113,7 @@ Public Class NewYearRewardBus
     ''' </summary>
     Public Shared Function isExist(ByVal positionID As String, ByVal seniorityID As Integer) As Boolean
         Dim listHash As Hashtable = GetListHash()
-        If listHash.ContainsKey(positionID + seniorityID.ToString) Then
+        If listHash.ContainsKey(positionID + vbTab + seniorityID.ToString) Then
             Return True
         Else
             Return False

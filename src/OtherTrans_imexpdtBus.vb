@@ -53,8 +53,8 @@ Public Class OtherTrans_imexpdtBus
         Return table
     End Function
     ''' <summary>
-    ''' The key is ImexpDetailID.ToUpper followed by OtherTransID.ToUpper, so "ab1" and "t9" give
-    ''' "AB1T9". A Nothing ID throws on ToUpper, and a repeated key makes Hashtable.Add throw.
+    ''' The key is ImexpDetailID.ToUpper, a tab and OtherTransID.ToUpper, so "ab1" and "t9" give
+    ''' "AB1<tab>T9". A Nothing ID throws on ToUpper, and a repeated key makes Hashtable.Add throw.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim table As New Hashtable()
@@ -63,7 +63,7 @@ Public Class OtherTrans_imexpdtBus
         If ds IsNot Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim entity As New OtherTrans_imexpdtEntity(row)
-                table.Add(entity.ImexpDetailID.ToUpper + entity.OtherTransID.ToUpper, entity)
+                table.Add(entity.ImexpDetailID.ToUpper + vbTab + entity.OtherTransID.ToUpper, entity)
             Next
         End If
         Return table
@@ -113,7 +113,7 @@ Public Class OtherTrans_imexpdtBus
     ''' IDs must be non-Nothing, and every call reloads all links.
     ''' </summary>
     Public Shared Function isExist(ByVal imexpDetailID As String, ByVal otherTransID As String) As Boolean
-        If GetListHash.ContainsKey(imexpDetailID.ToUpper + otherTransID.ToUpper) Then
+        If GetListHash.ContainsKey(imexpDetailID.ToUpper + vbTab + otherTransID.ToUpper) Then
             Return True
         End If
         Return False

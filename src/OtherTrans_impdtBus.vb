@@ -53,8 +53,8 @@ Public Class OtherTrans_impdtBus
         Return table
     End Function
     ''' <summary>
-    ''' The key is ImportDetailID.ToUpper followed by OtherTransID.ToUpper, so "im7" and "ot2" give
-    ''' "IM7OT2". A Nothing ID throws on ToUpper, and a repeated key makes Hashtable.Add throw.
+    ''' The key is ImportDetailID.ToUpper, a tab and OtherTransID.ToUpper, so "im7" and "ot2" give
+    ''' "IM7<tab>OT2". A Nothing ID throws on ToUpper, and a repeated key makes Hashtable.Add throw.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim table As New Hashtable()
@@ -63,7 +63,7 @@ Public Class OtherTrans_impdtBus
         If ds IsNot Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim entity As New OtherTrans_impdtEntity(row)
-                table.Add(entity.ImportDetailID.ToUpper + entity.OtherTransID.ToUpper, entity)
+                table.Add(entity.ImportDetailID.ToUpper + vbTab + entity.OtherTransID.ToUpper, entity)
             Next
         End If
         Return table
@@ -114,7 +114,7 @@ Public Class OtherTrans_impdtBus
     ''' reloads every link, and a Nothing argument throws.
     ''' </summary>
     Public Shared Function isExist(ByVal importDetailID As String, ByVal otherTransID As String) As Boolean
-        If GetListHash.ContainsKey(importDetailID.ToUpper + otherTransID.ToUpper) Then
+        If GetListHash.ContainsKey(importDetailID.ToUpper + vbTab + otherTransID.ToUpper) Then
             Return True
         End If
         Return False
