@@ -125,7 +125,7 @@ Public Class PeriodEndTests
     Private Const Balances As String = "SELECT (SELECT COUNT(*) FROM TaxDeclareReport_balance) + (SELECT COUNT(*) FROM CompanyIncomeTax_balance)" &
                                        " + (SELECT COUNT(*) FROM FinancialInterpretation_balance)"
 
-    ' An opening balance and three vouchers of three areas.
+    ' An opening balance, a row in each of the five tables that Vouchers counts and in each of the three that Balances counts.
     Private Shared Sub Fill()
         AccBalanceBus.Save(New AccBalanceEntity With {.AccountID = "9991", .CurrencyID = "VND", .Year = 2035, .OpenDebitVND = 1})
         AutoCloseEntriesBus.InsertOther("KC", "1", "9991", Nothing, Nothing, "9992", Nothing, Nothing, "VND", 5, 5, "x", 1, Nothing, "admin", 1, 1, 2035)
