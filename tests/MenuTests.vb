@@ -56,16 +56,16 @@ Public Class MenuTests
 
     <Fact>
     Public Sub OrderShiftsOnInsertRemoveIncreaseAndDecrease()
-        Dim parent As New MenuEntity With {.parentID = "01", .orderDisplay = 2}
-        MenuBus.UpdateOrderDisplayForInsert(parent)
+        Dim place As New MenuEntity With {.parentID = "01", .orderDisplay = 2}
+        MenuBus.UpdateOrderDisplayForInsert(place)
         AddItem("014", "01", "Branches", "frmBranch", 2)
         Assert.Equal({"011", "014", "012", "013"}, Children("01"))
         MenuBus.Delete("014")
-        MenuBus.UpdateOrderDisplayForRemove(parent)
+        MenuBus.UpdateOrderDisplayForRemove(place)
         Assert.Equal({1, 2, 3}, MenuBus.getListMenuByParentID_("01").Rows.Cast(Of DataRow)().Select(Function(r) CInt(r("orderDisplay"))).ToArray())
-        MenuBus.UpdateOrderDisplayForIncrease(1, 3, parent)
+        MenuBus.UpdateOrderDisplayForIncrease(1, 3, place)
         Assert.Equal({"012", "013", "011"}, Children("01"))
-        MenuBus.UpdateOrderDisplayForDecrease(3, 2, parent)
+        MenuBus.UpdateOrderDisplayForDecrease(3, 2, place)
         Assert.Equal({"012", "011", "013"}, Children("01"))
         Assert.Equal({"01", "02"}, Children("0"))
     End Sub
