@@ -22,12 +22,12 @@ Public Class ReportDebtTests
     End Sub
 
     Private Shared Sub Voucher(ByVal id As String, ByVal day As Date, ByVal currency As String, ByVal amount As Double, ByVal converted As Double,
-                               ByVal debit As String, ByVal debit1 As String, ByVal debit2 As String, ByVal credit As String,
-                               ByVal credit1 As String, Optional ByVal credit2 As String = Nothing)
+                               ByVal debit As String, ByVal debitDetail1 As String, ByVal debitDetail2 As String, ByVal credit As String,
+                               ByVal creditDetail1 As String, Optional ByVal creditDetail2 As String = Nothing)
         OtherTransBus.AddNew(New OtherTransEntity With {.ID = id, .TransTypeID = 1, .Number = id, .[Date] = day})
         OtherTransDetailBus.AddNew(New OtherTransDetailEntity With {.ID = id & "a", .OtherTransID = id, .CurrencyID = currency,
-                                   .Amount = amount, .ConvertedAmount = converted, .DebitAccount = debit, .DebitDetail1 = debit1,
-                                   .DebitDetail2 = debit2, .CreditAccount = credit, .CreditDetail1 = credit1, .CreditDetail2 = credit2})
+                                   .Amount = amount, .ConvertedAmount = converted, .DebitAccount = debit, .DebitDetail1 = debitDetail1,
+                                   .DebitDetail2 = debitDetail2, .CreditAccount = credit, .CreditDetail1 = creditDetail1, .CreditDetail2 = creditDetail2})
     End Sub
 
     ' "key:value" for each row, the key the non-empty cells of the key columns joined by '-'.
