@@ -7,7 +7,7 @@ Public Class RecoverVoucherDeletedBus
     ''' Overwritten with the procedure name at the start of every method and read right after by the
     ''' data-access call in that same method. No value carries over between calls.
     ''' </summary>
-    <ThreadStatic()> Private Shared it As String = String.Empty
+    <ThreadStatic()> Private Shared procName As String = String.Empty
 
     ''' <summary>
     ''' Lists every deleted voucher for one month and year, across all voucher kinds. Month and year
@@ -16,7 +16,7 @@ Public Class RecoverVoucherDeletedBus
     ''' </summary>
     Public Shared Function ListAll(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedGetAll"
+            procName = "spRecoverVoucherDeletedGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -27,7 +27,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Year", year))
 
             ' The whole result is fetched as a DataSet, but only its first result set is used.
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             ' This relies on the procedure returning at least one result set. Any further result
             ' sets are ignored.
             If ds IsNot Nothing Then Return ds.Tables(0)
@@ -46,7 +46,7 @@ Public Class RecoverVoucherDeletedBus
     ''' </summary>
     Public Shared Function ListReceipt(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedReceiptGetAll"
+            procName = "spRecoverVoucherDeletedReceiptGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -58,7 +58,7 @@ Public Class RecoverVoucherDeletedBus
             ' procedure.
             pList.Add(New SqlParamValueEntity("@TypeID", typeID))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -67,7 +67,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListExpense(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedExpenseGetAll"
+            procName = "spRecoverVoucherDeletedExpenseGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -77,7 +77,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Year", year))
             pList.Add(New SqlParamValueEntity("@TypeID", typeID))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -86,7 +86,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListDebitNote(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedDebitNoteGetAll"
+            procName = "spRecoverVoucherDeletedDebitNoteGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -96,7 +96,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Year", year))
             pList.Add(New SqlParamValueEntity("@TypeID", typeID))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -105,7 +105,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListCreditNote(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedCreditNoteGetAll"
+            procName = "spRecoverVoucherDeletedCreditNoteGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -115,7 +115,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Year", year))
             pList.Add(New SqlParamValueEntity("@TypeID", typeID))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -124,7 +124,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListBank(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedBankGetAll"
+            procName = "spRecoverVoucherDeletedBankGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -134,7 +134,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Year", year))
             pList.Add(New SqlParamValueEntity("@TypeID", typeID))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -147,7 +147,7 @@ Public Class RecoverVoucherDeletedBus
     ''' </summary>
     Public Shared Function ListOthers(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedOthersGetAll"
+            procName = "spRecoverVoucherDeletedOthersGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -156,7 +156,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -165,7 +165,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListImport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedImportGetAll"
+            procName = "spRecoverVoucherDeletedImportGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -174,7 +174,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -183,7 +183,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListExport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedExportGetAll"
+            procName = "spRecoverVoucherDeletedExportGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -192,7 +192,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -201,7 +201,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListInnerImExport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedInnerImExportGetAll"
+            procName = "spRecoverVoucherDeletedInnerImExportGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -210,7 +210,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -219,7 +219,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListSaleReturn(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedSaleReturnGetAll"
+            procName = "spRecoverVoucherDeletedSaleReturnGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -228,7 +228,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -237,7 +237,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListStockTransfer(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedStockTransferGetAll"
+            procName = "spRecoverVoucherDeletedStockTransferGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -246,7 +246,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -255,7 +255,7 @@ Public Class RecoverVoucherDeletedBus
     End Function
     Public Shared Function ListOffBalanceItem(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            it = "spRecoverVoucherDeletedOffBalanceItemGetAll"
+            procName = "spRecoverVoucherDeletedOffBalanceItemGetAll"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -264,7 +264,7 @@ Public Class RecoverVoucherDeletedBus
             pList.Add(New SqlParamValueEntity("@Month", month))
             pList.Add(New SqlParamValueEntity("@Year", year))
 
-            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            Dim ds As DataSet = RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             If ds IsNot Nothing Then Return ds.Tables(0)
             Return New DataTable
         Catch ex As Exception
@@ -278,7 +278,7 @@ Public Class RecoverVoucherDeletedBus
     ''' </summary>
     Public Shared Function RecoverVoucherByID_tableName(ByVal ID As String, ByVal tableName As String) As Integer
         Try
-            it = "spRecoverVoucherDeletedGetAllItemByID"
+            procName = "spRecoverVoucherDeletedGetAllItemByID"
 
             'Create the ArrayList for storing the parameters
             Dim pList As New ArrayList
@@ -291,7 +291,7 @@ Public Class RecoverVoucherDeletedBus
 
             ' The DataSet returned here is discarded. Success is judged only by whether this call
             ' throws.
-            DataAccessTier.RecoverVoucherDeletedDataAccess.GetActionByAr(it, pList)
+            DataAccessTier.RecoverVoucherDeletedDataAccess.GetActionByAr(procName, pList)
             ' Always 1 when the call completes. A caller cannot tell from the return value whether
             ' any row was actually restored.
             Return 1
