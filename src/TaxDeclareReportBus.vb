@@ -15,7 +15,7 @@ Public Class TaxDeclareReportBus
     <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        Dim prj As TaxDeclareReportEntity
+        Dim item As TaxDeclareReportEntity
         Dim row As DataRow
 
         _functionName = SQL_COMMAND.SELECT_ALL
@@ -24,8 +24,8 @@ Public Class TaxDeclareReportBus
             ' Tables(0) is read without checking Tables.Count, so a DataSet with no tables throws.
             ' A DataSet of Nothing gives an empty list.
             For Each row In ds.Tables(0).Rows
-                prj = New TaxDeclareReportEntity(row)
-                lst.Add(prj)
+                item = New TaxDeclareReportEntity(row)
+                lst.Add(item)
             Next
         End If
         Return lst
@@ -48,7 +48,7 @@ Public Class TaxDeclareReportBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim lst As New Hashtable
-        Dim prj As TaxDeclareReportEntity
+        Dim item As TaxDeclareReportEntity
         Dim row As DataRow
         Dim ds As DataSet
 
@@ -56,9 +56,9 @@ Public Class TaxDeclareReportBus
         ds = TaxDeclareReportDataAccess.GetAction(SQL_COMMAND.SELECT_ALL, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TaxDeclareReportEntity(row)
+                item = New TaxDeclareReportEntity(row)
                 ' Hashtable.Add throws ArgumentException on a duplicate ID.
-                lst.Add(prj.ID, prj)
+                lst.Add(item.ID, item)
             Next
         End If
         Return lst

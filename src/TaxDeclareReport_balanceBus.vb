@@ -19,7 +19,7 @@ Public Class TaxDeclareReport_balanceBus
     <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        Dim prj As TaxDeclareReport_balanceEntity
+        Dim item As TaxDeclareReport_balanceEntity
         Dim row As DataRow
 
 
@@ -29,15 +29,15 @@ Public Class TaxDeclareReport_balanceBus
         Dim ds As DataSet = TaxDeclareReport_balanceDataAccess.GetAction(_functionName, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TaxDeclareReport_balanceEntity(row)
-                lst.Add(prj)
+                item = New TaxDeclareReport_balanceEntity(row)
+                lst.Add(item)
             Next
         End If
         Return lst
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim lst As New Hashtable
-        Dim prj As TaxDeclareReport_balanceEntity
+        Dim item As TaxDeclareReport_balanceEntity
         Dim row As DataRow
         Dim ds As DataSet
 
@@ -45,10 +45,10 @@ Public Class TaxDeclareReport_balanceBus
         ds = TaxDeclareReport_balanceDataAccess.GetAction(SQL_COMMAND.SELECT_ALL, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TaxDeclareReport_balanceEntity(row)
+                item = New TaxDeclareReport_balanceEntity(row)
                 ' A balance row is looked up by ID, month and year, so all three make the key, a tab
                 ' between each.
-                lst.Add(prj.ID & vbTab & prj.Month & vbTab & prj.Year, prj)
+                lst.Add(item.ID & vbTab & item.Month & vbTab & item.Year, item)
             Next
         End If
         Return lst

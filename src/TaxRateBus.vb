@@ -14,15 +14,15 @@ Public Class TaxRateBus
     <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        Dim prj As TaxRateEntity
+        Dim item As TaxRateEntity
         Dim row As DataRow
 
         _functionName = SQL_COMMAND.SELECT_ALL
         Dim ds As DataSet = TaxRateDataAccess.GetAction(_functionName, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TaxRateEntity(row)
-                lst.Add(prj)
+                item = New TaxRateEntity(row)
+                lst.Add(item)
             Next
         End If
         Return lst
@@ -46,7 +46,7 @@ Public Class TaxRateBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim lst As New Hashtable
-        Dim prj As TaxRateEntity
+        Dim item As TaxRateEntity
         Dim row As DataRow
         Dim ds As DataSet
 
@@ -54,11 +54,11 @@ Public Class TaxRateBus
         ds = TaxRateDataAccess.GetAction(SQL_COMMAND.SELECT_ALL, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TaxRateEntity(row)
+                item = New TaxRateEntity(row)
                 ' Keys are upper-cased, so "r1" and "R1" land on the same key and the second Add
                 ' throws ArgumentException. A row whose ID is Nothing throws
                 ' NullReferenceException.
-                lst.Add(prj.ID.ToUpper, prj)
+                lst.Add(item.ID.ToUpper, item)
             Next
         End If
         Return lst

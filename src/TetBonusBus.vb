@@ -15,7 +15,7 @@ Public Class TetBonusBus
     <ThreadStatic()> Private Shared _functionName As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
-        Dim prj As TetBonusEntity
+        Dim item As TetBonusEntity
         Dim row As DataRow
 
         _functionName = SQL_COMMAND.SELECT_ALL
@@ -24,8 +24,8 @@ Public Class TetBonusBus
             ' Tables(0) is read without checking Tables.Count. A DataSet of Nothing gives an empty
             ' list.
             For Each row In ds.Tables(0).Rows
-                prj = New TetBonusEntity(row)
-                lst.Add(prj)
+                item = New TetBonusEntity(row)
+                lst.Add(item)
             Next
         End If
         Return lst
@@ -49,7 +49,7 @@ Public Class TetBonusBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim lst As New Hashtable
-        Dim prj As TetBonusEntity
+        Dim item As TetBonusEntity
         Dim row As DataRow
         Dim ds As DataSet
 
@@ -57,10 +57,10 @@ Public Class TetBonusBus
         ds = TetBonusDataAccess.GetAction(SQL_COMMAND.SELECT_ALL, Nothing)
         If (Not ds Is Nothing) Then
             For Each row In ds.Tables(0).Rows
-                prj = New TetBonusEntity(row)
+                item = New TetBonusEntity(row)
                 ' Unlike TaxRateBus, the ID is used as is, so these keys are case-sensitive.
                 ' Duplicate IDs make Add throw ArgumentException.
-                lst.Add(prj.ID, prj)
+                lst.Add(item.ID, item)
             Next
         End If
         Return lst
