@@ -43,7 +43,7 @@ Public Class ToolEntriesBus
     End Function
     Public Shared Function GetListHash() As Hashtable
 
-        Dim dictiory As New Hashtable
+        Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
         Dim reader As DataSet = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
@@ -53,13 +53,13 @@ Public Class ToolEntriesBus
                 item = New ToolEntriesEntity(row)
                 ' The key is ID, month and year as text with a tab between each. For example, ID
                 ' 7, month 3 and year 2024 give "7<tab>3<tab>2024".
-                dictiory.Add(item.ID.ToString + vbTab + item.Month.ToString + vbTab + item.Year.ToString, item)
+                dictionary.Add(item.ID.ToString + vbTab + item.Month.ToString + vbTab + item.Year.ToString, item)
             Next
 
 
         End If
 
-        Return dictiory
+        Return dictionary
 
     End Function
     ''' <summary>

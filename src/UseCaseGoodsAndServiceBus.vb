@@ -38,7 +38,7 @@ Public Class UseCaseGoodsAndServiceBus
         End If
     End Function
     Public Shared Function GetListHash() As Hashtable
-        Dim dictiory As New Hashtable
+        Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
         Dim reader As DataSet = UseCaseGoodsAndServiceDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
@@ -49,13 +49,13 @@ Public Class UseCaseGoodsAndServiceBus
                 ' The ID object itself is the key, so matching uses its Equals and GetHashCode. A
                 ' boxed Integer 5 and a boxed Long 5 are different keys. A Nothing ID makes Add
                 ' throw ArgumentNullException, and a repeated one throws ArgumentException.
-                dictiory.Add(item.ID, item)
+                dictionary.Add(item.ID, item)
             Next
 
 
         End If
 
-        Return dictiory
+        Return dictionary
 
     End Function
     ''' <summary>

@@ -41,7 +41,7 @@ Public Class User_BranchBus
     End Function
     Public Shared Function GetListHash() As Hashtable
 
-        Dim dictiory As New Hashtable
+        Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
         Dim reader As DataSet = User_BranchDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
@@ -52,11 +52,11 @@ Public Class User_BranchBus
                 ' The key is UserID and BranchID joined with no separator, the form isExist takes.
                 ' For example, "u12" and "B3" give "u12B3"; a pair that joins to the same text
                 ' keeps the later row.
-                dictiory(item.UserID + item.BranchID) = item
+                dictionary(item.UserID + item.BranchID) = item
             Next
         End If
 
-        Return dictiory
+        Return dictionary
 
     End Function
     Public Shared Function GetItemByKey(ByVal UserID As String, ByVal BranchID As String) As User_BranchEntity

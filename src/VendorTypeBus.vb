@@ -40,7 +40,7 @@ Public Class VendorTypeBus
     End Function
     Public Shared Function GetListHash() As Hashtable
 
-        Dim dictiory As New Hashtable
+        Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
         Dim reader As DataSet = VendorTypeDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
@@ -51,13 +51,13 @@ Public Class VendorTypeBus
                 ' IDs are upper-cased with the current culture so that isExist ignores case. Two
                 ' rows differing only in case give one key, and Add then throws ArgumentException.
                 ' A Nothing ID throws NullReferenceException here.
-                dictiory.Add(item.ID.ToUpper, item)
+                dictionary.Add(item.ID.ToUpper, item)
             Next
 
 
         End If
 
-        Return dictiory
+        Return dictionary
 
     End Function
     Public Shared Function GetItemByKey(ByVal ID As String) As VendorTypeEntity

@@ -43,7 +43,7 @@ Public Class WipBus
     End Function
     Public Shared Function GetListHash() As Hashtable
 
-        Dim dictiory As New Hashtable
+        Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
         Dim reader As DataSet = WipDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
@@ -53,11 +53,11 @@ Public Class WipBus
                 item = New WipEntity(row)
                 ' The key is store, product and year with a tab between each. For example, "S01",
                 ' "P7" and 2023 give "S01<tab>P7<tab>2023".
-                dictiory.Add(item.StoreID + vbTab + item.ProductID + vbTab + item.Year.ToString, item)
+                dictionary.Add(item.StoreID + vbTab + item.ProductID + vbTab + item.Year.ToString, item)
             Next
         End If
 
-        Return dictiory
+        Return dictionary
 
     End Function
     ''' <summary>
