@@ -82,7 +82,7 @@ Public Class ToolEntriesBus
     Public Shared Function AddNew(ByVal obj As ToolEntriesEntity) As Integer
 
         mStrQuery = AppConstants.INSERT_NEW
-        Dim reader = ToolEntriesDataAccess.GetAction(mStrQuery, obj)
+        ToolEntriesDataAccess.GetAction(mStrQuery, obj)
         ' Returns 1 whatever happened, because the GetAction result is ignored.
         Return 1
 
@@ -90,19 +90,19 @@ Public Class ToolEntriesBus
 
     Public Shared Function Update(ByVal obj As ToolEntriesEntity) As Integer
         mStrQuery = AppConstants.UPDATE_BY_KEY
-        Dim reader = ToolEntriesDataAccess.GetAction(mStrQuery, obj)
+        ToolEntriesDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
 
 
     Public Shared Function Save(ByVal obj As ToolEntriesEntity) As Integer
         mStrQuery = AppConstants.SAVE_INSERT_UPDATE
-        Dim reader = ToolEntriesDataAccess.GetAction(mStrQuery, obj)
+        ToolEntriesDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As ToolEntriesEntity) As Integer
         mStrQuery = AppConstants.DELETE_BY_KEY
-        Dim reader = ToolEntriesDataAccess.GetAction(mStrQuery, obj)
+        ToolEntriesDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     ''' <summary>
@@ -139,11 +139,10 @@ Public Class ToolEntriesBus
     Public Shared Function DeleteByMonth_Year(ByVal month As Integer, ByVal year As Integer) As Integer
 
         mStrQuery = AppConstants.DELETE_BY_MONTH_YEAR
-        Dim datatable As DataTable = New DataTable()
         Dim sqlParamList = New ArrayList
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_MONTH, month))
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_YEAR, year))
-        Dim myData = ToolEntriesDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        ToolEntriesDataAccess.GetActionByAr(mStrQuery, sqlParamList)
         Return 1
     End Function
 

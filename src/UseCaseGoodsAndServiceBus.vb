@@ -76,7 +76,7 @@ Public Class UseCaseGoodsAndServiceBus
     Public Shared Function AddNew(ByVal obj As UseCaseGoodsAndServiceEntity) As Integer
 
         mStrQuery = AppConstants.INSERT_NEW
-        Dim reader = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
+        UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
         ' Returns 1 whatever happened.
         Return 1
 
@@ -84,19 +84,19 @@ Public Class UseCaseGoodsAndServiceBus
 
     Public Shared Function Update(ByVal obj As UseCaseGoodsAndServiceEntity) As Integer
         mStrQuery = AppConstants.UPDATE_BY_KEY
-        Dim reader = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
+        UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
 
 
     Public Shared Function Save(ByVal obj As UseCaseGoodsAndServiceEntity) As Integer
         mStrQuery = AppConstants.SAVE_INSERT_UPDATE
-        Dim reader = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
+        UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As UseCaseGoodsAndServiceEntity) As Integer
         mStrQuery = AppConstants.DELETE_BY_KEY
-        Dim reader = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
+        UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     ''' <summary>

@@ -92,7 +92,7 @@ Public Class User_BranchBus
     Public Shared Function AddNew(ByVal obj As User_BranchEntity) As Integer
 
         mStrQuery = AppConstants.INSERT_NEW
-        Dim reader = User_BranchDataAccess.GetAction(mStrQuery, obj)
+        User_BranchDataAccess.GetAction(mStrQuery, obj)
         ' Returns 1 whatever happened, because the GetAction result is ignored.
         Return 1
 
@@ -100,19 +100,19 @@ Public Class User_BranchBus
 
     Public Shared Function Update(ByVal obj As User_BranchEntity) As Integer
         mStrQuery = AppConstants.UPDATE_BY_KEY
-        Dim reader = User_BranchDataAccess.GetAction(mStrQuery, obj)
+        User_BranchDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
 
 
     Public Shared Function Save(ByVal obj As User_BranchEntity) As Integer
         mStrQuery = AppConstants.SAVE_INSERT_UPDATE
-        Dim reader = User_BranchDataAccess.GetAction(mStrQuery, obj)
+        User_BranchDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As User_BranchEntity) As Integer
         mStrQuery = AppConstants.DELETE_BY_KEY
-        Dim reader = User_BranchDataAccess.GetAction(mStrQuery, obj)
+        User_BranchDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     ''' <summary>
@@ -123,7 +123,7 @@ Public Class User_BranchBus
         mStrQuery = AppConstants.DELETE_BY_User_Branch
         Dim sqlParamList = New ArrayList
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_USER_ID, UserID))
-        Dim reader = User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
         Return 1
     End Function
     ''' <summary>

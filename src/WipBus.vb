@@ -79,7 +79,7 @@ Public Class WipBus
     Public Shared Function AddNew(ByVal obj As WipEntity) As Integer
 
         mStrQuery = AppConstants.INSERT_NEW
-        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        WipDataAccess.GetAction(mStrQuery, obj)
         ' Returns 1 whatever happened, because the DataSet from GetAction is ignored.
         Return 1
 
@@ -87,19 +87,19 @@ Public Class WipBus
 
     Public Shared Function Update(ByVal obj As WipEntity) As Integer
         mStrQuery = AppConstants.UPDATE_BY_KEY
-        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        WipDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
 
 
     Public Shared Function Save(ByVal obj As WipEntity) As Integer
         mStrQuery = AppConstants.SAVE_INSERT_UPDATE
-        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        WipDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     Public Shared Function Delete(ByVal obj As WipEntity) As Integer
         mStrQuery = AppConstants.DELETE_BY_KEY
-        Dim reader = WipDataAccess.GetAction(mStrQuery, obj)
+        WipDataAccess.GetAction(mStrQuery, obj)
         Return 1
     End Function
     ''' <summary>
