@@ -13,10 +13,10 @@ Public Class ToolEntriesBus
         Dim ListItems As New ArrayList
 
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = ToolEntriesDataAccess.GetAction(mStrQuery, Nothing)
+        Dim ds As DataSet = ToolEntriesDataAccess.GetAction(mStrQuery, Nothing)
 
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New ToolEntriesEntity(row)
                 ListItems.Add(item)
 
@@ -45,11 +45,11 @@ Public Class ToolEntriesBus
 
         Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+        Dim ds As DataSet = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
-        If reader Is Nothing = False Then
+        If ds Is Nothing = False Then
 
-            For Each row As DataRow In reader.Tables(0).Rows
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New ToolEntriesEntity(row)
                 ' The key is ID, month and year as text with a tab between each. For example, ID
                 ' 7, month 3 and year 2024 give "7<tab>3<tab>2024".
@@ -71,9 +71,9 @@ Public Class ToolEntriesBus
         item.ID = ID
         item.Month = month
         item.Year = year
-        Dim reader = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
-        If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New ToolEntriesEntity(reader.Tables(0).Rows(0))
+        Dim ds = ToolEntriesDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New ToolEntriesEntity(ds.Tables(0).Rows(0))
 
         End If
 

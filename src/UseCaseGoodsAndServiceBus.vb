@@ -12,10 +12,10 @@ Public Class UseCaseGoodsAndServiceBus
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, Nothing)
+        Dim ds As DataSet = UseCaseGoodsAndServiceDataAccess.GetAction(mStrQuery, Nothing)
 
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New UseCaseGoodsAndServiceEntity(row)
                 ListItems.Add(item)
 
@@ -40,11 +40,11 @@ Public Class UseCaseGoodsAndServiceBus
     Public Shared Function GetListHash() As Hashtable
         Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = UseCaseGoodsAndServiceDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+        Dim ds As DataSet = UseCaseGoodsAndServiceDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
-        If reader Is Nothing = False Then
+        If ds Is Nothing = False Then
 
-            For Each row As DataRow In reader.Tables(0).Rows
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New UseCaseGoodsAndServiceEntity(row)
                 ' The ID object itself is the key, so matching uses its Equals and GetHashCode. A
                 ' boxed Integer 5 and a boxed Long 5 are different keys. A Nothing ID makes Add
@@ -65,9 +65,9 @@ Public Class UseCaseGoodsAndServiceBus
 
         item = New UseCaseGoodsAndServiceEntity
         item.ID = ID
-        Dim reader = UseCaseGoodsAndServiceDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
-        If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New UseCaseGoodsAndServiceEntity(reader.Tables(0).Rows(0))
+        Dim ds = UseCaseGoodsAndServiceDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New UseCaseGoodsAndServiceEntity(ds.Tables(0).Rows(0))
 
         End If
 

@@ -13,10 +13,10 @@ Public Class User_BranchBus
         Dim ListItems As New ArrayList
 
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = User_BranchDataAccess.GetAction(mStrQuery, Nothing)
+        Dim ds As DataSet = User_BranchDataAccess.GetAction(mStrQuery, Nothing)
 
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New User_BranchEntity(row)
                 ListItems.Add(item)
 
@@ -43,11 +43,11 @@ Public Class User_BranchBus
 
         Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = User_BranchDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+        Dim ds As DataSet = User_BranchDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
-        If reader Is Nothing = False Then
+        If ds Is Nothing = False Then
 
-            For Each row As DataRow In reader.Tables(0).Rows
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New User_BranchEntity(row)
                 ' The key is UserID and BranchID joined with no separator, the form isExist takes.
                 ' For example, "u12" and "B3" give "u12B3"; a pair that joins to the same text
@@ -64,10 +64,10 @@ Public Class User_BranchBus
         item = New User_BranchEntity
         item.UserID = UserID
         item.BranchID = BranchID
-        Dim reader = User_BranchDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        Dim ds = User_BranchDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
         ' Returns Nothing when no row matches.
-        If Not (reader Is Nothing) AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New User_BranchEntity(reader.Tables(0).Rows(0))
+        If Not (ds Is Nothing) AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New User_BranchEntity(ds.Tables(0).Rows(0))
         End If
 
 
@@ -81,9 +81,9 @@ Public Class User_BranchBus
         item = New User_BranchEntity
         item.UserID = UserID
         item.IsPrimary = isPrimary
-        Dim reader = User_BranchDataAccess.GetAction(AppConstants.SELECT_User_PRIMARY, item)
-        If Not (reader Is Nothing) AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New User_BranchEntity(reader.Tables(0).Rows(0))
+        Dim ds = User_BranchDataAccess.GetAction(AppConstants.SELECT_User_PRIMARY, item)
+        If Not (ds Is Nothing) AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New User_BranchEntity(ds.Tables(0).Rows(0))
         End If
 
 
@@ -145,11 +145,11 @@ Public Class User_BranchBus
         mStrQuery = AppConstants.SELECT_BY_User_Branch
         Dim sqlParamList = New ArrayList
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_USER_ID, UserID))
-        Dim reader As DataSet = User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        Dim ds As DataSet = User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
 
         ' No DataSet gives an empty list, never Nothing.
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New User_BranchEntity(row)
                 ListItems.Add(item)
 
@@ -163,11 +163,11 @@ Public Class User_BranchBus
         mStrQuery = AppConstants.SELECT_BY_BRANCH
         Dim sqlParamList = New ArrayList
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_BRANCH_ID, BranchID))
-        Dim reader As DataSet = User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        Dim ds As DataSet = User_BranchDataAccess.GetActionByAr(mStrQuery, sqlParamList)
 
         ' Likewise, an empty list is returned when the DataSet is Nothing.
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New User_BranchEntity(row)
                 ListItems.Add(item)
 

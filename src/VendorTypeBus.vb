@@ -12,10 +12,10 @@ Public Class VendorTypeBus
         Dim ListItems As New ArrayList
 
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = VendorTypeDataAccess.GetAction(mStrQuery, Nothing)
+        Dim ds As DataSet = VendorTypeDataAccess.GetAction(mStrQuery, Nothing)
 
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New VendorTypeEntity(row)
                 ListItems.Add(item)
 
@@ -42,11 +42,11 @@ Public Class VendorTypeBus
 
         Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = VendorTypeDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+        Dim ds As DataSet = VendorTypeDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
-        If reader Is Nothing = False Then
+        If ds Is Nothing = False Then
 
-            For Each row As DataRow In reader.Tables(0).Rows
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New VendorTypeEntity(row)
                 ' IDs are upper-cased with the current culture so that isExist ignores case. Two
                 ' rows differing only in case give one key, and Add then throws ArgumentException.
@@ -64,10 +64,10 @@ Public Class VendorTypeBus
 
         item = New VendorTypeEntity
         item.ID = ID
-        Dim reader = VendorTypeDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        Dim ds = VendorTypeDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
         ' Returns Nothing when no row matches.
-        If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New VendorTypeEntity(reader.Tables(0).Rows(0))
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New VendorTypeEntity(ds.Tables(0).Rows(0))
 
         End If
 

@@ -13,11 +13,11 @@ Public Class WipBus
     Public Shared Function GetListArr() As ArrayList
         Dim ListItems As New ArrayList
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = WipDataAccess.GetAction(mStrQuery, Nothing)
+        Dim ds As DataSet = WipDataAccess.GetAction(mStrQuery, Nothing)
 
         ' If GetAction returns Nothing the caller gets an empty list, never Nothing.
-        If reader Is Nothing = False Then
-            For Each row As DataRow In reader.Tables(0).Rows
+        If ds Is Nothing = False Then
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New WipEntity(row)
                 ListItems.Add(item)
 
@@ -45,11 +45,11 @@ Public Class WipBus
 
         Dim dictionary As New Hashtable
         mStrQuery = AppConstants.SELECT_ALL
-        Dim reader As DataSet = WipDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
+        Dim ds As DataSet = WipDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
-        If reader Is Nothing = False Then
+        If ds Is Nothing = False Then
 
-            For Each row As DataRow In reader.Tables(0).Rows
+            For Each row As DataRow In ds.Tables(0).Rows
                 item = New WipEntity(row)
                 ' The key is store, product and year with a tab between each. For example, "S01",
                 ' "P7" and 2023 give "S01<tab>P7<tab>2023".
@@ -69,9 +69,9 @@ Public Class WipBus
         item.StoreID = storeID
         item.ProductID = productID
         item.Year = year
-        Dim reader = WipDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
-        If Not reader Is Nothing AndAlso reader.Tables(0).Rows.Count > 0 Then
-            Return New WipEntity(reader.Tables(0).Rows(0))
+        Dim ds = WipDataAccess.GetAction(AppConstants.SELECT_BY_KEY, item)
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Return New WipEntity(ds.Tables(0).Rows(0))
         End If
 
 
@@ -120,10 +120,10 @@ Public Class WipBus
         Dim sqlParamList = New ArrayList
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_MONTH, month))
         sqlParamList.Add(New SqlParamValueEntity(AppConstants.PARAM_YEAR, year))
-        Dim reader = WipDataAccess.GetActionByAr(mStrQuery, sqlParamList)
+        Dim ds = WipDataAccess.GetActionByAr(mStrQuery, sqlParamList)
         ' With no DataSet or no tables, a new empty table is returned, never Nothing.
-        If reader IsNot Nothing AndAlso reader.Tables.Count > 0 Then
-            Return reader.Tables(0)
+        If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
+            Return ds.Tables(0)
         Else
             Return New DataTable()
         End If
