@@ -7,7 +7,6 @@ Imports System.Data
 ''' </summary>
 Public Class UserBus
 
-    <ThreadStatic()> Private Shared mStrQuery As String
     <ThreadStatic()> Private Shared item As UserEntity
 
     Public Shared Sub AddNew(ByVal obj As UserEntity)
@@ -31,9 +30,7 @@ Public Class UserBus
 
     Public Shared Function ListData() As DataSet
 
-        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
-
-        Return myData
+        Return UserDataAccess.GetAction(AppConstants.SELECT_ALL, Nothing)
 
     End Function
 
@@ -53,16 +50,12 @@ Public Class UserBus
     Public Shared Function ListDataByKey(ByVal puserID As String) As DataSet
         item = New UserEntity
         item.userID = puserID
-        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
-
-        Return myData
+        Return UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
     End Function
     Public Shared Function ListDataByUserID(ByVal puserID As String) As DataSet
         item = New UserEntity
         item.userID = puserID
-        Dim myData = UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
-
-        Return myData
+        Return UserDataAccess.GetAction(AppConstants.SELECT_BY_KEY_1, item)
     End Function
     Public Shared Function ListDataByUserIDPassWord(ByVal puserID As String, ByVal pPass As String) As DataSet
 
