@@ -104,7 +104,6 @@ Public Class SaleReturnBus
     ''' Unlike GetListTable, the table comes back with whatever name the DataSet gave it.
     ''' </summary>
     Public Shared Function GetTableListActive() As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnListActive"
         Dim ds As DataSet = SaleReturnDataAccess.GetAction(sql, Nothing)
         If Not ds Is Nothing Then
@@ -249,7 +248,6 @@ Public Class SaleReturnBus
     ''' procedure's, and an empty table with no columns comes back when no DataSet is returned.
     ''' </summary>
     Public Shared Function SearchByNumber(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByNumber"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -265,7 +263,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDate(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As Date) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByDate"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -282,7 +279,6 @@ Public Class SaleReturnBus
     End Function
 
     Public Shared Function SearchByObjectName(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByObjectName"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -298,7 +294,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchByTotalAmount(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByTotalAmount"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -314,7 +309,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDetailAmount(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByDetailAmount"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -330,7 +324,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDescription(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByDescription"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -346,7 +339,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDetailDescription(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchByDetailDescription"
         Dim arrParam As ArrayList
         arrParam = New ArrayList
@@ -362,7 +354,6 @@ Public Class SaleReturnBus
         Return New DataTable
     End Function
     Public Shared Function SearchAll(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim lstArr As New ArrayList
         sql = "SaleReturnSearchAll"
         Dim arrParam As ArrayList
         arrParam = New ArrayList

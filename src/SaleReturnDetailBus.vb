@@ -86,7 +86,6 @@ Public Class SaleReturnDetailBus
     End Function
 
     Public Shared Function ListBySaleReturnID(SaleReturnID As String) As DataTable
-        Dim arr As New ArrayList
         sqlStr = "ListBySaleReturnID"
         ' Only SaleReturnID is set on a fresh entity. Unlike GetListTable, this returns Nothing,
         ' not an empty table, when there is no data set or no table.

@@ -95,7 +95,6 @@ Public Class SectionDetailBus
     End Function
 
     Public Shared Function ListBySectionID(sectionID As String) As DataTable
-        Dim arr As New ArrayList
         sqlStr = "ListBySectionID"
         ' This returns an empty table, not Nothing, when there is no data set, unlike
         ' SaleReturnDetailBus.ListBySaleReturnID.
@@ -109,7 +108,6 @@ Public Class SectionDetailBus
     End Function
 
     Public Shared Function GetMaxID() As Integer
-        Dim arr As New ArrayList
         sqlStr = "GetMaxID"
         ' GetMaxID sends objDtl as the last call in this class on this thread left it, or Nothing
         ' before any call. The first cell converts to Integer, so no rows or a DBNull throws. 0

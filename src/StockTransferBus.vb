@@ -124,7 +124,6 @@ Public Class StockTransferBus
 
     ' Lay tat ca StockTransfer dang hoat dong
     Public Shared Function GetTableListActive() As DataTable
-        Dim Ls As New ArrayList
         ProcName = "stockTransfer_GetByActive"
         Dim ds As DataSet = StockTransferDataAccess.GetAction(ProcName, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
@@ -254,7 +253,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Số phiếu 
     Public Shared Function SearchByNumber(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByNumber"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -270,7 +268,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Ngày phiếu
     Public Shared Function SearchByDate(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As Date) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByDate"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -286,7 +283,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Người nhận hàng
     Public Shared Function SearchByObjectName(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByObjectName"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -302,7 +298,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Tổng số tiền
     Public Shared Function SearchByTotalAmount(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByTotalAmount"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -318,7 +313,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Số tiền trong Chi tiết
     Public Shared Function SearchByDetailAmount(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByDetailAmount"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -334,7 +328,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Diễn giải
     Public Shared Function SearchByDescription(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByDescription"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -350,7 +343,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo Diễn giải trong chi tiết
     Public Shared Function SearchByDetailDescription(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchByDetailDescription"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))
@@ -366,7 +358,6 @@ Public Class StockTransferBus
 
     'tìm kiếm thông tin theo tất cả các giá trị
     Public Shared Function SearchAll(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim list As New ArrayList
         ProcName = "StockTransfer_SearchAll"
         Dim ListValue As New ArrayList
         ListValue.Add(New SqlParamValueEntity("@Month", month))

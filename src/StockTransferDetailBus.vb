@@ -81,7 +81,6 @@ Public Class StockTransferDetailBus
     ''' back, so callers must check for it.
     ''' </summary>
     Public Shared Function ListByStockTransferID(ByVal StockTransferID As String) As DataTable
-        Dim result As New ArrayList
         actionName = "ListByStockTransferID"
         currentEntity = New StockTransferDetailEntity
         currentEntity.StockTransferID = StockTransferID

@@ -126,7 +126,6 @@ Public Class TaxDeclareReport_balanceBus
     ''' it.
     ''' </summary>
     Public Shared Function ListData() As DataTable
-        Dim dt As New DataTable
         Dim ds As DataSet
 
         _functionName = SQL_COMMAND.SELECT_ALL
@@ -146,7 +145,6 @@ Public Class TaxDeclareReport_balanceBus
         alParams.Add(New SqlParamValueEntity(TAXDECLARE_BALANCE.PARAM_YEAR, year))
 
         Dim ds As DataSet
-        Dim dt As New DataTable
         ds = TaxDeclareReport_balanceDataAccess.GetActionByAr(_functionName, alParams)
         If ((ds IsNot Nothing) AndAlso (ds.Tables.Count > 0)) Then
             Return ds.Tables(0)

@@ -204,7 +204,7 @@ Public Class TimeSheetBus
         objTimeSheetEntity = New TimeSheetEntity
         objTimeSheetEntity.ID = ID
         objTimeSheetEntity.Status = Status
-        Dim _dsresult As DataSet = TimeSheetDataAccess.GetAction("TimeSheet_UpdateStatus", objTimeSheetEntity)
+        TimeSheetDataAccess.GetAction("TimeSheet_UpdateStatus", objTimeSheetEntity)
 
         Return 1
     End Function
