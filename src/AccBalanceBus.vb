@@ -6,13 +6,13 @@ Public Class AccBalanceBus
     ''' <summary>
     ''' One per thread, overwritten by each call on it; it only holds the last action name used.
     ''' </summary>
-    <ThreadStatic()> Shared msp As String = String.Empty
+    <ThreadStatic()> Shared strAction As String = String.Empty
 #Region "Tabblestore function return IList<> and DataSet"
 
     Public Shared Function GetListArr() As ArrayList
         Dim result As New ArrayList
-        msp = strGetListAction
-        Dim ds As DataSet = AccBalanceDataAccess.GetAction(msp, Nothing)
+        strAction = strGetListAction
+        Dim ds As DataSet = AccBalanceDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             ' Assumes a non-null DataSet has at least one table; GetListTable checks Tables.Count,
             ' this loop does not.
@@ -26,9 +26,9 @@ Public Class AccBalanceBus
 
     Public Shared Function GetListTable() As DataTable
         Dim dt As New DataTable
-        msp = strGetListAction
+        strAction = strGetListAction
         'get Table
-        Dim ds As DataSet = AccBalanceDataAccess.GetAction(msp, Nothing)
+        Dim ds As DataSet = AccBalanceDataAccess.GetAction(strAction, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             ' Renames the returned table itself, not a copy.
@@ -41,7 +41,7 @@ Public Class AccBalanceBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
-        msp = strGetListAction
+        strAction = strGetListAction
         'get Table
         Dim ds As DataSet = AccBalanceDataAccess.GetAction(strGetListAction, Nothing)
         'get Hash 
@@ -78,8 +78,8 @@ Public Class AccBalanceBus
 #Region " function add,update,delete data "
     'add new 1 action 
     Public Shared Function AddNew(ByVal obj As AccBalanceEntity) As Integer
-        msp = strAddAction
-        AccBalanceDataAccess.GetAction(msp, obj)
+        strAction = strAddAction
+        AccBalanceDataAccess.GetAction(strAction, obj)
         ' Always 1: the DataSet from the call is ignored, so this says nothing about how many rows
         ' changed.
         Return 1
@@ -87,22 +87,22 @@ Public Class AccBalanceBus
 
     'update 1 action 
     Public Shared Function Update(ByVal obj As AccBalanceEntity) As Integer
-        msp = strUpdateAction
-        AccBalanceDataAccess.GetAction(msp, obj)
+        strAction = strUpdateAction
+        AccBalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     'delete 1 action 
     Public Shared Function Delete(ByVal obj As AccBalanceEntity) As Integer
-        msp = strDeleteAction
-        AccBalanceDataAccess.GetAction(msp, obj)
+        strAction = strDeleteAction
+        AccBalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     'save  action 
     Public Shared Function Save(ByVal obj As AccBalanceEntity) As Integer
-        msp = strSaveAction
-        AccBalanceDataAccess.GetAction(msp, obj)
+        strAction = strSaveAction
+        AccBalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
@@ -110,34 +110,34 @@ Public Class AccBalanceBus
 #End Region
 #Region "Report Data"
     Public Shared Function GetOpenDebitVND(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenDebitVND"
+        strAction = "sp_balance_GetSumOpenDebitVND"
         ' The first cell of the first table is converted to Double, so an empty result or a DBNull
         ' in that cell raises an exception rather than returning zero.
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenDebitCurrency(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenDebitCURRENCY"
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenDebitCURRENCY"
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenCreditVND(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenCreditVND"
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenCreditVND"
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenCreditCurrency(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenCreditCURRENCY"
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenCreditCURRENCY"
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
 
     ''' <summary>
     ''' Same single-cell read as the other report sums; only the procedure name differs.
     ''' </summary>
     Public Shared Function GetSumOpenDebit(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenDebitCurrencyBalance"
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenDebitCurrencyBalance"
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetSumOpenCredit(ByVal obj As AccBalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenCreditCurrencyBalance"
-        Return AccBalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenCreditCurrencyBalance"
+        Return AccBalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
 #End Region
 
@@ -149,13 +149,13 @@ Public Class AccDt1BalanceBus
     ''' <summary>
     ''' One per thread, overwritten by each call on it; it only holds the last action name used.
     ''' </summary>
-    <ThreadStatic()> Shared msp As String = String.Empty
+    <ThreadStatic()> Shared strAction As String = String.Empty
 #Region "Tabblestore function return IList<> and DataSet"
 
     Public Shared Function GetListArr() As ArrayList
         Dim result As New ArrayList
-        msp = strGetListAction
-        Dim ds As DataSet = AccDt1BalanceDataAccess.GetAction(msp, Nothing)
+        strAction = strGetListAction
+        Dim ds As DataSet = AccDt1BalanceDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             ' Assumes a non-null DataSet has at least one table; GetListTable checks Tables.Count,
             ' this loop does not.
@@ -169,9 +169,9 @@ Public Class AccDt1BalanceBus
 
     Public Shared Function GetListTable() As DataTable
         Dim dt As New DataTable
-        msp = strGetListAction
+        strAction = strGetListAction
         'get Table
-        Dim ds As DataSet = AccDt1BalanceDataAccess.GetAction(msp, Nothing)
+        Dim ds As DataSet = AccDt1BalanceDataAccess.GetAction(strAction, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             dt.TableName = dbTblNameAccDt1Balance
@@ -183,7 +183,7 @@ Public Class AccDt1BalanceBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
-        msp = strGetListAction
+        strAction = strGetListAction
         'get Table
         Dim ds As DataSet = AccDt1BalanceDataAccess.GetAction(strGetListAction, Nothing)
         'get Hash 
@@ -220,8 +220,8 @@ Public Class AccDt1BalanceBus
 #Region " function add,update,delete data "
     'add new 1 action 
     Public Shared Function AddNew(ByVal obj As AccDt1BalanceEntity) As Integer
-        msp = strAddAction
-        AccDt1BalanceDataAccess.GetAction(msp, obj)
+        strAction = strAddAction
+        AccDt1BalanceDataAccess.GetAction(strAction, obj)
         ' Always 1: the DataSet from the call is ignored, so this says nothing about how many rows
         ' changed.
         Return 1
@@ -229,22 +229,22 @@ Public Class AccDt1BalanceBus
 
     'update 1 action 
     Public Shared Function Update(ByVal obj As AccDt1BalanceEntity) As Integer
-        msp = strUpdateAction
-        AccDt1BalanceDataAccess.GetAction(msp, obj)
+        strAction = strUpdateAction
+        AccDt1BalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     'delete 1 action 
     Public Shared Function Delete(ByVal obj As AccDt1BalanceEntity) As Integer
-        msp = strDeleteAction
-        AccDt1BalanceDataAccess.GetAction(msp, obj)
+        strAction = strDeleteAction
+        AccDt1BalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     'save  action 
     Public Shared Function Save(ByVal obj As AccDt1BalanceEntity) As Integer
-        msp = strSaveAction
-        AccDt1BalanceDataAccess.GetAction(msp, obj)
+        strAction = strSaveAction
+        AccDt1BalanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
@@ -256,20 +256,20 @@ Public Class AccDt1BalanceBus
     ''' AccDt1BalanceDataAccess with the detail entity.
     ''' </summary>
     Public Shared Function GetOpenDebitVND(ByVal obj As AccDt1BalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenDebitVND"
-        Return AccDt1BalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenDebitVND"
+        Return AccDt1BalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenDebitCurrency(ByVal obj As AccDt1BalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenDebitCURRENCY"
-        Return AccDt1BalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenDebitCURRENCY"
+        Return AccDt1BalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenCreditVND(ByVal obj As AccDt1BalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenCreditVND"
-        Return AccDt1BalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenCreditVND"
+        Return AccDt1BalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
     Public Shared Function GetOpenCreditCurrency(ByVal obj As AccDt1BalanceEntity) As Double
-        msp = "sp_balance_GetSumOpenCreditCURRENCY"
-        Return AccDt1BalanceDataAccess.GetAction(msp, obj).Tables(0).Rows(0).Item(0)
+        strAction = "sp_balance_GetSumOpenCreditCURRENCY"
+        Return AccDt1BalanceDataAccess.GetAction(strAction, obj).Tables(0).Rows(0).Item(0)
     End Function
 
 #End Region
