@@ -48,7 +48,7 @@ Public Class AccDt1Dt2Bus
     End Function
     
     Public Shared Function GetListHash() As Hashtable
-        Dim har As New Hashtable
+        Dim hash As New Hashtable
         _strKey = "AccDt1Dt2.GetList"
         Dim ds As DataSet = AccDt1Dt2DataAccess.GetAction("AccDt1Dt2.GetList", Nothing)
         If Not (ds Is Nothing) Then
@@ -56,10 +56,10 @@ Public Class AccDt1Dt2Bus
             ' Keyed by the account, detail-1 and detail-2 of the link, a tab between each.
             For Each dr In ds.Tables(0).Rows
                 Dim obj As New AccDt1Dt2Entity(dr)
-                har.Add(obj.AccountID & vbTab & obj.Detail1ID & vbTab & obj.Detail2ID, obj)
+                hash.Add(obj.AccountID & vbTab & obj.Detail1ID & vbTab & obj.Detail2ID, obj)
             Next
         End If
-        Return har
+        Return hash
     End Function
 
     ''' <summary>
