@@ -82,7 +82,7 @@ Public Class ApportionToolBus
     ''' <remarks></remarks>
     Public Shared Function AddNew(ByVal obj As ApportionToolEntity) As Int32
         sprocName = "usp_ApportionTool_InsertEntity"
-        Dim i As Object = ApportionToolDataAccess.GetAction(sprocName, obj)
+        ApportionToolDataAccess.GetAction(sprocName, obj)
         ' The result of the call is not inspected. The method returns 1 whenever no exception is
         ' thrown.
         Return 1

@@ -80,7 +80,7 @@ Public Class ApportionTypeBus
     ''' <remarks></remarks>
     Public Shared Function AddNew(ByVal obj As ApportionTypeEntity) As Int32
         sprocName = "usp_ApportionType_InsertEntity"
-        Dim i As Object = ApportionTypeDataAccess.GetAction(sprocName, obj)
+        ApportionTypeDataAccess.GetAction(sprocName, obj)
         ' Returns 1 whenever GetAction does not throw. The value is not a row count.
         Return 1
     End Function

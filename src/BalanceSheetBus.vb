@@ -78,7 +78,7 @@ Public Class BalanceSheetBus
     ''' <remarks></remarks>
     Public Shared Function AddNew(ByVal obj As BalanceSheetEntity) As Int32
         sprocName = "usp_BalanceSheet_InsertEntity"
-        Dim i As Object = BalanceSheetDataAccess.GetAction(sprocName, obj)
+        BalanceSheetDataAccess.GetAction(sprocName, obj)
         ' The result of the call is not inspected. The method returns 1 regardless of what the
         ' procedure did.
         Return 1
