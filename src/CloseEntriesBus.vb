@@ -3,11 +3,11 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 ''' <summary>
-''' Every member is Shared; each thread has its own da and sql fields. Each method sets
+''' Every member is Shared; each thread has its own keyItem and sql fields. Each method sets
 ''' sql itself before it calls the data layer.
 ''' </summary>
 Public Class CloseEntriesBus
-    <ThreadStatic()> Private Shared da As CloseEntriesEntity
+    <ThreadStatic()> Private Shared keyItem As CloseEntriesEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -53,9 +53,9 @@ Public Class CloseEntriesBus
         Return hs
     End Function
     Public Shared Function GetItemByKey(ByVal ID As Integer) As CloseEntriesEntity
-        da = New CloseEntriesEntity
-        da.ID = ID
-        Dim ds As DataSet = CloseEntriesDataAccess.GetAction("[CloseEntries_GetByKey]", da)
+        keyItem = New CloseEntriesEntity
+        keyItem.ID = ID
+        Dim ds As DataSet = CloseEntriesDataAccess.GetAction("[CloseEntries_GetByKey]", keyItem)
         ' Only the first matching row is used. No DataSet or no rows gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CloseEntriesEntity(ds.Tables(0).Rows(0))
@@ -95,9 +95,9 @@ Public Class CloseEntriesBus
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim lst As New ArrayList
         sql = "CloseEntries_Search"
-        da = New CloseEntriesEntity
-        da.ID = ID
-        Dim ds As DataSet = CloseEntriesDataAccess.GetAction(sql, da)
+        keyItem = New CloseEntriesEntity
+        keyItem.ID = ID
+        Dim ds As DataSet = CloseEntriesDataAccess.GetAction(sql, keyItem)
         If ds IsNot Nothing Then
             For Each r As DataRow In ds.Tables(0).Rows
                 Dim en As New CloseEntriesEntity(r)

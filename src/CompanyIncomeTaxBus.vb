@@ -3,10 +3,10 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 ''' <summary>
-''' Every member is Shared; each thread has its own da and sql fields.
+''' Every member is Shared; each thread has its own keyItem and sql fields.
 ''' </summary>
 Public Class CompanyIncomeTaxBus
-    <ThreadStatic()> Private Shared da As CompanyIncomeTaxEntity
+    <ThreadStatic()> Private Shared keyItem As CompanyIncomeTaxEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -52,9 +52,9 @@ Public Class CompanyIncomeTaxBus
         Return New DataTable
     End Function
     Public Shared Function GetItemByKey(ByVal ID As Integer) As CompanyIncomeTaxEntity
-        da = New CompanyIncomeTaxEntity
-        da.ID = ID
-        Dim ds As DataSet = CompanyIncomeTaxDataAccess.GetAction("[CompanyIncomeTax_GetByKey]", da)
+        keyItem = New CompanyIncomeTaxEntity
+        keyItem.ID = ID
+        Dim ds As DataSet = CompanyIncomeTaxDataAccess.GetAction("[CompanyIncomeTax_GetByKey]", keyItem)
         ' Only the first matching row is used. No DataSet or no rows gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CompanyIncomeTaxEntity(ds.Tables(0).Rows(0))

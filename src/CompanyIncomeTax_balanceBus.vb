@@ -7,7 +7,7 @@ Imports System.Collections
 ''' take a year.
 ''' </summary>
 Public Class CompanyIncomeTax_balanceBus
-    <ThreadStatic()> Private Shared da As CompanyIncomeTax_balanceEntity
+    <ThreadStatic()> Private Shared keyItem As CompanyIncomeTax_balanceEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -54,10 +54,10 @@ Public Class CompanyIncomeTax_balanceBus
         Return New DataTable
     End Function
     Public Shared Function GetItemByKey(ByVal ID As Integer, ByVal year As Integer) As CompanyIncomeTax_balanceEntity
-        da = New CompanyIncomeTax_balanceEntity
-        da.ID = ID
-        da.Year = year
-        Dim ds As DataSet = CompanyIncomeTax_balanceDataAccess.GetAction("[CompanyIncomeTax_balance_GetByKey]", da)
+        keyItem = New CompanyIncomeTax_balanceEntity
+        keyItem.ID = ID
+        keyItem.Year = year
+        Dim ds As DataSet = CompanyIncomeTax_balanceDataAccess.GetAction("[CompanyIncomeTax_balance_GetByKey]", keyItem)
         ' Only the first row for the ID and year pair is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CompanyIncomeTax_balanceEntity(ds.Tables(0).Rows(0))

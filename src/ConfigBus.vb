@@ -3,7 +3,7 @@ Imports DataAccessTier
 Imports System
 Imports System.Collections
 Public Class ConfigBus
-    <ThreadStatic()> Private Shared da As ConfigEntity
+    <ThreadStatic()> Private Shared keyItem As ConfigEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -48,11 +48,11 @@ Public Class ConfigBus
         Return New DataTable
     End Function
     Public Shared Function GetItemByKey(ByVal ID As String) As ConfigEntity
-        da = New ConfigEntity
+        keyItem = New ConfigEntity
         ' The key sent to the procedure is the setting name, even though the parameter is called
         ' ID.
-        da.Name = ID
-        Dim ds As DataSet = ConfigDataAccess.GetAction("[Config_GetByKey]", da)
+        keyItem.Name = ID
+        Dim ds As DataSet = ConfigDataAccess.GetAction("[Config_GetByKey]", keyItem)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ConfigEntity(ds.Tables(0).Rows(0))

@@ -5,7 +5,7 @@ Imports System.Collections
 
 Public Class ControlTextBus
     <ThreadStatic()> Private Shared sql As String
-    <ThreadStatic()> Private Shared da As ControlTextEntity
+    <ThreadStatic()> Private Shared keyItem As ControlTextEntity
 
     Public Shared Function GetListArr() As ArrayList
         sql = "ControlText_GetAll"
@@ -48,9 +48,9 @@ Public Class ControlTextBus
         Return tblResult
     End Function
     Public Shared Function GetItemByKey(ByVal name As String) As ControlTextEntity
-        da = New ControlTextEntity()
-        da.Name = name
-        Dim ds As DataSet = ControlTextDataAccess.GetAction("[ControlText_GetByKey]", da)
+        keyItem = New ControlTextEntity()
+        keyItem.Name = name
+        Dim ds As DataSet = ControlTextDataAccess.GetAction("[ControlText_GetByKey]", keyItem)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ControlTextEntity(ds.Tables(0).Rows(0))

@@ -3,7 +3,7 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 Public Class CurrencyBus
-    <ThreadStatic()> Private Shared da As CurrencyEntity
+    <ThreadStatic()> Private Shared keyItem As CurrencyEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -48,9 +48,9 @@ Public Class CurrencyBus
         Return hs
     End Function
     Public Shared Function GetItemByKey(ByVal ID As String) As CurrencyEntity
-        da = New CurrencyEntity
-        da.ID = ID
-        Dim ds As DataSet = CurrencyDataAccess.GetAction("[Status_GetByKey]", da)
+        keyItem = New CurrencyEntity
+        keyItem.ID = ID
+        Dim ds As DataSet = CurrencyDataAccess.GetAction("[Status_GetByKey]", keyItem)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CurrencyEntity(ds.Tables(0).Rows(0))

@@ -3,7 +3,7 @@ Imports EntityTier
 Imports System
 Imports System.Collections
 Public Class CustomerTypeBus
-    <ThreadStatic()> Private Shared da As CustomerTypeEntity
+    <ThreadStatic()> Private Shared keyItem As CustomerTypeEntity
     <ThreadStatic()> Private Shared sql As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lst As New ArrayList
@@ -48,9 +48,9 @@ Public Class CustomerTypeBus
         Return hs
     End Function
     Public Shared Function GetItemByKey(ByVal ID As String) As CustomerTypeEntity
-        da = New CustomerTypeEntity
-        da.ID = ID
-        Dim ds As DataSet = CustomerTypeDataAccess.GetAction("[CustomerType_GetByKey]", da)
+        keyItem = New CustomerTypeEntity
+        keyItem.ID = ID
+        Dim ds As DataSet = CustomerTypeDataAccess.GetAction("[CustomerType_GetByKey]", keyItem)
         ' Only the first matching row is used. No match gives Nothing.
         If ds IsNot Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New CustomerTypeEntity(ds.Tables(0).Rows(0))
