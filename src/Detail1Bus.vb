@@ -73,7 +73,7 @@ Public Class Detail1Bus
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function GetListHash() As Hashtable
-        Dim Has As Hashtable = New Hashtable
+        Dim hash As Hashtable = New Hashtable
         Key = "sp_GetCustomer_Vendor"
         ' The procedure name is passed as a literal here rather than through Key, so renaming the
         ' procedure means changing both lines.
@@ -83,10 +83,10 @@ Public Class Detail1Bus
                 Dim obj As Detail1Entity = New Detail1Entity(dr)
                 ' Hashtable.Add throws if two rows share an ID or if an ID is Nothing, so one bad
                 ' row makes the whole call fail instead of returning a partial table.
-                Has.Add(obj.ID, obj)
+                hash.Add(obj.ID, obj)
             Next
         End If
-        Return Has
+        Return hash
     End Function
 
     ''' <summary>
@@ -160,8 +160,7 @@ Public Class Detail1Bus
 
         If Not ds Is Nothing Then
             If ds.Tables.Count > 0 Then
-                Dim _return As DataTable = ds.Tables(0)
-                Return _return
+                Return ds.Tables(0)
             End If
         End If
         ' Returns a new table with no columns when nothing came back, so callers never receive
@@ -259,7 +258,7 @@ Public Class Detail1Bus
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function ListDataFilter(ByVal objectGroupID As Integer) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = "sp_accounts_objectgroup"
         _detail1Entity = New Detail1Entity()
         ' The group filter travels on the entity, not in a parameter list, so the data layer must
@@ -267,12 +266,12 @@ Public Class Detail1Bus
         _detail1Entity.ObjectGroupID = objectGroupID
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
     ''' <summary>
@@ -290,9 +289,9 @@ Public Class Detail1Bus
         _detail1Entity.ID = ID
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obc As New Detail1Entity(foder)
-                arr.Add(obc)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
         Return arr
@@ -335,9 +334,9 @@ Public Class Detail1Bus
         _detail1Entity.Name = name
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obc As New Detail1Entity(foder)
-                arr.Add(obc)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
         Return arr
@@ -378,9 +377,9 @@ Public Class Detail1Bus
         _detail1Entity.Address = address
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obc As New Detail1Entity(foder)
-                arr.Add(obc)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
         Return arr
@@ -401,9 +400,9 @@ Public Class Detail1Bus
         _detail1Entity.Tel = tel
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obc As New Detail1Entity(foder)
-                arr.Add(obc)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
         Return arr
@@ -422,9 +421,9 @@ Public Class Detail1Bus
         _detail1Entity.TaxCode = taxCode
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obc As New Detail1Entity(foder)
-                arr.Add(obc)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
         Return arr
@@ -437,24 +436,24 @@ Public Class Detail1Bus
     ''' <returns></returns>
     ''' <remarks></remarks>
     Public Shared Function ListDataNotHide(ByVal hideYear As Integer) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _Get_Detail1_list_not_hide_3_years
         _detail1Entity = New Detail1Entity()
         ' The year filter travels on the entity through HideYear.
         _detail1Entity.HideYear = hideYear
         Dim ds As DataSet = Detail1DataAccess.GetAction(Key, _detail1Entity)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
 
     Public Shared Function ListDataNotInAccID(ByVal AccountID As String) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _get_Detail1_not_exist_in_Detail3
         Dim param As New ArrayList
         ' Unlike the entity-based calls, this passes named SQL parameters directly. "@accountID"
@@ -462,17 +461,17 @@ Public Class Detail1Bus
         param.Add(New SqlParamValueEntity("@accountID", AccountID))
         Dim ds As DataSet = Detail1DataAccess.GetActionByAr(Key, param)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
 
     Public Shared Function SearchByName_NotInAccID(ByVal name As String, ByVal AccountID As String) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _get_Detail1_list_search_by_name_not_exist_in_Detail3
         Dim param As New ArrayList
         ' Both names, "@name" and "@accountID", must match the procedure's parameters.
@@ -480,16 +479,16 @@ Public Class Detail1Bus
         param.Add(New SqlParamValueEntity("@accountID", AccountID))
         Dim ds As DataSet = Detail1DataAccess.GetActionByAr(Key, param)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
     Public Shared Function SearchByID_NotInAccID(ByVal ID As String, ByVal AccountID As String) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _get_Detail1_list_search_by_id_not_exist_in_Detail3
         Dim param As New ArrayList
         ' Both names, "@id" and "@accountID", must match the procedure's parameters.
@@ -497,17 +496,17 @@ Public Class Detail1Bus
         param.Add(New SqlParamValueEntity("@accountID", AccountID))
         Dim ds As DataSet = Detail1DataAccess.GetActionByAr(Key, param)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
 
     Public Shared Function SearchByName_AccID(ByVal name As String, ByVal AccountID As String) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _get_Detail1_list_search_by_name_exist_in_Detail3
         Dim param As New ArrayList
         ' Same parameter names as SearchByName_NotInAccID, but this procedure keeps records found
@@ -516,16 +515,16 @@ Public Class Detail1Bus
         param.Add(New SqlParamValueEntity("@accountID", AccountID))
         Dim ds As DataSet = Detail1DataAccess.GetActionByAr(Key, param)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
     Public Shared Function SearchByID_AccID(ByVal ID As String, ByVal AccountID As String) As ArrayList
-        Dim obc As New ArrayList
+        Dim arr As New ArrayList
         Key = _get_Detail1_list_search_by_id_exist_in_Detail3
         Dim param As New ArrayList
         ' Same parameters as SearchByID_NotInAccID, but this procedure keeps records found in
@@ -534,16 +533,15 @@ Public Class Detail1Bus
         param.Add(New SqlParamValueEntity("@accountID", AccountID))
         Dim ds As DataSet = Detail1DataAccess.GetActionByAr(Key, param)
         If Not ds Is Nothing Then
-            For Each foder As DataRow In ds.Tables(0).Rows
-                Dim obf As New Detail1Entity(foder)
-                obc.Add(obf)
+            For Each dr As DataRow In ds.Tables(0).Rows
+                Dim obj As New Detail1Entity(dr)
+                arr.Add(obj)
             Next
         End If
-        Return obc
+        Return arr
     End Function
 
     Public Shared Function SearchTableByName_AccID(ByVal name As String, ByVal AccountID As String) As DataTable
-        Dim obc As New ArrayList
         Key = _get_Detail1_list_search_by_name_exist_in_Detail3
         Dim param As New ArrayList
         param.Add(New SqlParamValueEntity("@name", name))
