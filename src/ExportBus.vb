@@ -5,13 +5,13 @@ Public Class ExportBus
     ''' This entity and the procedure name below are shared by every method and overwritten at the
     ''' start of each call. Each thread has its own, so calls running at the same time do not mix.
     ''' </summary>
-    <ThreadStatic()> Shared el As ExportEntity
-    <ThreadStatic()> Shared ek As String = String.Empty
+    <ThreadStatic()> Shared objEntity As ExportEntity
+    <ThreadStatic()> Shared sprocName As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim ar As New ArrayList()
-        ek = "sy_Export_GetData"
-        Dim ds As DataSet = ExportDataAccess.GetAction(ek, Nothing)
+        sprocName = "sy_Export_GetData"
+        Dim ds As DataSet = ExportDataAccess.GetAction(sprocName, Nothing)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim u As New ExportEntity(dr)
@@ -22,8 +22,8 @@ Public Class ExportBus
     End Function
     Public Shared Function GetListTable() As DataTable
         Dim dta As New DataTable
-        ek = "sy_Export_GetData"
-        Dim ds As DataSet = ExportDataAccess.GetAction(ek, Nothing)
+        sprocName = "sy_Export_GetData"
+        Dim ds As DataSet = ExportDataAccess.GetAction(sprocName, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             dta = ds.Tables(0)
             ' Both table-returning list methods hand back the table under the name "A1_Export". On
@@ -35,12 +35,12 @@ Public Class ExportBus
     End Function
     Public Shared Function ListInTimePeriod(fromDate As DateTime, toDate As DateTime) As DataTable
         Dim dta As New DataTable
-        ek = "sy_Export_ListInTimePeriod"
+        sprocName = "sy_Export_ListInTimePeriod"
         Dim ar As New ArrayList()
         ar.Add(New SqlParamValueEntity("FromDate", fromDate))
         ar.Add(New SqlParamValueEntity("ToDate", toDate))
 
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, ar)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, ar)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             dta = ds.Tables(0)
             dta.TableName = "A1_Export"
@@ -50,7 +50,7 @@ Public Class ExportBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim ht As New Hashtable
-        ek = "sy_Export_GetData"
+        sprocName = "sy_Export_GetData"
         Dim ds As DataSet = ExportDataAccess.GetAction("sy_Export_GetData", Nothing)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -65,8 +65,8 @@ Public Class ExportBus
 
     Public Shared Function GetArrListActive() As ArrayList
         Dim ar As New ArrayList()
-        ek = "sy_Export_GetDataActive"
-        Dim ds As DataSet = ExportDataAccess.GetAction(ek, Nothing)
+        sprocName = "sy_Export_GetDataActive"
+        Dim ds As DataSet = ExportDataAccess.GetAction(sprocName, Nothing)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim u As New ExportEntity(dr)
@@ -78,12 +78,12 @@ Public Class ExportBus
 
     Public Shared Function ListByExportTypeID_Month_Year(ExportTypeID As Integer, month As Integer, year As Integer) As ArrayList
         Dim ar As New ArrayList()
-        ek = "sy_Export_ListByExportTypeID_Month_Year"
+        sprocName = "sy_Export_ListByExportTypeID_Month_Year"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", ExportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim u As New ExportEntity(dr)
@@ -97,8 +97,8 @@ Public Class ExportBus
     ''' Unlike GetListTable, the table keeps whatever name the data access layer gave it.
     ''' </summary>
     Public Shared Function GetTableListActive() As DataTable
-        ek = "sy_Export_GetDataActive"
-        Dim ds As DataSet = ExportDataAccess.GetAction(ek, Nothing)
+        sprocName = "sy_Export_GetDataActive"
+        Dim ds As DataSet = ExportDataAccess.GetAction(sprocName, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -106,9 +106,9 @@ Public Class ExportBus
     End Function
 
     Public Shared Function GetItemByKey(ID As String) As ExportEntity
-        el = New ExportEntity()
-        el.ID = ID
-        Dim ds As DataSet = ExportDataAccess.GetAction("sy_Export_GetItemByKey", el)
+        objEntity = New ExportEntity()
+        objEntity.ID = ID
+        Dim ds As DataSet = ExportDataAccess.GetAction("sy_Export_GetItemByKey", objEntity)
         ' A non-null dataset is expected to hold at least one table. With no rows, the result is
         ' Nothing.
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
@@ -118,12 +118,12 @@ Public Class ExportBus
     End Function
 
     Public Shared Function IsExistNumber(exportTypeID As Integer, Number As String) As Boolean
-        ek = "sy_Export_IsExistNumber"
-        el = New ExportEntity()
-        el.ExportTypeID = exportTypeID
-        el.Number = Number
+        sprocName = "sy_Export_IsExistNumber"
+        objEntity = New ExportEntity()
+        objEntity.ExportTypeID = exportTypeID
+        objEntity.Number = Number
 
-        Dim ds As DataSet = ExportDataAccess.GetAction(ek, el)
+        Dim ds As DataSet = ExportDataAccess.GetAction(sprocName, objEntity)
         ' Any returned row counts as an existing number for this voucher type.
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return True
@@ -137,15 +137,15 @@ Public Class ExportBus
     ''' </summary>
     Public Shared Function AddNew(obj As ExportEntity) As Integer
 
-        ek = "sy_Export_AddNew"
+        sprocName = "sy_Export_AddNew"
 
-        ExportDataAccess.GetAction(ek, obj)
+        ExportDataAccess.GetAction(sprocName, obj)
         Return 1
     End Function
 
     Public Shared Function Update(obj As ExportEntity) As Integer
-        ek = "sy_Export_Update"
-        ExportDataAccess.GetAction(ek, obj)
+        sprocName = "sy_Export_Update"
+        ExportDataAccess.GetAction(sprocName, obj)
 
         Return 1
 
@@ -153,16 +153,16 @@ Public Class ExportBus
 
     Public Shared Function Save(obj As ExportEntity) As Integer
 
-        ek = "sy_Export_Save"
-        ExportDataAccess.GetAction(ek, obj)
+        sprocName = "sy_Export_Save"
+        ExportDataAccess.GetAction(sprocName, obj)
 
         Return 1
     End Function
 
     Public Shared Function Delete(obj As ExportEntity) As Integer
 
-        ek = "sy_Export_Delete"
-        ExportDataAccess.GetAction(ek, obj)
+        sprocName = "sy_Export_Delete"
+        ExportDataAccess.GetAction(sprocName, obj)
 
 
         Return 1
@@ -170,11 +170,11 @@ Public Class ExportBus
 
     Public Shared Function UpdateStatus(ID As String, Status As Object) As Integer
 
-        ek = "sy_Export_UpdateStatus"
-        el = New ExportEntity()
-        el.ID = ID
-        el.Status = Status
-        ExportDataAccess.GetAction("sy_Export_UpdateStatus", el)
+        sprocName = "sy_Export_UpdateStatus"
+        objEntity = New ExportEntity()
+        objEntity.ID = ID
+        objEntity.Status = Status
+        ExportDataAccess.GetAction("sy_Export_UpdateStatus", objEntity)
 
         Return 1
     End Function
@@ -185,10 +185,10 @@ Public Class ExportBus
     ''' is a key in that table.
     ''' </summary>
     Public Shared Function isExist(ID As String) As Boolean
-        Dim c1 As Boolean = False
+        Dim found As Boolean = False
 
-        If GetListHash.ContainsKey(ID) Then c1 = True
-        Return c1
+        If GetListHash.ContainsKey(ID) Then found = True
+        Return found
     End Function
 
     ''' <summary>
@@ -199,12 +199,12 @@ Public Class ExportBus
     Public Shared Function GetNewNumberExport(exportTypeID As Integer, month As Integer, year As Integer) As String
         Try
             Dim s As String = String.Empty
-            ek = "sy_Export_GetNewNumber"
+            sprocName = "sy_Export_GetNewNumber"
             Dim ar As New ArrayList()
             ar.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
             ar.Add(New SqlParamValueEntity("month", month))
             ar.Add(New SqlParamValueEntity("year", year))
-            Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, ar)
+            Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, ar)
             ' No dataset returns an empty string without a message box, the same result as a
             ' caught failure.
             If ds Is Nothing Then Return String.Empty
@@ -212,12 +212,12 @@ Public Class ExportBus
             ' Only the first column of the first row is read. A DBNull value gives an empty string
             ' here, which leads to "0001".
             number = ds.Tables(0).Rows(0)(0).ToString
-            Dim c2monthyear As Boolean = True
+            Dim isAddMonthYear As Boolean = True
             ' The "/MMYY" suffix is kept unless the allowNumberDuplicated setting exists and its
             ' value is exactly "0". Appending String.Empty makes a Nothing value compare as ""
             ' rather than fail.
             If Not ConfigBus.GetItemByKey("allowNumberDuplicated") Is Nothing AndAlso ConfigBus.GetItemByKey("allowNumberDuplicated").Value & String.Empty = "0" Then
-                c2monthyear = False
+                isAddMonthYear = False
             End If
             ' Only the first four characters are treated as the counter. If they are not numeric,
             ' CInt throws and the catch below returns an empty string.
@@ -229,12 +229,12 @@ Public Class ExportBus
                 number = Right(number, 4)
                 ' Right("0" & month, 2) turns month 3 into "03", and Right(year, 2) turns 2024
                 ' into "24".
-                s = number & IIf(c2monthyear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), "")
+                s = number & IIf(isAddMonthYear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), "")
                 Return s
             Else
                 ' A returned value shorter than four characters, including empty, starts the
                 ' sequence at "0001" with the same optional suffix.
-                Return "0001" & IIf(c2monthyear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), "")
+                Return "0001" & IIf(isAddMonthYear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), "")
             End If
         Catch ex As Exception
             MsgBox(ex.ToString())
@@ -250,13 +250,13 @@ Public Class ExportBus
     ''' </summary>
     Public Shared Function SearchByNumber(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByNumber"
+        sprocName = "sy_Export_SearchByNumber"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -268,13 +268,13 @@ Public Class ExportBus
     ''' </summary>
     Public Shared Function SearchByDate(exportTypeID As Integer, month As Integer, year As Integer, strSearch As DateTime) As DataTable
 
-        ek = "sy_Export_SearchByDate"
+        sprocName = "sy_Export_SearchByDate"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -283,13 +283,13 @@ Public Class ExportBus
 
     Public Shared Function SearchByObjectName(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByObjectName"
+        sprocName = "sy_Export_SearchByObjectName"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -298,13 +298,13 @@ Public Class ExportBus
 
     Public Shared Function SearchByTotalAmount(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByTotalAmount"
+        sprocName = "sy_Export_SearchByTotalAmount"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -313,13 +313,13 @@ Public Class ExportBus
 
     Public Shared Function SearchByDetailAmount(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByDetailAmount"
+        sprocName = "sy_Export_SearchByDetailAmount"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -328,13 +328,13 @@ Public Class ExportBus
 
     Public Shared Function SearchByDescription(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByDescription"
+        sprocName = "sy_Export_SearchByDescription"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -343,13 +343,13 @@ Public Class ExportBus
 
     Public Shared Function SearchByDetailDescription(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
 
-        ek = "sy_Export_SearchByDetailDescription"
+        sprocName = "sy_Export_SearchByDetailDescription"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -358,13 +358,13 @@ Public Class ExportBus
 
 
     Public Shared Function SearchAll(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
-        ek = "sy_Export_SearchAll"
+        sprocName = "sy_Export_SearchAll"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -372,13 +372,13 @@ Public Class ExportBus
     End Function
 
     Public Shared Function SearchAllForInvoice(exportTypeID As Integer, month As Integer, year As Integer, strSearch As String) As DataTable
-        ek = "sy_Export_SearchAllForInvoice"
+        sprocName = "sy_Export_SearchAllForInvoice"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("strSearch", strSearch))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -390,13 +390,13 @@ Public Class ExportBus
     ''' name, so the order in the list is not relied on.
     ''' </summary>
     Public Shared Function ListByInvoiceID(InvoiceID As String, exportTypeID As Integer, month As Integer, year As Integer) As DataTable
-        ek = "sy_Export_ListByInvoiceID"
+        sprocName = "sy_Export_ListByInvoiceID"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("ExportTypeID", exportTypeID))
         list.Add(New SqlParamValueEntity("month", month))
         list.Add(New SqlParamValueEntity("year", year))
         list.Add(New SqlParamValueEntity("InvoiceID", InvoiceID))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
@@ -404,9 +404,9 @@ Public Class ExportBus
     End Function
 
     Public Shared Function GetAmountByKey(ID As String) As String
-        el = New ExportEntity()
-        el.ID = ID
-        Dim ds As DataSet = ExportDataAccess.GetAction("sy_Export_GetAmountByKey", el)
+        objEntity = New ExportEntity()
+        objEntity.ID = ID
+        Dim ds As DataSet = ExportDataAccess.GetAction("sy_Export_GetAmountByKey", objEntity)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             ' Only the first column of the first row is returned. CStr throws on a DBNull value,
             ' while an empty result returns Nothing.
@@ -416,10 +416,10 @@ Public Class ExportBus
     End Function
 
     Public Shared Function ListByYear(year As Integer) As DataTable
-        ek = "sy_Export_ListByYear"
+        sprocName = "sy_Export_ListByYear"
         Dim list As New ArrayList()
         list.Add(New SqlParamValueEntity("year", year))
-        Dim ds As DataSet = ExportDataAccess.GetActionByAr(ek, list)
+        Dim ds As DataSet = ExportDataAccess.GetActionByAr(sprocName, list)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         Else : Return New DataTable()
