@@ -5,16 +5,16 @@ Imports DataAccessTier
 ''' "FreeInvoiceDetail.GetList".
 ''' </summary>
 Public Class FreeInvoiceDetailBus
-    <ThreadStatic()> Shared adeo As FreeInvoiceDetailEntity
-    <ThreadStatic()> Shared acfl As String = String.Empty
+    <ThreadStatic()> Shared objEntity As FreeInvoiceDetailEntity
+    <ThreadStatic()> Shared strAction As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim vreturn As New ArrayList
-        acfl = "FreeInvoiceDetail.GetList"
-        Dim list As DataSet = FreeInvoiceDetailDataAccess.GetAction(acfl, Nothing)
-        If Not list Is Nothing Then
+        strAction = "FreeInvoiceDetail.GetList"
+        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetAction(strAction, Nothing)
+        If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim im As FreeInvoiceDetailEntity
-            For Each dr In list.Tables(0).Rows
+            For Each dr In ds.Tables(0).Rows
                 im = New FreeInvoiceDetailEntity(dr)
                 vreturn.Add(im)
             Next
@@ -26,23 +26,23 @@ Public Class FreeInvoiceDetailBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim vreturn As New DataTable
-        acfl = "FreeInvoiceDetail.GetList"
-        Dim list As DataSet = FreeInvoiceDetailDataAccess.GetAction(acfl, Nothing)
-        If Not list Is Nothing AndAlso list.Tables.Count > 0 Then
-            vreturn = list.Tables(0)
+        strAction = "FreeInvoiceDetail.GetList"
+        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetAction(strAction, Nothing)
+        If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
+            vreturn = ds.Tables(0)
             vreturn.TableName = "FreeInvoiceDetail"
         End If
         Return vreturn
     End Function
     Public Shared Function ListInTimePeriod(fromDate As Date, toDate As Date) As DataTable
         Dim vreturn As New DataTable
-        acfl = "FreeInvoiceDetail.ListByPeriod"
+        strAction = "FreeInvoiceDetail.ListByPeriod"
         Dim al As New ArrayList
         ' These names must match the parameters the ListByPeriod action declares. Both dates are
         ' passed as given, so that action decides whether the range is inclusive.
         al.Add(New SqlParamValueEntity("@vfromDate", fromDate))
         al.Add(New SqlParamValueEntity("@vtoDate", toDate))
-        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetActionByAr(acfl, al)
+        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetActionByAr(strAction, al)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             vreturn = ds.Tables(0)
             vreturn.TableName = "FreeInvoiceDetail"
@@ -51,12 +51,12 @@ Public Class FreeInvoiceDetailBus
     End Function
     Public Shared Function GetListHash() As Hashtable
         Dim vreturn As New Hashtable
-        acfl = "FreeInvoiceDetail.GetList"
-        Dim list As DataSet = FreeInvoiceDetailDataAccess.GetAction("FreeInvoiceDetail.GetList", Nothing)
-        If Not list Is Nothing Then
+        strAction = "FreeInvoiceDetail.GetList"
+        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetAction("FreeInvoiceDetail.GetList", Nothing)
+        If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim im As FreeInvoiceDetailEntity
-            For Each dr In list.Tables(0).Rows
+            For Each dr In ds.Tables(0).Rows
                 im = New FreeInvoiceDetailEntity(dr)
                 ' Items are keyed by ID, and Hashtable.Add throws ArgumentException if two rows
                 ' share the same ID.
@@ -71,12 +71,12 @@ Public Class FreeInvoiceDetailBus
     ''' </summary>
     Public Shared Function ListByFreeInvoiceID(FreeInvoiceID As String) As DataTable
         Dim al As New ArrayList
-        acfl = "FreeInvoiceDetail.ListByFreeInvoiceID"
-        adeo = New FreeInvoiceDetailEntity
-        adeo.FreeInvoiceID = FreeInvoiceID
-        Dim list As DataSet = DataAccessTier.FreeInvoiceDetailDataAccess.GetAction(acfl, adeo)
-        If Not list Is Nothing AndAlso list.Tables.Count > 0 Then
-            Return list.Tables(0)
+        strAction = "FreeInvoiceDetail.ListByFreeInvoiceID"
+        objEntity = New FreeInvoiceDetailEntity
+        objEntity.FreeInvoiceID = FreeInvoiceID
+        Dim ds As DataSet = DataAccessTier.FreeInvoiceDetailDataAccess.GetAction(strAction, objEntity)
+        If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
+            Return ds.Tables(0)
         End If
         Return Nothing
     End Function
@@ -84,33 +84,33 @@ Public Class FreeInvoiceDetailBus
     ''' Only the first matching row is used, and the result is Nothing when no row matches.
     ''' </summary>
     Public Shared Function GetItemByKey(ID As String) As FreeInvoiceDetailEntity
-        adeo = New FreeInvoiceDetailEntity
-        adeo.ID = ID
-        Dim list As DataSet = FreeInvoiceDetailDataAccess.GetAction("FreeInvoiceDetail.GetItemByKey", adeo)
-        If Not list Is Nothing AndAlso list.Tables(0).Rows.Count > 0 Then
-            Dim dr As DataRow = list.Tables(0).Rows(0)
+        objEntity = New FreeInvoiceDetailEntity
+        objEntity.ID = ID
+        Dim ds As DataSet = FreeInvoiceDetailDataAccess.GetAction("FreeInvoiceDetail.GetItemByKey", objEntity)
+        If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
+            Dim dr As DataRow = ds.Tables(0).Rows(0)
             Return New FreeInvoiceDetailEntity(dr)
         End If
         Return Nothing
     End Function
     Public Shared Function AddNew(obj As FreeInvoiceDetailEntity) As Integer
-        acfl = "FreeInvoiceDetail.AddNew"
-        FreeInvoiceDetailDataAccess.GetAction(acfl, obj)
+        strAction = "FreeInvoiceDetail.AddNew"
+        FreeInvoiceDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
     Public Shared Function Update(obj As FreeInvoiceDetailEntity) As Integer
-        acfl = "FreeInvoiceDetail.Update"
-        FreeInvoiceDetailDataAccess.GetAction(acfl, obj)
+        strAction = "FreeInvoiceDetail.Update"
+        FreeInvoiceDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
     Public Shared Function Save(obj As FreeInvoiceDetailEntity) As Integer
-        acfl = "FreeInvoiceDetail.Save"
-        FreeInvoiceDetailDataAccess.GetAction(acfl, obj)
+        strAction = "FreeInvoiceDetail.Save"
+        FreeInvoiceDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
     Public Shared Function Delete(obj As FreeInvoiceDetailEntity) As Integer
-        acfl = "FreeInvoiceDetail.Delete"
-        FreeInvoiceDetailDataAccess.GetAction(acfl, obj)
+        strAction = "FreeInvoiceDetail.Delete"
+        FreeInvoiceDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
     ''' <summary>
@@ -130,14 +130,14 @@ Public Class FreeInvoiceDetailBus
     Public Shared Function GetSumDebitAmount(FreeInvoiceID As String, DebitAccount As String, DebitDetail1 As String, DebitDetail2 As String) As Double
         Dim vreturn As Double
         Try
-            acfl = "OtherTransDetail.GetDebitAmount"
+            strAction = "OtherTransDetail.GetDebitAmount"
             Dim al As New ArrayList
             al.Add(New SqlParamValueEntity("@vRefID", FreeInvoiceID))
             al.Add(New SqlParamValueEntity("@vDebitAccount", DebitAccount))
             al.Add(New SqlParamValueEntity("@vDebitDetail1", DebitDetail1))
             al.Add(New SqlParamValueEntity("@vDebitDetail2", DebitDetail2))
             Dim dt As DataTable
-            dt = DataAccessTier.OtherTransDetailDataAccess.GetActionByAr(acfl, al).Tables(0)
+            dt = DataAccessTier.OtherTransDetailDataAccess.GetActionByAr(strAction, al).Tables(0)
             If dt.Rows.Count > 0 Then
                 ' The first column of the first row is converted to Double, and only an empty
                 ' result gives 0.
@@ -157,14 +157,14 @@ Public Class FreeInvoiceDetailBus
     Public Shared Function GetSumCreditAmount(FreeInvoiceID As String, CreditAccount As String, CreditDetail1 As String, CreditDetail2 As String) As Double
         Dim vreturn As Double
         Try
-            acfl = "OtherTransDetail.GetCreditAmount"
+            strAction = "OtherTransDetail.GetCreditAmount"
             Dim al As New ArrayList
             al.Add(New SqlParamValueEntity("@vRefID", FreeInvoiceID))
             al.Add(New SqlParamValueEntity("@vCreditAccount", CreditAccount))
             al.Add(New SqlParamValueEntity("@vCreditDetail1", CreditDetail1))
             al.Add(New SqlParamValueEntity("@vCreditDetail2", CreditDetail2))
             Dim dt As DataTable
-            dt = DataAccessTier.OtherTransDetailDataAccess.GetActionByAr(acfl, al).Tables(0)
+            dt = DataAccessTier.OtherTransDetailDataAccess.GetActionByAr(strAction, al).Tables(0)
             If dt.Rows.Count > 0 Then
                 vreturn = dt.Rows(0).Item(0)
             Else
