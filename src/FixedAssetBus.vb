@@ -104,12 +104,12 @@ Public Class FixedAssetBus
     ''' with the number of assets. A duplicate ID in the list makes this throw instead of returning.
     ''' </summary>
     Public Shared Function isExist(ByVal ID As String) As Boolean
-        Dim isE As Boolean = False
+        Dim found As Boolean = False
         Dim ht As Hashtable = GetListHash()
         If ht.ContainsKey(ID) Then
-            isE = True
+            found = True
         End If
-        Return isE
+        Return found
     End Function
 
     ''' <summary>

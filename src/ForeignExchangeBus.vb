@@ -102,11 +102,11 @@ Public Class ForeignExchangeBus
     ''' full rate list is reloaded on every call.
     ''' </summary>
     Public Shared Function isExist(ByVal currencyID As String, ByVal year As Integer, ByVal month As Integer) As Boolean
-        Dim isE As Boolean = False
+        Dim found As Boolean = False
         Dim ht As Hashtable = GetListHash()
         If ht.ContainsKey(UCase(currencyID) & year.ToString & month.ToString) Then
-            isE = True
+            found = True
         End If
-        Return isE
+        Return found
     End Function
 End Class

@@ -200,11 +200,11 @@ Public Class FreeInvoiceBus
     ''' list makes this throw.
     ''' </summary>
     Public Shared Function isExist(ByVal ID As String) As Boolean
-        Dim isE As Boolean = False
+        Dim found As Boolean = False
         Dim ht As Hashtable = GetListHash()
         If ht.ContainsKey(ID) Then
-            isE = True
+            found = True
         End If
-        Return isE
+        Return found
     End Function
 End Class
