@@ -10,7 +10,7 @@ Imports DataAccessTier
 ''' the returned DataSet into entities, a table or a flag.
 ''' </summary>
 Public Class FACostAdjustedReasonBus
-    <ThreadStatic()> Private Shared emp As FACostAdjustedReasonEntity
+    <ThreadStatic()> Private Shared probe As FACostAdjustedReasonEntity
     <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
@@ -67,9 +67,9 @@ Public Class FACostAdjustedReasonBus
     Public Shared Function GetItemByKey(ByVal ID As Integer) As FACostAdjustedReasonEntity
         ' Only ID is set on the probe entity. The first returned row wins, and Nothing means no
         ' data set or no match.
-        emp = New FACostAdjustedReasonEntity
-        emp.ID = ID
-        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, emp)
+        probe = New FACostAdjustedReasonEntity
+        probe.ID = ID
+        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -130,10 +130,10 @@ Public Class FACostAdjustedReasonBus
     Public Shared Function SearchByID(ByVal ID As Integer) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByID_ACTION
-        emp = New FACostAdjustedReasonEntity
-        emp.ID = ID
+        probe = New FACostAdjustedReasonEntity
+        probe.ID = ID
 
-        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FACostAdjustedReasonEntity
@@ -147,11 +147,11 @@ Public Class FACostAdjustedReasonBus
     Public Shared Function SearchByName(ByVal name As String) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByName_ACTION
-        emp = New FACostAdjustedReasonEntity
+        probe = New FACostAdjustedReasonEntity
         ' Only Name is set on the probe. The matching rule lives in the data-access action.
-        emp.Name = name
+        probe.Name = name
 
-        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FACostAdjustedReasonDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FACostAdjustedReasonEntity

@@ -10,7 +10,7 @@ Imports DataAccessTier
 ''' totals adjustment increases and decreases per asset.
 ''' </summary>
 Public Class FACostAdjustmentBus
-    <ThreadStatic()> Private Shared emp As FACostAdjustmentEntity
+    <ThreadStatic()> Private Shared probe As FACostAdjustmentEntity
     <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
@@ -67,9 +67,9 @@ Public Class FACostAdjustmentBus
     Public Shared Function GetItemByKey(ByVal ID As String) As FACostAdjustmentEntity
         ' The ID is a String here. Only the first returned row is used, and Nothing means no
         ' match.
-        emp = New FACostAdjustmentEntity
-        emp.ID = ID
-        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, emp)
+        probe = New FACostAdjustmentEntity
+        probe.ID = ID
+        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -177,10 +177,10 @@ Public Class FACostAdjustmentBus
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByID_ACTION
-        emp = New FACostAdjustmentEntity
-        emp.ID = ID
+        probe = New FACostAdjustmentEntity
+        probe.ID = ID
 
-        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FACostAdjustmentEntity
@@ -194,11 +194,11 @@ Public Class FACostAdjustmentBus
     Public Shared Function isExistNumber(ByVal Number As String) As Boolean
         _cmdText = SQLConst.isExistNumberFA
         Dim _result As Boolean = False
-        emp = New FACostAdjustmentEntity
+        probe = New FACostAdjustmentEntity
         ' Only Number is set on the probe. Any returned row means True, whatever it holds.
-        emp.Number = Number
+        probe.Number = Number
 
-        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FACostAdjustmentDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return True
         End If

@@ -10,7 +10,7 @@ Imports DataAccessTier
 ''' search actions on asset increase reasons.
 ''' </summary>
 Public Class FAIncreasedReasonBus
-    <ThreadStatic()> Private Shared emp As FAIncreasedReasonEntity
+    <ThreadStatic()> Private Shared probe As FAIncreasedReasonEntity
     <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
@@ -66,9 +66,9 @@ Public Class FAIncreasedReasonBus
     'lay theo ID
     Public Shared Function GetItemByKey(ByVal ID As String) As FAIncreasedReasonEntity
         ' Only ID is set on the probe. The first returned row wins, and Nothing means no match.
-        emp = New FAIncreasedReasonEntity
-        emp.ID = ID
-        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, emp)
+        probe = New FAIncreasedReasonEntity
+        probe.ID = ID
+        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -130,10 +130,10 @@ Public Class FAIncreasedReasonBus
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByID_ACTION
-        emp = New FAIncreasedReasonEntity
-        emp.ID = ID
+        probe = New FAIncreasedReasonEntity
+        probe.ID = ID
 
-        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FAIncreasedReasonEntity
@@ -147,11 +147,11 @@ Public Class FAIncreasedReasonBus
     Public Shared Function SearchByName(ByVal name As String) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByName_ACTION
-        emp = New FAIncreasedReasonEntity
+        probe = New FAIncreasedReasonEntity
         ' Only Name is set on the probe. The matching rule lives in the data-access action.
-        emp.Name = name
+        probe.Name = name
 
-        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FAIncreasedReasonDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FAIncreasedReasonEntity

@@ -10,7 +10,7 @@ Imports DataAccessTier
 ''' asset (FAID) or by number.
 ''' </summary>
 Public Class FALiquidationBus
-    <ThreadStatic()> Private Shared emp As FALiquidationEntity
+    <ThreadStatic()> Private Shared probe As FALiquidationEntity
     <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 
 #Region "1. Lay tat ca danh sach"
@@ -66,9 +66,9 @@ Public Class FALiquidationBus
     'lay theo ID
     Public Shared Function GetItemByKey(ByVal ID As String) As FALiquidationEntity
         ' Only ID is set on the probe. The first returned row wins, and Nothing means no match.
-        emp = New FALiquidationEntity
-        emp.ID = ID
-        Dim ds As DataSet = FALiquidationDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, emp)
+        probe = New FALiquidationEntity
+        probe.ID = ID
+        Dim ds As DataSet = FALiquidationDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -83,11 +83,11 @@ Public Class FALiquidationBus
 
 #Region "3. Lay theo cac dieu kien"
     Public Shared Function GetItemByFAID(ByVal FAID As String) As FALiquidationEntity
-        emp = New FALiquidationEntity
+        probe = New FALiquidationEntity
         ' Only FAID is set on the probe. If several rows share the asset, only the first returned
         ' one is used.
-        emp.FAID = FAID
-        Dim ds As DataSet = FALiquidationDataAccess.GetAction(SQLConst.GET_ITEMByFAID_ACTION, emp)
+        probe.FAID = FAID
+        Dim ds As DataSet = FALiquidationDataAccess.GetAction(SQLConst.GET_ITEMByFAID_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
@@ -144,10 +144,10 @@ Public Class FALiquidationBus
     Public Shared Function isExistFAID(ByVal FAID As String) As Boolean
         _cmdText = SQLConst.isExistFAID
         Dim _result As Boolean = False
-        emp = New FALiquidationEntity
-        emp.FAID = FAID
+        probe = New FALiquidationEntity
+        probe.FAID = FAID
 
-        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, probe)
         ' Any returned row means True. No data set or no rows gives False.
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return True
@@ -159,10 +159,10 @@ Public Class FALiquidationBus
         ' class's data access.
         _cmdText = SQLConst.isExistNumberFA
         Dim _result As Boolean = False
-        emp = New FALiquidationEntity
-        emp.Number = Number
+        probe = New FALiquidationEntity
+        probe.Number = Number
 
-        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return True
         End If
@@ -174,10 +174,10 @@ Public Class FALiquidationBus
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim mylist As New ArrayList
         _cmdText = SQLConst.Search_ByID_ACTION
-        emp = New FALiquidationEntity
-        emp.ID = ID
+        probe = New FALiquidationEntity
+        probe.ID = ID
 
-        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, emp)
+        Dim ds As DataSet = FALiquidationDataAccess.GetAction(_cmdText, probe)
         If Not ds Is Nothing Then
             Dim dr As DataRow
             Dim item As FALiquidationEntity

@@ -9,7 +9,7 @@ Imports DataAccessTier
 ''' together with Year.
 ''' </summary>
 Public Class FinancialInterpretation_balanceBus
-    <ThreadStatic()> Private Shared emp As FinancialInterpretation_balanceEntity
+    <ThreadStatic()> Private Shared probe As FinancialInterpretation_balanceEntity
     <ThreadStatic()> Private Shared _cmdText As String = String.Empty
 #Region "1. Lay tat ca danh sach"
     Public Shared Function GetListArr() As ArrayList
@@ -70,10 +70,10 @@ Public Class FinancialInterpretation_balanceBus
     Public Shared Function GetItemByKey(ByVal ID As Integer, ByVal year As Integer) As FinancialInterpretation_balanceEntity
         ' Both ID and Year are set on the probe, since a lookup needs the pair. Only the first
         ' returned row is used.
-        emp = New FinancialInterpretation_balanceEntity
-        emp.ID = ID
-        emp.[Year] = [year]
-        Dim ds As DataSet = FinancialInterpretation_balanceDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, emp)
+        probe = New FinancialInterpretation_balanceEntity
+        probe.ID = ID
+        probe.[Year] = [year]
+        Dim ds As DataSet = FinancialInterpretation_balanceDataAccess.GetAction(SQLConst.GET_ITEM_ACTION, probe)
         If Not ds Is Nothing Then
             If ds.Tables(0).Rows.Count > 0 Then
                 Dim dr As DataRow = ds.Tables(0).Rows(0)
