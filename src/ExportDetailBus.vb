@@ -11,11 +11,11 @@ Public Class ExportDetailBus
     ''' <summary>
     ''' Scratch entity used by the key lookups, one per thread; every call overwrites it.
     ''' </summary>
-    <ThreadStatic()> Private Shared en As ExportDetailEntity
+    <ThreadStatic()> Private Shared objEntity As ExportDetailEntity
     ''' <summary>
     ''' Name of the last action requested. It is set before each data access call.
     ''' </summary>
-    <ThreadStatic()> Private Shared em As String = String.Empty
+    <ThreadStatic()> Private Shared strAction As String = String.Empty
 
     ''' <summary>
     ''' Wraps each row of the first returned table in an ExportDetailEntity. If no data set comes
@@ -23,9 +23,9 @@ Public Class ExportDetailBus
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList
-        em = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = ExportDetailDataAccess.GetAction(em, Nothing)
+        ds = ExportDetailDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             Dim rw As DataRow
             Dim it As ExportDetailEntity
@@ -43,9 +43,9 @@ Public Class ExportDetailBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim d As New DataTable
-        em = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = ExportDetailDataAccess.GetAction(em, Nothing)
+        ds = ExportDetailDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             d = ds.Tables(0)
             d.TableName = "ExportDetail"
@@ -60,10 +60,10 @@ Public Class ExportDetailBus
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim d As New DataTable
         Dim arr As New ArrayList
-        em = "listInTimePeriod"
+        strAction = "listInTimePeriod"
         arr.Add(New SqlParamValueEntity("@fromDate", fromDate))
         arr.Add(New SqlParamValueEntity("@toDate", toDate))
-        Dim ds = ExportDetailDataAccess.GetActionByAr(em, arr)
+        Dim ds = ExportDetailDataAccess.GetActionByAr(strAction, arr)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             d = ds.Tables(0)
             d.TableName = "ExportDetail"
@@ -76,7 +76,7 @@ Public Class ExportDetailBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim h As New Hashtable
-        em = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
         ds = ExportDetailDataAccess.GetAction("getAll", Nothing)
         If Not ds Is Nothing Then
@@ -95,13 +95,12 @@ Public Class ExportDetailBus
     ''' for Nothing.
     ''' </summary>
     Public Shared Function ListByExportID(ByVal ExportID As String) As DataTable
-        Dim arr As ArrayList = New ArrayList
-        em = "listByExportID"
-        en = New ExportDetailEntity
-        en.ExportID = ExportID
+        strAction = "listByExportID"
+        objEntity = New ExportDetailEntity
+        objEntity.ExportID = ExportID
 
         Dim ds As DataSet
-        ds = ExportDetailDataAccess.GetAction(em, en)
+        ds = ExportDetailDataAccess.GetAction(strAction, objEntity)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -109,11 +108,11 @@ Public Class ExportDetailBus
     End Function
 
     Public Shared Function GetItemByKey(ByVal ID As String) As ExportDetailEntity
-        en = New ExportDetailEntity
+        objEntity = New ExportDetailEntity
 
-        en.ID = ID
+        objEntity.ID = ID
         Dim ds As DataSet
-        ds = ExportDetailDataAccess.GetAction("getItemByKey", en)
+        ds = ExportDetailDataAccess.GetAction("getItemByKey", objEntity)
         ' Only the first matching row is used.
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ExportDetailEntity(ds.Tables(0).Rows(0))
@@ -127,26 +126,26 @@ Public Class ExportDetailBus
     ''' the same way.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As ExportDetailEntity) As Integer
-        em = "addnew"
-        ExportDetailDataAccess.GetAction(em, obj)
+        strAction = "addnew"
+        ExportDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As ExportDetailEntity) As Integer
-        em = "update"
-        ExportDetailDataAccess.GetAction(em, obj)
+        strAction = "update"
+        ExportDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As ExportDetailEntity) As Integer
-        em = "save"
-        ExportDetailDataAccess.GetAction(em, obj)
+        strAction = "save"
+        ExportDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As ExportDetailEntity) As Integer
-        em = "deleteEntity"
-        ExportDetailDataAccess.GetAction(em, obj)
+        strAction = "deleteEntity"
+        ExportDetailDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
@@ -168,14 +167,14 @@ Public Class ExportDetailBus
     ''' </summary>
     Public Shared Function GetSumReceivableAmount(ByVal ExportID As String, ByVal receivableAccount As String, ByVal receivableDetail1 As String, ByVal receivableDetail2 As String) As Double
         Try
-            em = "getSumReceivableAmount"
+            strAction = "getSumReceivableAmount"
             Dim arr As New ArrayList
             arr.Add(New SqlParamValueEntity("@ExportID", ExportID))
             arr.Add(New SqlParamValueEntity("@receivableAccount", receivableAccount))
             arr.Add(New SqlParamValueEntity("@receivableDetail1", receivableDetail1))
             arr.Add(New SqlParamValueEntity("@receivableDetail2", receivableDetail2))
             ' These parameter names must match the ones the getSumReceivableAmount action expects.
-            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(em, arr).Tables(0)
+            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(strAction, arr).Tables(0)
             If d.Rows.Count > 0 Then
                 Return CType(d.Rows(0)(0), Double)
             Else
@@ -188,13 +187,13 @@ Public Class ExportDetailBus
     End Function
     Public Shared Function GetSumSaleAmount(ByVal ExportID As String, ByVal saleAccount As String, ByVal saleDetail1 As String, ByVal saleDetail2 As String) As Double
         Try
-            em = "getSumSaleAmount"
+            strAction = "getSumSaleAmount"
             Dim arr As New ArrayList
             arr.Add(New SqlParamValueEntity("@ExportID", ExportID))
             arr.Add(New SqlParamValueEntity("@saleAccount", saleAccount))
             arr.Add(New SqlParamValueEntity("@saleDetail1", saleDetail1))
             arr.Add(New SqlParamValueEntity("@saleDetail2", saleDetail2))
-            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(em, arr).Tables(0)
+            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(strAction, arr).Tables(0)
             If d.Rows.Count > 0 Then
                 Return CType(d.Rows(0)(0), Double)
             Else
@@ -207,13 +206,13 @@ Public Class ExportDetailBus
     End Function
     Public Shared Function GetSumCostAmount(ByVal ExportID As String, ByVal costAccount As String, ByVal costDetail1 As String, ByVal costDetail2 As String) As Double
         Try
-            em = "getSumCostAmount"
+            strAction = "getSumCostAmount"
             Dim arr As New ArrayList
             arr.Add(New SqlParamValueEntity("@ExportID", ExportID))
             arr.Add(New SqlParamValueEntity("@costAccount", costAccount))
             arr.Add(New SqlParamValueEntity("@costDetail1", costDetail1))
             arr.Add(New SqlParamValueEntity("@costDetail2", costDetail2))
-            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(em, arr).Tables(0)
+            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(strAction, arr).Tables(0)
             If d.Rows.Count > 0 Then
                 Return CType(d.Rows(0)(0), Double)
             Else
@@ -226,13 +225,13 @@ Public Class ExportDetailBus
     End Function
     Public Shared Function GetSumStockAmount(ByVal ExportID As String, ByVal stockAccount As String, ByVal stockDetail1 As String, ByVal stockDetail2 As String) As Double
         Try
-            em = "getSumStockAmount"
+            strAction = "getSumStockAmount"
             Dim arr As New ArrayList
             arr.Add(New SqlParamValueEntity("@ExportID", ExportID))
             arr.Add(New SqlParamValueEntity("@stockAccount", stockAccount))
             arr.Add(New SqlParamValueEntity("@stockDetail1", stockDetail1))
             arr.Add(New SqlParamValueEntity("@stockDetail2", stockDetail2))
-            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(em, arr).Tables(0)
+            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(strAction, arr).Tables(0)
             If d.Rows.Count > 0 Then
                 Return CType(d.Rows(0)(0), Double)
             Else
@@ -245,13 +244,13 @@ Public Class ExportDetailBus
     End Function
     Public Shared Function GetSumTaxAmount(ByVal ExportID As String, ByVal taxAccount As String, ByVal taxDetail1 As String, ByVal taxDetail2 As String) As Double
         Try
-            em = "getSumTaxAmount"
+            strAction = "getSumTaxAmount"
             Dim arr As New ArrayList
             arr.Add(New SqlParamValueEntity("@ExportID", ExportID))
             arr.Add(New SqlParamValueEntity("@taxAccount", taxAccount))
             arr.Add(New SqlParamValueEntity("@taxDetail1", taxDetail1))
             arr.Add(New SqlParamValueEntity("@taxDetail2", taxDetail2))
-            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(em, arr).Tables(0)
+            Dim d As DataTable = ExportDetailDataAccess.GetActionByAr(strAction, arr).Tables(0)
             If d.Rows.Count > 0 Then
                 Return CType(d.Rows(0)(0), Double)
             Else

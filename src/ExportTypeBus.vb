@@ -8,14 +8,14 @@ Imports DataAccessTier
 ''' name string.
 ''' </summary>
 Public Class ExportTypeBus
-    <ThreadStatic()> Private Shared ep As ExportTypeEntity
-    <ThreadStatic()> Private Shared eo As String = String.Empty
+    <ThreadStatic()> Private Shared objEntity As ExportTypeEntity
+    <ThreadStatic()> Private Shared strAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList
-        eo = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = ExportTypeDataAccess.GetAction(eo, Nothing)
+        ds = ExportTypeDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             Dim rw As DataRow
             Dim it As ExportTypeEntity
@@ -33,9 +33,9 @@ Public Class ExportTypeBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim d As New DataTable
-        eo = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = ExportTypeDataAccess.GetAction(eo, Nothing)
+        ds = ExportTypeDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             d = ds.Tables(0)
             d.TableName = "ExportType"
@@ -50,7 +50,7 @@ Public Class ExportTypeBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim h As New Hashtable
-        eo = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
         ds = ExportTypeDataAccess.GetAction("getAll", Nothing)
         If Not ds Is Nothing Then
@@ -65,11 +65,11 @@ Public Class ExportTypeBus
     End Function
 
     Public Shared Function GetItemByKey(ByVal ID As Object) As ExportTypeEntity
-        ep = New ExportTypeEntity
+        objEntity = New ExportTypeEntity
 
-        ep.ID = ID
+        objEntity.ID = ID
         Dim ds As DataSet
-        ds = ExportTypeDataAccess.GetAction("getItemByKey", ep)
+        ds = ExportTypeDataAccess.GetAction("getItemByKey", objEntity)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New ExportTypeEntity(ds.Tables(0).Rows(0))
         Else
@@ -82,26 +82,26 @@ Public Class ExportTypeBus
     ''' the same way.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As ExportTypeEntity) As Integer
-        eo = "addnew"
-        ExportTypeDataAccess.GetAction(eo, obj)
+        strAction = "addnew"
+        ExportTypeDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As ExportTypeEntity) As Integer
-        eo = "update"
-        ExportTypeDataAccess.GetAction(eo, obj)
+        strAction = "update"
+        ExportTypeDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As ExportTypeEntity) As Integer
-        eo = "save"
-        ExportTypeDataAccess.GetAction(eo, obj)
+        strAction = "save"
+        ExportTypeDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As ExportTypeEntity) As Integer
-        eo = "deleteEntity"
-        ExportTypeDataAccess.GetAction(eo, obj)
+        strAction = "deleteEntity"
+        ExportTypeDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
