@@ -89,7 +89,6 @@ Public Class CompanyIncomeTax_balanceBus
     Public Shared Function ListData() As DataTable
         sql = "[CompanyIncomeTax_balance_GetAll]"
         Dim ds As DataSet
-        Dim tbl As New DataTable
         ds = CompanyIncomeTax_balanceDataAccess.GetAction(sql, Nothing)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             ' Returns the first table as the procedure named it, without the renaming done in
@@ -104,7 +103,6 @@ Public Class CompanyIncomeTax_balanceBus
         ' @year must match the parameter name of CompanyIncomeTax_balance_Get_By_Year.
         lstPara.Add(New SqlParamValueEntity("@year", year))
         Dim ds As DataSet
-        Dim tbl As New DataTable
         ds = CompanyIncomeTax_balanceDataAccess.GetActionByAr(sql, lstPara)
         If ds IsNot Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)

@@ -122,7 +122,6 @@ Public Class DE_depEntriesBus
     Public Shared Function DeleteByMonth_Year(ByVal month As Integer, ByVal year As Integer) As Integer
         ' Removes every entry of that month and year at once, not a single device's entry.
         sqlAction = "EIP_DeleteDE_depEntriesByByMonth_Year"
-        Dim res As New DataTable
         Dim lstPara As New ArrayList
         lstPara.Add(New SqlParamValueEntity("month", month))
         lstPara.Add(New SqlParamValueEntity("year", year))

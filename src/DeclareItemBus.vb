@@ -125,7 +125,6 @@ Public Class DeclareItemBus
     ''' <returns>mảng danh mục</returns>
     Public Shared Function ListByInvoiceTypeID(ByVal InvoiceTypeID As Integer) As ArrayList
         Dim res As New ArrayList
-        Dim table As New DataTable
         sqlAction = "EIP_ListDeclareItemByInvoiceType"
         Dim lstPara As New ArrayList
         lstPara.Add(New SqlParamValueEntity("InvoiceTypeID", InvoiceTypeID))

@@ -113,7 +113,6 @@ Public Class FinancialInterpretation_balanceBus
     Public Shared Function ListData() As DataTable
         _cmdText = SQLConst.GET_ALL_ACTION
         Dim ds As DataSet
-        Dim _table As New DataTable
         ds = FinancialInterpretation_balanceDataAccess.GetAction(_cmdText, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             ' This runs the same action as GetListTable, but the table keeps whatever name the
@@ -131,7 +130,6 @@ Public Class FinancialInterpretation_balanceBus
         _list.Add(New SqlParamValueEntity(SQLParam.GROUPID, group))
         _list.Add(New SqlParamValueEntity(SQLParam.year, year))
 
-        Dim _table As New DataTable
         Dim ds As DataSet = FinancialInterpretation_balanceDataAccess.GetActionByAr(_cmdText, _list)
 
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
