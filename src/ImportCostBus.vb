@@ -2,20 +2,20 @@ Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
 ''' All members are Shared, so the class is used without an instance. objImportCost and
-''' resultMsg are one per thread, and each method overwrites resultMsg with the
+''' spName are one per thread, and each method overwrites spName with the
 ''' procedure it runs.
 ''' </summary>
 Public Class ImportCostBus
     <ThreadStatic()> Private Shared objImportCost As ImportCostEntity
-    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared spName As String = String.Empty
     ''' <summary>
     ''' Builds one ImportCostEntity per row of the first result table. When GetAction returns
     ''' Nothing, the list comes back empty rather than Nothing.
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim result As New ArrayList
-        resultMsg = "spt_ImportCost_SelImportCost"
-        Dim ds As DataSet = ImportCostDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportCost_SelImportCost"
+        Dim ds As DataSet = ImportCostDataAccess.GetAction(spName, Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim obj As New ImportCostEntity(dr)
@@ -31,8 +31,8 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportCost_SelImportCost"
-        Dim ds As DataSet = ImportCostDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportCost_SelImportCost"
+        Dim ds As DataSet = ImportCostDataAccess.GetAction(spName, Nothing)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             ' ListInTimePeriod sets this same table name, so callers get one name whichever
@@ -46,11 +46,11 @@ Public Class ImportCostBus
 
     Public Shared Function ListInTimePeriod(ByVal fromdate As DateTime, ByVal todate As DateTime) As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportCost_Date"
+        spName = "spt_ImportCost_Date"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromdate", fromdate))
         arr.Add(New SqlParamValueEntity("@todate", todate))
-        Dim ds As DataSet = ImportCostDataAccess.GetActionByAr(resultMsg, arr)
+        Dim ds As DataSet = ImportCostDataAccess.GetActionByAr(spName, arr)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             dt.TableName = "spt_ImportCost_SelImportCost"
@@ -66,7 +66,7 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
-        resultMsg = "spt_ImportCost_SelImportCost"
+        spName = "spt_ImportCost_SelImportCost"
         Dim ds As DataSet = ImportCostDataAccess.GetAction("spt_ImportCost_SelImportCost", Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -83,12 +83,12 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function ListByimportID(ByVal importID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportCost_SelByImportID"
+        spName = "spt_ImportCost_SelByImportID"
         ' The shared entity is reused only to carry ImportID into GetAction.
         objImportCost = New ImportCostEntity
 
         objImportCost.ImportID = importID
-        Dim ds As DataSet = ImportCostDataAccess.GetAction(resultMsg, objImportCost)
+        Dim ds As DataSet = ImportCostDataAccess.GetAction(spName, objImportCost)
         If Not (ds Is Nothing) AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -116,8 +116,8 @@ Public Class ImportCostBus
     ''' a row count.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As ImportCostEntity) As Integer
-        resultMsg = "spt_ImportCost_Add"
-        ImportCostDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportCost_Add"
+        ImportCostDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -125,8 +125,8 @@ Public Class ImportCostBus
     ''' Same contract as AddNew: the procedure's result is not inspected.
     ''' </summary>
     Public Shared Function Update(ByVal obj As ImportCostEntity) As Integer
-        resultMsg = "spt_ImportCost_Update"
-        ImportCostDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportCost_Update"
+        ImportCostDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -134,8 +134,8 @@ Public Class ImportCostBus
     ''' Same contract as AddNew: the procedure's result is not inspected.
     ''' </summary>
     Public Shared Function Save(ByVal obj As ImportCostEntity) As Integer
-        resultMsg = "spt_ImportCost_Save"
-        ImportCostDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportCost_Save"
+        ImportCostDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -143,8 +143,8 @@ Public Class ImportCostBus
     ''' Same contract as AddNew: the procedure's result is not inspected.
     ''' </summary>
     Public Shared Function Delete(ByVal obj As ImportCostEntity) As Integer
-        resultMsg = "spt_ImportCost_Delete"
-        ImportCostDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportCost_Delete"
+        ImportCostDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -168,7 +168,7 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function GetSumPayableAmount(ByVal ImportID As String, ByVal payableAccount As String, ByVal payableDetail1 As String, ByVal payableDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportCost_SumTotalPayableAmount"
+            spName = "spt_ImportCost_SumTotalPayableAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@PayableAccount", payableAccount))
@@ -176,7 +176,7 @@ Public Class ImportCostBus
             arrAr.Add(New SqlParamValueEntity("@PayableDetail2", payableDetail2))
             ' If GetActionByAr returns Nothing, reading Tables(0) throws
             ' NullReferenceException, and the Catch passes it on to the caller.
-            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -192,13 +192,13 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function GetSumStockAmount(ByVal ImportID As String, ByVal stockAccount As String, ByVal stockDetail1 As String, ByVal stockDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportCost_SumTotalStockAmount"
+            spName = "spt_ImportCost_SumTotalStockAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@StockAccount", stockAccount))
             arrAr.Add(New SqlParamValueEntity("@StockDetail1", stockDetail1))
             arrAr.Add(New SqlParamValueEntity("@StockDetail2", stockDetail2))
-            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -214,13 +214,13 @@ Public Class ImportCostBus
     ''' </summary>
     Public Shared Function GetSumTaxAmount(ByVal ImportID As String, ByVal taxAccount As String, ByVal taxDetail1 As String, ByVal taxDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportCost_SumTotalTaxAmount"
+            spName = "spt_ImportCost_SumTotalTaxAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@TaxAccount", taxAccount))
             arrAr.Add(New SqlParamValueEntity("@TaxDetail1", taxDetail1))
             arrAr.Add(New SqlParamValueEntity("@TaxDetail2", taxDetail2))
-            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportCostDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else

@@ -1,20 +1,20 @@
 Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
-''' All members are Shared. objImportDetail and resultMsg are one per thread and
+''' All members are Shared. objImportDetail and spName are one per thread and
 ''' overwritten on each call.
 ''' </summary>
 Public Class ImportDetailBus
     <ThreadStatic()> Private Shared objImportDetail As ImportDetailEntity
-    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared spName As String = String.Empty
     ''' <summary>
     ''' One ImportDetailEntity per row of the first table. The list is empty, not Nothing, when
     ''' GetAction returns Nothing.
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim result As New ArrayList
-        resultMsg = "spt_ImportDetail_SelImportDetail"
-        Dim ds As DataSet = ImportDetailDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportDetail_SelImportDetail"
+        Dim ds As DataSet = ImportDetailDataAccess.GetAction(spName, Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim obj As New ImportDetailEntity(dr)
@@ -30,8 +30,8 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportDetail_SelImportDetail"
-        Dim ds As DataSet = ImportDetailDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportDetail_SelImportDetail"
+        Dim ds As DataSet = ImportDetailDataAccess.GetAction(spName, Nothing)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             ' The table name differs from the procedure that filled it. ListInTimePeriod sets
@@ -44,11 +44,11 @@ Public Class ImportDetailBus
 
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportDetail_Date"
+        spName = "spt_ImportDetail_Date"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromdate", fromDate))
         arr.Add(New SqlParamValueEntity("@todate", toDate))
-        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(resultMsg, arr)
+        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(spName, arr)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             dt.TableName = "spt_ImportDetail_OrderByImportID"
@@ -64,7 +64,7 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
-        resultMsg = "spt_ImportDetail_SelImportDetail"
+        spName = "spt_ImportDetail_SelImportDetail"
         Dim ds As DataSet = ImportDetailDataAccess.GetAction("spt_ImportDetail_SelImportDetail", Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -80,12 +80,12 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function ListByImportID(ByVal ImportID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportDetail_SelectByImportID"
+        spName = "spt_ImportDetail_SelectByImportID"
         ' The shared entity only carries ImportID into GetAction.
         objImportDetail = New ImportDetailEntity
 
         objImportDetail.ImportID = ImportID
-        Dim ds As DataSet = ImportDetailDataAccess.GetAction(resultMsg, objImportDetail)
+        Dim ds As DataSet = ImportDetailDataAccess.GetAction(spName, objImportDetail)
         If Not (ds Is Nothing) AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -108,10 +108,10 @@ Public Class ImportDetailBus
 
     Public Shared Function GetApportionDetailByImportID(ByVal importID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportDetail_GetApportionDetailByImportID"
+        spName = "spt_ImportDetail_GetApportionDetailByImportID"
         Dim ar As New ArrayList
         ar.Add(New SqlParamValueEntity("@ImportID", importID))
-        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(resultMsg, ar)
+        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(spName, ar)
         If Not (ds Is Nothing) AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -123,10 +123,10 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetAppImportTaxDetailByImportID(ByVal importID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportDetail_GetApportionTaxDetailByImportID"
+        spName = "spt_ImportDetail_GetApportionTaxDetailByImportID"
         Dim ar As New ArrayList
         ar.Add(New SqlParamValueEntity("@ImportID", importID))
-        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(resultMsg, ar)
+        Dim ds As DataSet = ImportDetailDataAccess.GetActionByAr(spName, ar)
         If Not (ds Is Nothing) AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -136,8 +136,8 @@ Public Class ImportDetailBus
     ''' Returns 1 whenever GetAction returns. The value is not taken from the database.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As ImportDetailEntity) As Integer
-        resultMsg = "spt_ImportDetail_Add"
-        ImportDetailDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportDetail_Add"
+        ImportDetailDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -145,8 +145,8 @@ Public Class ImportDetailBus
     ''' Same contract as AddNew: 1 is returned without inspecting the procedure's result.
     ''' </summary>
     Public Shared Function Update(ByVal obj As ImportDetailEntity) As Integer
-        resultMsg = "spt_ImportDetail_Update"
-        ImportDetailDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportDetail_Update"
+        ImportDetailDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -154,8 +154,8 @@ Public Class ImportDetailBus
     ''' Same contract as AddNew: 1 is returned without inspecting the procedure's result.
     ''' </summary>
     Public Shared Function Save(ByVal obj As ImportDetailEntity) As Integer
-        resultMsg = "spt_ImportDetail_Save"
-        ImportDetailDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportDetail_Save"
+        ImportDetailDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -163,8 +163,8 @@ Public Class ImportDetailBus
     ''' Same contract as AddNew: 1 is returned without inspecting the procedure's result.
     ''' </summary>
     Public Shared Function Delete(ByVal obj As ImportDetailEntity) As Integer
-        resultMsg = "spt_ImportDetail_Delete"
-        ImportDetailDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportDetail_Delete"
+        ImportDetailDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -187,7 +187,7 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetSumPayableAmount(ByVal ImportID As String, ByVal payableAccount As String, ByVal payableDetail1 As String, ByVal payableDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportDetail_SumTotalPayableAmount"
+            spName = "spt_ImportDetail_SumTotalPayableAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@PayableAccount", payableAccount))
@@ -195,7 +195,7 @@ Public Class ImportDetailBus
             arrAr.Add(New SqlParamValueEntity("@PayableDetail2", payableDetail2))
             ' A Nothing data set throws NullReferenceException here, and the Catch passes it
             ' on.
-            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -212,13 +212,13 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetSumCostAmount(ByVal ImportID As String, ByVal costAccount As String, ByVal costDetail1 As String, ByVal costDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportDetail_SumTotalCostAmount"
+            spName = "spt_ImportDetail_SumTotalCostAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@CostAccount", costAccount))
             arrAr.Add(New SqlParamValueEntity("@CostDetail1", costDetail1))
             arrAr.Add(New SqlParamValueEntity("@CostDetail2", costDetail2))
-            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -234,13 +234,13 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetSumStockAmount(ByVal ImportID As String, ByVal stockAccount As String, ByVal stockDetail1 As String, ByVal stockDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportDetail_SumTotalStockAmount"
+            spName = "spt_ImportDetail_SumTotalStockAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@StockAccount", stockAccount))
             arrAr.Add(New SqlParamValueEntity("@StockDetail1", stockDetail1))
             arrAr.Add(New SqlParamValueEntity("@StockDetail2", stockDetail2))
-            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -256,13 +256,13 @@ Public Class ImportDetailBus
     ''' </summary>
     Public Shared Function GetSumTaxAmount(ByVal ImportID As String, ByVal taxAccount As String, ByVal taxDetail1 As String, ByVal taxDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportDetail_SumTotalTaxAmount"
+            spName = "spt_ImportDetail_SumTotalTaxAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@TaxAccount", taxAccount))
             arrAr.Add(New SqlParamValueEntity("@TaxDetail1", taxDetail1))
             arrAr.Add(New SqlParamValueEntity("@TaxDetail2", taxDetail2))
-            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportDetailDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else

@@ -1,20 +1,20 @@
 Imports DataAccessTier
 Imports EntityTier
 ''' <summary>
-''' All members are Shared. objImportTax and resultMsg are one per thread and
+''' All members are Shared. objImportTax and spName are one per thread and
 ''' overwritten on each call.
 ''' </summary>
 Public Class ImportTaxBus
     <ThreadStatic()> Private Shared objImportTax As ImportTaxEntity
-    <ThreadStatic()> Private Shared resultMsg As String = String.Empty
+    <ThreadStatic()> Private Shared spName As String = String.Empty
     ''' <summary>
     ''' One ImportTaxEntity per row of the first table. The list is empty, not Nothing, when
     ''' GetAction returns Nothing.
     ''' </summary>
     Public Shared Function GetListArr() As ArrayList
         Dim result As New ArrayList
-        resultMsg = "spt_ImportTax_SelImportTax"
-        Dim ds As DataSet = ImportTaxDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportTax_SelImportTax"
+        Dim ds As DataSet = ImportTaxDataAccess.GetAction(spName, Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim obj As New ImportTaxEntity(dr)
@@ -29,8 +29,8 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function GetListTable() As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportTax_SelImportTax"
-        Dim ds As DataSet = ImportTaxDataAccess.GetAction(resultMsg, Nothing)
+        spName = "spt_ImportTax_SelImportTax"
+        Dim ds As DataSet = ImportTaxDataAccess.GetAction(spName, Nothing)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             ' ListInTimePeriod sets this same name, so both results carry one table name.
@@ -42,11 +42,11 @@ Public Class ImportTaxBus
 
     Public Shared Function ListInTimePeriod(ByVal fromDate As DateTime, ByVal toDate As DateTime) As DataTable
         Dim dt As New DataTable
-        resultMsg = "spt_ImportTax_Date"
+        spName = "spt_ImportTax_Date"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@fromdate", fromDate))
         arr.Add(New SqlParamValueEntity("@todate", toDate))
-        Dim ds As DataSet = ImportTaxDataAccess.GetActionByAr(resultMsg, arr)
+        Dim ds As DataSet = ImportTaxDataAccess.GetActionByAr(spName, arr)
         If (Not (ds Is Nothing)) AndAlso ds.Tables.Count > 0 Then
             dt = ds.Tables(0)
             dt.TableName = "spt_importTax_SelImportTax"
@@ -60,7 +60,7 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
         Dim result As New Hashtable
-        resultMsg = "spt_ImportTax_SelImportTax"
+        spName = "spt_ImportTax_SelImportTax"
         Dim ds As DataSet = ImportTaxDataAccess.GetAction("spt_ImportTax_SelImportTax", Nothing)
         If Not (ds Is Nothing) Then
             For Each dr As DataRow In ds.Tables(0).Rows
@@ -77,11 +77,11 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function ListByimportID(ByVal importID As String) As DataTable
         Dim result As New ArrayList
-        resultMsg = "spt_ImportTax_SelByImportID"
+        spName = "spt_ImportTax_SelByImportID"
         objImportTax = New ImportTaxEntity
 
         objImportTax.ImportID = importID
-        Dim ds As DataSet = ImportTaxDataAccess.GetAction(resultMsg, objImportTax)
+        Dim ds As DataSet = ImportTaxDataAccess.GetAction(spName, objImportTax)
         If Not (ds Is Nothing) AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -108,26 +108,26 @@ Public Class ImportTaxBus
     ''' Returns 1 whenever GetAction returns. Update, Save and Delete follow the same rule.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As ImportTaxEntity) As Integer
-        resultMsg = "spt_ImportTax_Add"
-        ImportTaxDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportTax_Add"
+        ImportTaxDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As ImportTaxEntity) As Integer
-        resultMsg = "spt_ImportTax_Update"
-        ImportTaxDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportTax_Update"
+        ImportTaxDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As ImportTaxEntity) As Integer
-        resultMsg = "spt_ImportTax_Save"
-        ImportTaxDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportTax_Save"
+        ImportTaxDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As ImportTaxEntity) As Integer
-        resultMsg = "spt_ImportTax_Delete"
-        ImportTaxDataAccess.GetAction(resultMsg, obj)
+        spName = "spt_ImportTax_Delete"
+        ImportTaxDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -149,13 +149,13 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function GetSumDebitAmount(ByVal ImportID As String, ByVal debitAccount As String, ByVal debitDetail1 As String, ByVal debitDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportTax_SumTotalDebitAmount"
+            spName = "spt_ImportTax_SumTotalDebitAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@DebitAccount", debitAccount))
             arrAr.Add(New SqlParamValueEntity("@DebitDetail1", debitDetail1))
             arrAr.Add(New SqlParamValueEntity("@DebitDetail2", debitDetail2))
-            Dim dt As DataTable = ImportTaxDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportTaxDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
@@ -171,13 +171,13 @@ Public Class ImportTaxBus
     ''' </summary>
     Public Shared Function GetSumCreditAmount(ByVal ImportID As String, ByVal creditAccount As String, ByVal creditDetail1 As String, ByVal creditDetail2 As String) As Double
         Try
-            resultMsg = "spt_ImportTax_SumTotalCreditAmount"
+            spName = "spt_ImportTax_SumTotalCreditAmount"
             Dim arrAr As New ArrayList
             arrAr.Add(New SqlParamValueEntity("@ImportID", ImportID))
             arrAr.Add(New SqlParamValueEntity("@CreditAccount", creditAccount))
             arrAr.Add(New SqlParamValueEntity("@CreditDetail1", creditDetail1))
             arrAr.Add(New SqlParamValueEntity("@CreditDetail2", creditDetail2))
-            Dim dt As DataTable = ImportTaxDataAccess.GetActionByAr(resultMsg, arrAr).Tables(0)
+            Dim dt As DataTable = ImportTaxDataAccess.GetActionByAr(spName, arrAr).Tables(0)
             If (dt.Rows.Count > 0) Then
                 Return CDbl(dt.Rows(0)(0))
             Else
