@@ -3,10 +3,10 @@ Imports EntityTier
 
 ''' <summary>
 ''' Business methods for invoices, including month, declaration-item and active-status queries.
-''' Each key-based call rebuilds the shared cust field.
+''' Each key-based call rebuilds the shared objInvoice field.
 ''' </summary>
 Public Class InvoiceBus
-    <ThreadStatic()> Private Shared cust As InvoiceEntity
+    <ThreadStatic()> Private Shared objInvoice As InvoiceEntity
     <ThreadStatic()> Private Shared sqlStr As String = String.Empty
     Public Shared Function GetListArr() As ArrayList
         Dim lstInvoice As New ArrayList()
@@ -133,12 +133,12 @@ Public Class InvoiceBus
 
     ''' <summary>
     ''' Returns Nothing when no row matches. The result is a new entity built from the row, not
-    ''' the shared cust field.
+    ''' the shared objInvoice field.
     ''' </summary>
     Public Shared Function GetItemByKey(ByVal ID As String) As InvoiceEntity
-        cust = New InvoiceEntity
-        cust.ID = ID
-        Dim ds As DataSet = InvoiceDataAccess.GetAction(SqlAction.SELECT_BY_KEY, cust)
+        objInvoice = New InvoiceEntity
+        objInvoice.ID = ID
+        Dim ds As DataSet = InvoiceDataAccess.GetAction(SqlAction.SELECT_BY_KEY, objInvoice)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New InvoiceEntity(ds.Tables(0).Rows(0))
         End If
@@ -178,10 +178,10 @@ Public Class InvoiceBus
     ''' </summary>
     Public Shared Function UpdateStatus(ByVal ID As String, ByVal Status As Object) As Integer
         sqlStr = SqlAction.UpdateStatus
-        cust = New InvoiceEntity
-        cust.ID = ID
-        cust.Status = Status
-        InvoiceDataAccess.GetAction(sqlStr, cust)
+        objInvoice = New InvoiceEntity
+        objInvoice.ID = ID
+        objInvoice.Status = Status
+        InvoiceDataAccess.GetAction(sqlStr, objInvoice)
         Return 1
     End Function
     ''' <summary>

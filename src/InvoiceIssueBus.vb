@@ -7,7 +7,7 @@ Imports EntityTier
 ''' InvoiceIssueDataAccess.
 ''' </summary>
 Public Class InvoiceIssueBus
-    <ThreadStatic()> Private Shared cust As InvoiceIssueEntity
+    <ThreadStatic()> Private Shared objInvoiceIssue As InvoiceIssueEntity
     <ThreadStatic()> Private Shared strSql As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
@@ -61,9 +61,9 @@ Public Class InvoiceIssueBus
     ''' Returns Nothing when no row matches. Only the first row is used.
     ''' </summary>
     Public Shared Function GetItemByKey(ByVal ID As String) As InvoiceIssueEntity
-        cust = New InvoiceIssueEntity
-        cust.ID = ID
-        Dim ds As DataSet = InvoiceIssueDataAccess.GetAction(SqlAction.SELECT_BY_KEY, cust)
+        objInvoiceIssue = New InvoiceIssueEntity
+        objInvoiceIssue.ID = ID
+        Dim ds As DataSet = InvoiceIssueDataAccess.GetAction(SqlAction.SELECT_BY_KEY, objInvoiceIssue)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New InvoiceIssueEntity(ds.Tables(0).Rows(0))
         End If
@@ -115,9 +115,9 @@ Public Class InvoiceIssueBus
     Public Shared Function SearchByID(ByVal ID As String) As ArrayList
         Dim lstInvoice As New ArrayList()
         strSql = SqlAction.SearchByID
-        cust = New InvoiceIssueEntity
-        cust.ID = ID
-        Dim ds As DataSet = InvoiceIssueDataAccess.GetAction(strSql, cust)
+        objInvoiceIssue = New InvoiceIssueEntity
+        objInvoiceIssue.ID = ID
+        Dim ds As DataSet = InvoiceIssueDataAccess.GetAction(strSql, objInvoiceIssue)
         If Not ds Is Nothing Then
             For Each row As DataRow In ds.Tables(0).Rows
                 Dim obj As New InvoiceIssueEntity(row)
