@@ -239,11 +239,11 @@ Public Class ImportBus
             ' Only the first cell of the first row is read. If the result has no rows, this
             ' throws, and the catch below returns an empty string.
             Dim StringNumber As String = ds.Tables(0).Rows(0)(0).ToString()
-            Dim isNextYear As Boolean = True
+            Dim hasMonthYear As Boolean = True
             ' Only a config value of exactly "0" drops the month/year suffix. A missing
             ' "ExpenditureNumberContainsMonth" entry keeps the suffix.
             If Not ConfigBus.GetItemByKey("ExpenditureNumberContainsMonth") Is Nothing AndAlso ConfigBus.GetItemByKey("ExpenditureNumberContainsMonth").Value + String.Empty = "0" Then
-                isNextYear = False
+                hasMonthYear = False
             End If
             ' Only the first four characters are taken as the running counter, and anything after
             ' them is discarded. If they are not digits, CInt throws and the catch returns an
@@ -257,11 +257,11 @@ Public Class ImportBus
                 ' Example: a stored number "0041C0724" with month 7 and year 2024 becomes
                 ' "0042C0724". The suffix is "C", then the month padded to two digits, then the
                 ' last two digits of the year.
-                Number = StringNumber & CStr(IIf(isNextYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
+                Number = StringNumber & CStr(IIf(hasMonthYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
                 Return Number
             End If
             ' With no usable previous number, the counter is "0000" plus the same optional suffix.
-            Return "0000" & CStr(IIf(isNextYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
+            Return "0000" & CStr(IIf(hasMonthYear, "C" & Right("0" + month.ToString(), 2) & Right(year.ToString(), 2), String.Empty))
         Catch ex As Exception
             ' Any failure shows a message box and returns an empty string, so callers must treat
             ' an empty result as "no number proposed".

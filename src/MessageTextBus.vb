@@ -23,10 +23,10 @@ Public Class MessageTextBus
 
     Public Shared Function GetListTable() As DataTable
         Dim _dataTable As New DataTable
-        Dim daList As DataSet = MessageTextDataAccess.GetAction("List", Nothing)
-        If (daList IsNot Nothing) Then
-            If (daList.Tables.Count > 0) Then
-                _dataTable = daList.Tables(0)
+        Dim dsList As DataSet = MessageTextDataAccess.GetAction("List", Nothing)
+        If (dsList IsNot Nothing) Then
+            If (dsList.Tables.Count > 0) Then
+                _dataTable = dsList.Tables(0)
                 _dataTable.TableName = "MessageTextDB"
                 Return _dataTable
             End If

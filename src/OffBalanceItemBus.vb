@@ -216,7 +216,7 @@ Public Class OffBalanceItemBus
     ''' </summary>
     Public Shared Function GetNewNumberOffBalanceItem(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer) As String
         Try
-            Dim OffBalanceItemType As String = String.Empty
+            Dim newNumber As String = String.Empty
             sp = "spOffBalanceItem_GetNewNumberOffBalanceItem"
             Dim arrpr As New ArrayList
             arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -226,7 +226,7 @@ Public Class OffBalanceItemBus
             ' The procedure's first cell holds the latest number. An empty table makes Rows(0)
             ' throw, which the Catch below turns into an empty string.
             If ds Is Nothing Then Return String.Empty
-            Dim stt As String = ds.Tables(0).Rows(0)(0).ToString()
+            Dim lastNumber As String = ds.Tables(0).Rows(0)(0).ToString()
             ' The suffix is on by default. Only a PrefixYearMonth config value of exactly "00"
             ' turns it off, and a missing config entry keeps it on.
             Dim IsPrefixDate As Boolean = True
@@ -239,16 +239,16 @@ Public Class OffBalanceItemBus
             End If
             ' Only the first four characters are taken as the counter. If they are not numeric,
             ' CInt throws and the Catch returns an empty string.
-            If stt.Length >= 4 Then
-                stt = stt.Substring(0, 4)
-                stt = "000" & CStr(CInt(stt) + 1)
+            If lastNumber.Length >= 4 Then
+                lastNumber = lastNumber.Substring(0, 4)
+                lastNumber = "000" & CStr(CInt(lastNumber) + 1)
                 ' Only the last four digits are kept. 41 becomes "00041" and then "0041", and 9999
                 ' + 1 gives "00010000", which becomes "0000".
-                stt = Right(stt, 4)
+                lastNumber = Right(lastNumber, 4)
                 ' The month is padded to two digits and the year is cut to its last two. Month 7
                 ' and year 2031 give "/0731", and month 12 gives "12".
-                OffBalanceItemType = stt & IIf(IsPrefixDate, "/" & Right("00" & month.ToString(), 2) & Right(year.ToString(), 2), String.Empty)
-                Return OffBalanceItemType
+                newNumber = lastNumber & IIf(IsPrefixDate, "/" & Right("00" & month.ToString(), 2) & Right(year.ToString(), 2), String.Empty)
+                Return newNumber
             Else
                 ' A first cell shorter than four characters, including DBNull shown as "", starts
                 ' the counter at "0001".

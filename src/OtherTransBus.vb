@@ -285,8 +285,8 @@ Public Class OtherTransBus
     ''' no status filter.
     ''' </summary>
     Public Shared Function isExist(ByVal ID As String) As Boolean
-        Dim item = GetListHash()
-        If item.ContainsKey(ID) Then
+        Dim hash = GetListHash()
+        If hash.ContainsKey(ID) Then
             Return True
         Else
             Return False
@@ -316,14 +316,14 @@ Public Class OtherTransBus
             If Not ds Is Nothing Then
                 ' Only the first cell of the first row is read. An empty result table makes
                 ' Rows(0) throw, which the Catch turns into a message box and an empty return.
-                Dim intVoucher As String = ds.Tables(0).Rows(0).Item(0).ToString()
-                Dim Status As Boolean = True
-                ' Status stays True, which adds the month/year suffix, unless the config item
+                Dim lastNumber As String = ds.Tables(0).Rows(0).Item(0).ToString()
+                Dim hasMonthYear As Boolean = True
+                ' hasMonthYear stays True, which adds the month/year suffix, unless the config item
                 ' exists and its value is exactly "0". The item is fetched twice, once for the
                 ' Nothing check and once for the value.
                 If ConfigBus.GetItemByKey(GlobalsConfig.sVoucherTypeOne) IsNot Nothing Then
                     If (ConfigBus.GetItemByKey(GlobalsConfig.sVoucherTypeOne).Value + String.Empty) = "0" Then
-                        Status = False
+                        hasMonthYear = False
                     End If
                 End If
                 ' Only the first four characters count as the running number, so anything after
@@ -331,19 +331,19 @@ Public Class OtherTransBus
                 ' "00013", then "0013". Non-digits in those four characters make CInt throw, and
                 ' the method returns an empty string. "9999" becomes 10000, and the rightmost four
                 ' digits give "0000".
-                If intVoucher.Length >= 4 Then
-                    intVoucher = intVoucher.Substring(0, 4)
-                    intVoucher = "000" & (CInt(intVoucher) + 1)
-                    intVoucher = Right(intVoucher, 4)
-                    ' With Status True, the suffix is "/" plus a two-digit month and a two-digit
+                If lastNumber.Length >= 4 Then
+                    lastNumber = lastNumber.Substring(0, 4)
+                    lastNumber = "000" & (CInt(lastNumber) + 1)
+                    lastNumber = Right(lastNumber, 4)
+                    ' With hasMonthYear True, the suffix is "/" plus a two-digit month and a two-digit
                     ' year. Month 5, year 2024 gives "/0524", so the result is "0013/0524". With
-                    ' Status False the result is the bare four digits.
-                    Dim numberNew As String = intVoucher & IIf(Status, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
+                    ' hasMonthYear False the result is the bare four digits.
+                    Dim numberNew As String = lastNumber & IIf(hasMonthYear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
                     Return numberNew
                 Else
                     ' A first cell shorter than four characters, including an empty one, starts
                     ' the sequence at "0001" with the same suffix rule.
-                    Return "0001" & IIf(Status, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
+                    Return "0001" & IIf(hasMonthYear, "/" & Right("0" & month.ToString, 2) & Right(year.ToString, 2), String.Empty)
                 End If
             End If
         Catch ex As Exception
