@@ -12,21 +12,21 @@ Public Class HistoryVoucherBus
     ''' Every method below uses this shared field and assigns it before the data-access call, so
     ''' a value left by an earlier call is never read.
     ''' </summary>
-    <ThreadStatic()> Private Shared fr As String = String.Empty
+    <ThreadStatic()> Private Shared spName As String = String.Empty
     ''' <summary>
     ''' Returns the first result set of GET_SQ_ACT_SEARCH for one month and year. Month and year
     ''' are passed on unchecked, so a month of 0 or 13 goes out as given.
     ''' </summary>
     Public Shared Function ListAll(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_ACT_SEARCH"
+            spName = "GET_SQ_ACT_SEARCH"
             ' A new list is built on each call, so parameters never carry over from one call
             ' to the next.
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             ' If no DataSet comes back, the method returns a new DataTable with no columns.
             ' Callers can bind it, but looking up a column by name on it fails.
             If Not ds Is Nothing Then
@@ -47,13 +47,13 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListReceipt(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_REC_SEARCH"
+            spName = "GET_SQ_REC_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
             arr.Add(New SqlParamValueEntity("TypeID_", typeID))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -69,13 +69,13 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListExpense(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_EXP_SEARCH"
+            spName = "GET_SQ_EXP_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
             arr.Add(New SqlParamValueEntity("TypeID_", typeID))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -91,13 +91,13 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListDebitNote(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_DEB_SEARCH"
+            spName = "GET_SQ_DEB_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
             arr.Add(New SqlParamValueEntity("TypeID_", typeID))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -112,13 +112,13 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListCreditNote(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_CRE_SEARCH"
+            spName = "GET_SQ_CRE_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
             arr.Add(New SqlParamValueEntity("TypeID_", typeID))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -133,13 +133,13 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListBank(ByVal typeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_BNK_SEARCH"
+            spName = "GET_SQ_BNK_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
             arr.Add(New SqlParamValueEntity("TypeID_", typeID))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -154,12 +154,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListOthers(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_OTH_SEARCH"
+            spName = "GET_SQ_OTH_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -174,12 +174,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListImport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_INV_IMP_SEARCH"
+            spName = "GET_SQ_INV_IMP_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -194,12 +194,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListExport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_INV_EXP_SEARCH"
+            spName = "GET_SQ_INV_EXP_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -214,12 +214,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListInnerImExport(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_INV_IOEXP_SEARCH"
+            spName = "GET_SQ_INV_IOEXP_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -234,12 +234,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListSaleReturn(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_SR_SEARCH"
+            spName = "GET_SQ_SR_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -254,12 +254,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListStockTransfer(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_INV_TST_SEARCH"
+            spName = "GET_SQ_INV_TST_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -274,12 +274,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListOffBalanceItem(ByVal month As Integer, ByVal year As Integer) As DataTable
         Try
-            fr = "GET_SQ_INV_IADJ_OB_SEARCH"
+            spName = "GET_SQ_INV_IADJ_OB_SEARCH"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("Month_", month))
             arr.Add(New SqlParamValueEntity("Year_", year))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
@@ -295,12 +295,12 @@ Public Class HistoryVoucherBus
     ''' </summary>
     Public Shared Function ListVoucherModifyByRootID_TableName(ByVal rootID As String, ByVal tableName As String) As DataTable
         Try
-            fr = "GET_SQ_MODIFY_ACT"
+            spName = "GET_SQ_MODIFY_ACT"
             Dim arr As New ArrayList
             arr.Add(New EntityTier.SqlParamValueEntity("RootID_", rootID))
             arr.Add(New SqlParamValueEntity("TableName_", tableName))
 
-            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(fr, arr)
+            Dim ds As DataSet = HistoryVoucherDataAccess.GetActionByAr(spName, arr)
             If Not ds Is Nothing Then
                 Return ds.Tables(0)
             Else
