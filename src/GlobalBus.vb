@@ -594,11 +594,11 @@ Public Class GlobalBus
             Dim ar As New ArrayList
             ar.Add(New SqlParamValueEntity("@fromDate", fromDate))
             ar.Add(New SqlParamValueEntity("@toDate", toDate))
-            Dim dsListaa As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            Dim dsList As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
             ' An empty DataTable is returned instead of Nothing when the procedure gives no
             ' DataSet. Callers can then loop over the rows without a null check.
-            If Not dsListaa Is Nothing Then
-                Return dsListaa.Tables(0)
+            If Not dsList Is Nothing Then
+                Return dsList.Tables(0)
             End If
         Catch ex As Exception
             Throw ex
@@ -612,10 +612,10 @@ Public Class GlobalBus
             ar.Add(New SqlParamValueEntity("@storeID", storeID))
             ar.Add(New SqlParamValueEntity("@fromDate", fromDate))
             ar.Add(New SqlParamValueEntity("@toDate", toDate))
-            Dim dsListaa As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            Dim dsList As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
             ' As above, a missing DataSet becomes an empty DataTable, never Nothing.
-            If Not dsListaa Is Nothing Then
-                Return dsListaa.Tables(0)
+            If Not dsList Is Nothing Then
+                Return dsList.Tables(0)
             End If
         Catch ex As Exception
             Throw ex
@@ -747,19 +747,19 @@ Public Class GlobalBus
             If ds.Tables.Count = 0 Then Return 0
             If ds.Tables(0).Rows.Count = 0 Then Return 0
             Dim r As DataRow = ds.Tables(0).Rows(0)
-            Dim tigia As Double
-            tigia = 0
+            Dim exchangeRate As Double
+            exchangeRate = 0
             ' The rate is the converted balance over the balance in the currency, on the debit side
             ' or else on the credit side. For example, 2,300,000 in maXoaSoDuSau_DuNoQuyVeVND over
             ' 100 in maXoaSoDuSau_DuNoNguyenTe gives 23,000. Each divisor is tested for zero first
             ' because Double division by zero gives Infinity or NaN rather than an exception. When
             ' both divisors are zero the rate stays 0. When both are nonzero, the first branch wins.
             If CDbl(r("maXoaSoDuSau_DuNoNguyenTe")) <> 0 Then
-                tigia = CDbl(r("maXoaSoDuSau_DuNoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuNoNguyenTe"))
+                exchangeRate = CDbl(r("maXoaSoDuSau_DuNoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuNoNguyenTe"))
             ElseIf CDbl(r("maXoaSoDuSau_DuCoNguyenTe")) <> 0 Then
-                tigia = CDbl(r("maXoaSoDuSau_DuCoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuCoNguyenTe"))
+                exchangeRate = CDbl(r("maXoaSoDuSau_DuCoQuyVeVND")) / CDbl(r("maXoaSoDuSau_DuCoNguyenTe"))
             End If
-            Return tigia
+            Return exchangeRate
         Catch ex As Exception
             Throw ex
         End Try

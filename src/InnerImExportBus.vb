@@ -12,13 +12,13 @@ Public Class InnerImExportBus
     Shared Function GetListArr() As ArrayList
         Dim ArrList = New ArrayList
         strSQL = "InnerImExportSelectAll"
-        Dim dstFruits As DataSet = InnerImExportDataAccess.GetAction(strSQL, Nothing)
-        If Not dstFruits Is Nothing Then
+        Dim dstInnerImExports As DataSet = InnerImExportDataAccess.GetAction(strSQL, Nothing)
+        If Not dstInnerImExports Is Nothing Then
             ' Tables(0) is assumed to exist whenever a data set comes back. No data set gives an
             ' empty list, not Nothing.
-            For Each dr As DataRow In dstFruits.Tables(0).Rows
-                Dim objFruit As InnerImExportEntity = New InnerImExportEntity(dr)
-                ArrList.Add(objFruit)
+            For Each dr As DataRow In dstInnerImExports.Tables(0).Rows
+                Dim objInnerImExport As InnerImExportEntity = New InnerImExportEntity(dr)
+                ArrList.Add(objInnerImExport)
             Next
         End If
         Return ArrList
@@ -58,13 +58,13 @@ Public Class InnerImExportBus
     Shared Function GetListHash() As Hashtable
         Dim Hash = New Hashtable()
         strSQL = "InnerImExportSelectAll"
-        Dim dstFruits As DataSet = InnerImExportDataAccess.GetAction("InnerImExportSelectAll", Nothing)
-        If Not dstFruits Is Nothing Then
-            For Each dr As DataRow In dstFruits.Tables(0).Rows
-                Dim objFruit As InnerImExportEntity = New InnerImExportEntity(dr)
+        Dim dstInnerImExports As DataSet = InnerImExportDataAccess.GetAction("InnerImExportSelectAll", Nothing)
+        If Not dstInnerImExports Is Nothing Then
+            For Each dr As DataRow In dstInnerImExports.Tables(0).Rows
+                Dim objInnerImExport As InnerImExportEntity = New InnerImExportEntity(dr)
                 ' Hashtable.Add throws ArgumentException on a repeated key. A duplicate ID in the
                 ' result set therefore aborts the whole load instead of keeping one of the rows.
-                Hash.Add(objFruit.ID, objFruit)
+                Hash.Add(objInnerImExport.ID, objInnerImExport)
             Next
         End If
         Return Hash

@@ -20,7 +20,7 @@ Public Class MenuBus
             _functionName = "GetAction"
 
 
-            Dim responce_ As New Hashtable
+            Dim menuItems As New Hashtable
 
             _MenuEntity = New EntityTier.MenuEntity
             _MenuEntity.parentID = pID
@@ -30,12 +30,12 @@ Public Class MenuBus
             If ds IsNot Nothing Then
                 For Each dr As DataRow In ds.Tables(0).Rows
                     _MenuEntity = New EntityTier.MenuEntity(dr)
-                    responce_.Add(_MenuEntity.itemID, _MenuEntity)
+                    menuItems.Add(_MenuEntity.itemID, _MenuEntity)
 
                 Next
             End If
 
-            Return responce_
+            Return menuItems
         Catch ex As Exception
             Return Nothing
         End Try
@@ -49,19 +49,19 @@ Public Class MenuBus
 
             _functionName = "GetAction_ParentID_UserID"
 
-            Dim responce_ As New Hashtable
+            Dim menuItems As New Hashtable
             Dim ds As DataSet = MenuDataAccess.GetAction_ParentID_UserID(_functionName, parentID, UserID)
 
 
             If ds IsNot Nothing Then
                 For Each dr As DataRow In ds.Tables(0).Rows
                     _MenuEntity = New EntityTier.MenuEntity(dr)
-                    responce_.Add(_MenuEntity.itemID, _MenuEntity)
+                    menuItems.Add(_MenuEntity.itemID, _MenuEntity)
 
                 Next
             End If
 
-            Return responce_
+            Return menuItems
         Catch ex As Exception
             Return Nothing
         End Try

@@ -55,17 +55,17 @@ Public Class NewYearRewardBus
     ''' builds the same form. Hashtable.Add throws on a repeated key, and nothing here catches it.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
-        Dim responce As New Hashtable
+        Dim hash As New Hashtable
         _functionName = "List"
 
         Dim ds As DataSet = NewYearRewardDataAccess.GetAction("List", Nothing)
         If ds IsNot Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim _Entity As New EntityTier.NewYearRewardEntity(dr)
-                responce.Add(_Entity.PositionID & vbTab & _Entity.SeniorityID.ToString, _Entity)
+                hash.Add(_Entity.PositionID & vbTab & _Entity.SeniorityID.ToString, _Entity)
             Next
         End If
-        Return responce
+        Return hash
     End Function
     ''' <summary>
     ''' Returns Nothing when no row matches.
@@ -127,8 +127,8 @@ Public Class NewYearRewardBus
         Dim ds As DataSet = NewYearRewardDataAccess.GetAction(_functionName, _Entity)
         If ds IsNot Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim NewYearRewardEntity As New EntityTier.NewYearRewardEntity(dr)
-                res.Add(NewYearRewardEntity)
+                Dim obj As New EntityTier.NewYearRewardEntity(dr)
+                res.Add(obj)
             Next
         End If
 
@@ -142,8 +142,8 @@ Public Class NewYearRewardBus
         Dim ds As DataSet = NewYearRewardDataAccess.GetAction(_functionName, _Entity)
         If ds IsNot Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
-                Dim NewYearRewardEntity As New EntityTier.NewYearRewardEntity(dr)
-                res.Add(NewYearRewardEntity)
+                Dim obj As New EntityTier.NewYearRewardEntity(dr)
+                res.Add(obj)
             Next
         End If
 

@@ -38,17 +38,17 @@ Public Class ObjectGroupBus
     ''' Keyed by ID. A repeated ID makes Hashtable.Add throw, and the exception is not caught here.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
-        Dim responce As New Hashtable
+        Dim hash As New Hashtable
         _functionName = "List"
 
         Dim ds As DataSet = ObjectGroupDataAccess.GetAction("List", Nothing)
         If ds IsNot Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim _Entity As New EntityTier.ObjectGroupEntity(dr)
-                responce.Add(_Entity.ID, _Entity)
+                hash.Add(_Entity.ID, _Entity)
             Next
         End If
-        Return responce
+        Return hash
     End Function
     ''' <summary>
     ''' CInt throws on a non-numeric ID before any query runs. Returns Nothing when no row matches.
