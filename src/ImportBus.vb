@@ -124,7 +124,6 @@ Public Class ImportBus
     ''' GetTableListActive
     ''' </summary>
     Public Shared Function GetTableListActive() As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_GetListActive"
         Dim ds As DataSet = ImportDataAccess.GetAction(sp, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
@@ -274,7 +273,6 @@ Public Class ImportBus
     ''' SearchByNumber
     ''' </summary>
     Public Shared Function SearchByNumber(ByVal ImportTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByNumber"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", ImportTypeID))
@@ -292,7 +290,6 @@ Public Class ImportBus
     ''' Here the search value is a Date, unlike the other searches, which send a string.
     ''' </summary>
     Public Shared Function SearchByDate(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As Date) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByDate"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -307,7 +304,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByObjectName(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByObjectName"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -322,7 +318,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByTotalAmount(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByTotalAmount"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -337,7 +332,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByDetailAmount(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByDetailAmount"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -352,7 +346,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByDescription(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByDescription"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -367,7 +360,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByDetailDescription(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByDetailDescription"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -382,7 +374,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchAll(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchAll"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -397,7 +388,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchByObjectID(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchByObjectID"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -412,7 +402,6 @@ Public Class ImportBus
     End Function
 
     Public Shared Function SearchAllForInvoice(ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_SearchAllForInvoice"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -430,7 +419,6 @@ Public Class ImportBus
     ''' The invoice ID is added last, after the shared type/month/year scope.
     ''' </summary>
     Public Shared Function ListByInvoiceID(ByVal InvoiceID As String, ByVal importTypeID As Integer, ByVal month As Integer, ByVal year As Integer) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_ListByInvoiceID"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", importTypeID))
@@ -464,7 +452,6 @@ Public Class ImportBus
     ''' ListByYear
     ''' </summary>
     Public Shared Function ListByYear(ByVal year As Integer) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_ListByYear"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("Year", year))
@@ -479,7 +466,6 @@ Public Class ImportBus
     ''' This is scoped to a type and a whole year, with no month parameter.
     ''' </summary>
     Public Shared Function ListForApportion(ByVal ImportTypeID As Integer, ByVal year As Integer) As DataTable
-        Dim arl As New ArrayList
         sp = "st_Import_ListForApportion"
         Dim listPara As New ArrayList
         listPara.Add(New SqlParamValueEntity("ImportTypeID", ImportTypeID))

@@ -82,7 +82,6 @@ Public Class ImportCostBus
     ''' for Nothing before reading rows.
     ''' </summary>
     Public Shared Function ListByimportID(ByVal importID As String) As DataTable
-        Dim result As New ArrayList
         spName = "spt_ImportCost_SelByImportID"
         ' The shared entity is reused only to carry ImportID into GetAction.
         objImportCost = New ImportCostEntity

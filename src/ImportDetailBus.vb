@@ -79,7 +79,6 @@ Public Class ImportDetailBus
     ''' reading rows.
     ''' </summary>
     Public Shared Function ListByImportID(ByVal ImportID As String) As DataTable
-        Dim result As New ArrayList
         spName = "spt_ImportDetail_SelectByImportID"
         ' The shared entity only carries ImportID into GetAction.
         objImportDetail = New ImportDetailEntity
@@ -107,7 +106,6 @@ Public Class ImportDetailBus
     End Function
 
     Public Shared Function GetApportionDetailByImportID(ByVal importID As String) As DataTable
-        Dim result As New ArrayList
         spName = "spt_ImportDetail_GetApportionDetailByImportID"
         Dim ar As New ArrayList
         ar.Add(New SqlParamValueEntity("@ImportID", importID))
@@ -122,7 +120,6 @@ Public Class ImportDetailBus
     ''' Same contract as GetApportionDetailByImportID, run against the tax apportion procedure.
     ''' </summary>
     Public Shared Function GetAppImportTaxDetailByImportID(ByVal importID As String) As DataTable
-        Dim result As New ArrayList
         spName = "spt_ImportDetail_GetApportionTaxDetailByImportID"
         Dim ar As New ArrayList
         ar.Add(New SqlParamValueEntity("@ImportID", importID))

@@ -76,7 +76,6 @@ Public Class ImportTaxBus
     ''' only ImportID.
     ''' </summary>
     Public Shared Function ListByimportID(ByVal importID As String) As DataTable
-        Dim result As New ArrayList
         spName = "spt_ImportTax_SelByImportID"
         objImportTax = New ImportTaxEntity
 

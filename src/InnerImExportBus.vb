@@ -102,7 +102,6 @@ Public Class InnerImExportBus
     End Function
 
     Shared Function GetTableListActive() As DataTable
-        Dim ArrList = New ArrayList
         strSQL = "InnerImExport_SelectByStatus"
         Dim ds As DataSet = InnerImExportDataAccess.GetAction(strSQL, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then

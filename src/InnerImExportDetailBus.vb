@@ -78,7 +78,6 @@ Public Class InnerImExportDetailBus
     ''' Nothing.
     ''' </summary>
     Public Shared Function ListByInnerImExportID(ByVal InnerImExportID As String) As DataTable
-        Dim list As New ArrayList
         _actionName = "ListByInnerImExportID"
         _innerImExportDetailEntity = New InnerImExportDetailEntity
         _innerImExportDetailEntity.InnerImExportID = InnerImExportID
@@ -92,7 +91,6 @@ Public Class InnerImExportDetailBus
     ''' Returns Nothing on no result, the same as ListByInnerImExportID.
     ''' </summary>
     Public Shared Function ListForAdjustInventoriesByInnerImExportID(ByVal InnerImExportID As String) As DataTable
-        Dim list As New ArrayList
         _actionName = "ListForAdjustInventoriesByInnerImExportID"
         _innerImExportDetailEntity = New InnerImExportDetailEntity
         _innerImExportDetailEntity.InnerImExportID = InnerImExportID

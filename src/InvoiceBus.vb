@@ -121,7 +121,6 @@ Public Class InvoiceBus
     ''' check.
     ''' </summary>
     Public Shared Function ListActive() As DataTable
-        Dim lstInvoice As New ArrayList()
         sqlStr = SqlAction.ListActive
         Dim ds As DataSet = InvoiceDataAccess.GetAction(sqlStr, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
@@ -198,7 +197,6 @@ Public Class InvoiceBus
     ''' Returns an empty table when no result set comes back.
     ''' </summary>
     Public Shared Function SearchAllImport(ByVal declareItem As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim dt As New ArrayList()
         sqlStr = SqlAction.SelectAllImportProduct
         Dim lst As New ArrayList()
         lst.Add(New SqlParamValueEntity("DeclareItem", declareItem))
@@ -216,7 +214,6 @@ Public Class InvoiceBus
     ''' Same as SearchAllImport, but this runs SelectAllExportProduct.
     ''' </summary>
     Public Shared Function SearchAllExport(ByVal declareItem As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim dt As New ArrayList()
         sqlStr = SqlAction.SelectAllExportProduct
         Dim lst As New ArrayList()
         lst.Add(New SqlParamValueEntity("DeclareItem", declareItem))

@@ -109,7 +109,6 @@ Public Class Invoice_VoucherBus
     Public Shared Function GetNewInvoiceNumber() As String
         strSql = SqlAction.GetMaxInvoice
         Dim ds As DataSet
-        Dim dt As New DataTable()
         ds = Invoice_VoucherDataAccess.GetAction(strSql, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0).Rows(0).Item(0) & String.Empty

@@ -69,7 +69,6 @@ Public Class Invoice_expdtBus
     ''' Returns Nothing, not an empty table, when no table comes back.
     ''' </summary>
     Public Shared Function ListDataByInvoiceID(ByVal InvoiceID As String) As DataTable
-        Dim list As New ArrayList
         _actionName = "ListDataByInvoiceID"
         _invoice_expdtEntity = New Invoice_expdtEntity
         _invoice_expdtEntity.InvoiceID = InvoiceID

@@ -68,7 +68,6 @@ Public Class Invoice_impCostBus
     ''' Returns Nothing, not an empty table, when no table comes back.
     ''' </summary>
     Public Shared Function ListDataByInvoiceID(ByVal InvoiceID As String) As DataTable
-        Dim list As New ArrayList
         _actionName = "ListDataByInvoiceID"
         _invoice_impCostEntity = New Invoice_impCostEntity
         _invoice_impCostEntity.InvoiceID = InvoiceID

@@ -80,7 +80,6 @@ Public Class Invoice_impdtBus
     End Function
 
     Public Shared Function ListDataByInvoiceID(ByVal InvoiceID As String) As DataTable
-        Dim lstInvoice As New ArrayList()
         strSql = SqlAction.SelectByInvoiceID
         _imp = New Invoice_impdtEntity()
         _imp.InvoiceID = InvoiceID

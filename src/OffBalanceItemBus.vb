@@ -123,7 +123,6 @@ Public Class OffBalanceItemBus
         Return arr
     End Function
     Public Shared Function GetTableListActive() As DataTable
-        Dim arr As New ArrayList
         sp = "spOffBalanceItem_ListActive"
         Dim ds As DataSet = OffBalanceItemDataAccess.GetAction(sp, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
@@ -268,7 +267,6 @@ Public Class OffBalanceItemBus
     ''' return an empty table when there is no result.
     ''' </summary>
     Public Shared Function SearchByNumber(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByNumber"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -285,7 +283,6 @@ Public Class OffBalanceItemBus
     ''' Here the search value is a Date, not a string.
     ''' </summary>
     Public Shared Function SearchByDate(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As Date) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByDate"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -299,7 +296,6 @@ Public Class OffBalanceItemBus
         Return New DataTable
     End Function
     Public Shared Function SearchByObjectName(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByObjectName"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -313,7 +309,6 @@ Public Class OffBalanceItemBus
         Return New DataTable
     End Function
     Public Shared Function SearchByTotalAmount(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByTotalAmount"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -327,7 +322,6 @@ Public Class OffBalanceItemBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDetailAmount(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByDetailAmount"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -341,7 +335,6 @@ Public Class OffBalanceItemBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDescription(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByDescription"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -355,7 +348,6 @@ Public Class OffBalanceItemBus
         Return New DataTable
     End Function
     Public Shared Function SearchByDetailDescription(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchByDetailDescription"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -374,7 +366,6 @@ Public Class OffBalanceItemBus
     ''' Passes the one search string to a single procedure that covers all the searchable fields.
     ''' </summary>
     Public Shared Function SearchAll(ByVal OffBalanceTypeID As Integer, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_SearchAll"
         arrpr.Add(New SqlParamValueEntity("@OffBalanceTypeID", OffBalanceTypeID))
@@ -392,7 +383,6 @@ Public Class OffBalanceItemBus
     ''' The parameter order differs from the other lists: year comes first, then type.
     ''' </summary>
     Public Shared Function ListByYear_OffBalanceTypeID(ByVal year As Integer, ByVal offBalanceTypeID As Integer) As DataTable
-        Dim arr As New ArrayList
         Dim arrpr As New ArrayList
         sp = "spOffBalanceItem_ListByYear_OffBalanceTypeID"
         arrpr.Add(New SqlParamValueEntity("@year", year))

@@ -77,7 +77,6 @@ Public Class OffBalanceItemDetailBus
     ''' result. Callers must check for Nothing.
     ''' </summary>
     Public Shared Function ListByOffBalanceItemID(ByVal OffBalanceItemID As String) As DataTable
-        Dim arr As New ArrayList
         sp = "spOffBalanceItemDetail_ListByOffBalanceItemID"
         Item = New OffBalanceItemDetailEntity
         Item.OffBalanceItemID = OffBalanceItemID

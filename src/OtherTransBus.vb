@@ -171,7 +171,6 @@ Public Class OtherTransBus
 
 
     Public Shared Function GetTableListActive() As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_GetListActive"
         Dim ds As DataSet = OtherTransDataAccess.GetAction(spName, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
@@ -305,7 +304,6 @@ Public Class OtherTransBus
         ' when the dataset is Nothing or any step throws. Exceptions are shown to the user, not
         ' rethrown.
         Try
-            Dim tmpCode As String = String.Empty
             spName = "OtherTrans_GetNumber"
             Dim ls As New ArrayList
             ls.Add(New SqlParamValueEntity("TransTypeID", transTypeID))
@@ -359,7 +357,6 @@ Public Class OtherTransBus
     ''' Search by Number
     ''' </summary>
     Public Shared Function SearchByNumber(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByNumber"
         Dim ls As New ArrayList
         ' Every search procedure in this region receives its search text as "Number", whatever
@@ -379,7 +376,6 @@ Public Class OtherTransBus
     ''' Search by date
     ''' </summary>
     Public Shared Function SearchByDate(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As DateTime) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByDate"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -399,7 +395,6 @@ Public Class OtherTransBus
     ''' Search by object name
     ''' </summary>
     Public Shared Function SearchByObjectName(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByObjectName"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -417,7 +412,6 @@ Public Class OtherTransBus
     ''' Search by total amount
     ''' </summary>
     Public Shared Function SearchByTotalAmount(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByTotalAmount"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -436,7 +430,6 @@ Public Class OtherTransBus
     ''' Search by detail amount
     ''' </summary>
     Public Shared Function SearchByDetailAmount(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByDetailAmount"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -454,7 +447,6 @@ Public Class OtherTransBus
     ''' Search by description
     ''' </summary>
     Public Shared Function SearchByDescription(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByDescription"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -472,7 +464,6 @@ Public Class OtherTransBus
     ''' Search by detail description
     ''' </summary>
     Public Shared Function SearchByDetailDescription(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchByDetailDescription"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -489,7 +480,6 @@ Public Class OtherTransBus
     ''' Search all
     ''' </summary>
     Public Shared Function SearchAll(ByVal strTransTypeID As String, ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim result As New ArrayList
         spName = "OtherTrans_SearchAll"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", strTransTypeID))
@@ -523,7 +513,6 @@ Public Class OtherTransBus
     ''' kiem tra xem co phai la danh cho chung tu nhap tu dong ko
     ''' </summary>
     Public Shared Function IsAutoGenyVoucher(ByVal transTypeID As Integer, ByVal month As Integer, ByVal year As Integer) As Boolean
-        Dim result As New ArrayList
         spName = "OtherTrans_ListByTransTypeID_Month_Year_Autogeny"
         Dim ls As New ArrayList
         ls.Add(New SqlParamValueEntity("TransTypeID", transTypeID))

@@ -119,7 +119,6 @@ Public Class OtherTransDetailBus
     ''' check for Nothing before use.
     ''' </summary>
     Public Shared Function ListByOtherTransID(ByVal otherTransID As String) As DataTable
-        Dim objectClasses As New ArrayList
         sqlCommand = "OtherTransDetail_ListByOtherTransID"
         obj = New OtherTransDetailEntity()
         obj.OtherTransID = otherTransID

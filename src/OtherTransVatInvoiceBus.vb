@@ -101,7 +101,6 @@ Public Class OtherTransVatInvoiceBus
     ''' Returns Nothing, not an empty table, when no table comes back.
     ''' </summary>
     Public Shared Function ListByOtherTransID(ByVal otherTransID As String) As DataTable
-        Dim objectClasses As New ArrayList
         sqlCommand = "OtherTransVatInvoice_ListByOtherTransID"
         obj = New OtherTransVatInvoiceEntity()
         obj.OtherTransID = otherTransID

@@ -336,7 +336,6 @@ Public Class ProductBus
         Return listobj
     End Function
     Public Shared Function SearchTableByID_OutsideTrack(ByVal ID As String, ByVal outsideTrack As Boolean) As DataTable
-        Dim listobj As New ArrayList
         _sql = SQL_Product_SearchByID_OutsideTrack
         Dim _arr As New ArrayList
         _arr.Add(New SqlParamValueEntity("@ID", ID))

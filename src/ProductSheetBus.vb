@@ -260,7 +260,6 @@ Public Class ProductSheetBus
     ''' the data layer gives no tables.
     ''' </summary>
     Public Shared Function SearchByNumber(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim resArr As New ArrayList
         actionName = "SearchByNumber"
         Dim paramVals As New ArrayList
         Dim paramVal As SqlParamValueEntity
@@ -278,7 +277,6 @@ Public Class ProductSheetBus
     End Function
 
     Public Shared Function SearchByDate(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As Date) As DataTable
-        Dim resArr As New ArrayList
         actionName = "SearchByDate"
         Dim paramVals As New ArrayList
         Dim paramVal As SqlParamValueEntity
@@ -295,7 +293,6 @@ Public Class ProductSheetBus
         Return New DataTable
     End Function
     Public Shared Function SearchAll(ByVal month As Integer, ByVal year As Integer, ByVal strSearch As String) As DataTable
-        Dim resArr As New ArrayList
         actionName = "SearchAll"
         Dim paramVals As New ArrayList
         Dim paramVal As SqlParamValueEntity
@@ -314,7 +311,6 @@ Public Class ProductSheetBus
 
 
     Public Shared Function ListByYear(ByVal year As Integer) As DataTable
-        Dim resArr As New ArrayList
         actionName = "ListByYear"
         Dim paramVals As New ArrayList
         Dim paramVal As SqlParamValueEntity

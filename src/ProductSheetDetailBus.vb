@@ -93,7 +93,6 @@ Public Class ProductSheetDetailBus
     ''' callers must check before use.
     ''' </summary>
     Public Shared Function ListByProductSheetID_GroupBy(ByVal ProductSheetID As String) As DataTable
-        Dim resArr As New ArrayList
         actionName = "ListByProductSheetID_GroupBy"
         obj = New ProductSheetDetailEntity()
         obj.ProductSheetID = ProductSheetID
@@ -104,7 +103,6 @@ Public Class ProductSheetDetailBus
         Return Nothing
     End Function
     Public Shared Function ListByProductSheetID(ByVal ProductSheetID As String) As DataTable
-        Dim resArr As New ArrayList
         actionName = "ListByProductSheetID"
         obj = New ProductSheetDetailEntity()
         obj.ProductSheetID = ProductSheetID
@@ -115,7 +113,6 @@ Public Class ProductSheetDetailBus
         Return Nothing
     End Function
     Public Shared Function ListByProductSheetID_EmployeeID(ByVal ProductSheetID As String, ByVal employeeID As String) As DataTable
-        Dim resArr As New ArrayList
         actionName = "ListByProductSheetID_EmployeeID"
         obj = New ProductSheetDetailEntity()
         obj.ProductSheetID = ProductSheetID
