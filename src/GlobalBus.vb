@@ -650,7 +650,7 @@ Public Class GlobalBus
             ar.Add(New SqlParamValueEntity("@year", year))
             ' The procedure's result set is discarded. The method returns 1 whenever no exception
             ' was raised.
-            Dim ds As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            GlobalDataAccess.GetActionByAr(strStore, ar)
         Catch ex As Exception
             Throw ex
         End Try
@@ -664,7 +664,7 @@ Public Class GlobalBus
             strStore = "maspUpdateBalanceToNextYear"
             Dim ar As ArrayList = New ArrayList
             ar.Add(New SqlParamValueEntity("@year", year))
-            Dim ds As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            GlobalDataAccess.GetActionByAr(strStore, ar)
         Catch ex As Exception
             Throw ex
         End Try
@@ -679,7 +679,7 @@ Public Class GlobalBus
             Dim ar As ArrayList = New ArrayList
             ar.Add(New SqlParamValueEntity("@month", month))
             ar.Add(New SqlParamValueEntity("@year", year))
-            Dim ds As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            GlobalDataAccess.GetActionByAr(strStore, ar)
         Catch ex As Exception
             Throw ex
         End Try
@@ -723,7 +723,7 @@ Public Class GlobalBus
             Dim ar As ArrayList = New ArrayList
             ar.Add(New SqlParamValueEntity("@month", month))
             ar.Add(New SqlParamValueEntity("@year", year))
-            Dim ds As DataSet = GlobalDataAccess.GetActionByAr(strStore, ar)
+            GlobalDataAccess.GetActionByAr(strStore, ar)
         Catch ex As Exception
             Throw ex
         End Try

@@ -144,7 +144,7 @@ Public Class OffBalanceItemDetailBus
         sp = "spOffBalanceItemDetail_DeleteByOffBalanceItemID"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@OffBalanceItemID", OffBalanceItemID))
-        Dim ds As DataSet = OffBalanceItemDetailDataAccess.GetActionByAr(sp, arr)
+        OffBalanceItemDetailDataAccess.GetActionByAr(sp, arr)
         Return 1
     End Function
     ''' <summary>

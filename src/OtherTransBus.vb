@@ -234,7 +234,7 @@ Public Class OtherTransBus
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As OtherTransEntity) As Integer
         spName = "OtherTrans_AddNew"
-        Dim ds As DataSet = OtherTransDataAccess.GetAction(spName, obj)
+        OtherTransDataAccess.GetAction(spName, obj)
         ' Always returns 1. The returned dataset is never read, so the return value says nothing
         ' about whether a row was written. The same holds for Update, Save, Delete and
         ' UpdateStatus.
@@ -245,7 +245,7 @@ Public Class OtherTransBus
     ''' </summary>
     Public Shared Function Update(ByVal obj As OtherTransEntity) As Integer
         spName = "OtherTrans_Update"
-        Dim ds As DataSet = OtherTransDataAccess.GetAction(spName, obj)
+        OtherTransDataAccess.GetAction(spName, obj)
         Return 1
     End Function
     '''<summary>
@@ -253,7 +253,7 @@ Public Class OtherTransBus
     ''' </summary>
     Public Shared Function Save(ByVal obj As OtherTransEntity) As Integer
         spName = "OtherTrans_Save"
-        Dim ds As DataSet = OtherTransDataAccess.GetAction(spName, obj)
+        OtherTransDataAccess.GetAction(spName, obj)
         Return 1
     End Function
     ''' <summary>
@@ -261,7 +261,7 @@ Public Class OtherTransBus
     ''' </summary>
     Public Shared Function Delete(ByVal obj As OtherTransEntity) As Integer
         spName = "OtherTrans_Delete"
-        Dim ds As DataSet = OtherTransDataAccess.GetAction(spName, obj)
+        OtherTransDataAccess.GetAction(spName, obj)
         Return 1
     End Function
 
@@ -274,7 +274,7 @@ Public Class OtherTransBus
         entity.ID = ID
         ' Status is passed through as Object with no conversion.
         entity.Status = Status
-        Dim ds As DataSet = OtherTransDataAccess.GetAction("OtherTrans_UpdateStatus", entity)
+        OtherTransDataAccess.GetAction("OtherTrans_UpdateStatus", entity)
         Return 1
     End Function
 
