@@ -48,7 +48,7 @@ Public Class Invoice_expdtBus
         End If
     End Function
     ''' <summary>
-    ''' The key is InvoiceID followed directly by ExportDetailID: "INV1" and "D7" give "INV1D7".
+    ''' The key is InvoiceID, a tab and ExportDetailID: "INV1" and "D7" give "INV1<tab>D7".
     ''' isExist builds the same string, so the two must stay in step. Add throws on a duplicate key.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable

@@ -47,7 +47,7 @@ Public Class Invoice_impCostBus
         End If
     End Function
     ''' <summary>
-    ''' The key is InvoiceID followed directly by ImportCostID: "INV1" and "C3" give "INV1C3".
+    ''' The key is InvoiceID, a tab and ImportCostID: "INV1" and "C3" give "INV1<tab>C3".
     ''' isExist builds the same string, so the two must stay in step. Add throws on a duplicate key.
     ''' </summary>
     Public Shared Function GetListHash() As Hashtable
