@@ -7,14 +7,14 @@ Imports DataAccessTier
 ''' Fixed-asset balance rows, identified by asset ID and year together.
 ''' </summary>
 Public Class FA_balanceBus
-    <ThreadStatic()> Private Shared er As FA_balanceEntity
-    <ThreadStatic()> Private Shared eq As String = String.Empty
+    <ThreadStatic()> Private Shared objEntity As FA_balanceEntity
+    <ThreadStatic()> Private Shared strAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList
-        eq = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = FA_balanceDataAccess.GetAction(eq, Nothing)
+        ds = FA_balanceDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             Dim rw As DataRow
             Dim it As FA_balanceEntity
@@ -28,9 +28,9 @@ Public Class FA_balanceBus
 
     Public Shared Function GetListTable() As DataTable
         Dim d As New DataTable
-        eq = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = FA_balanceDataAccess.GetAction(eq, Nothing)
+        ds = FA_balanceDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             d = ds.Tables(0)
             d.TableName = "FA_balance"
@@ -42,7 +42,7 @@ Public Class FA_balanceBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim h As New Hashtable
-        eq = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
         ds = FA_balanceDataAccess.GetAction("getAll", Nothing)
         If Not ds Is Nothing Then
@@ -63,12 +63,12 @@ Public Class FA_balanceBus
     ''' Looks up by FAID and year together and returns Nothing when no row matches.
     ''' </summary>
     Public Shared Function GetItemByKey(ByVal FAID As String, ByVal year As Integer) As FA_balanceEntity
-        er = New FA_balanceEntity
+        objEntity = New FA_balanceEntity
 
-        er.FAID = FAID
-        er.Year = year
+        objEntity.FAID = FAID
+        objEntity.Year = year
         Dim ds As DataSet
-        ds = FA_balanceDataAccess.GetAction("getItemByKey", er)
+        ds = FA_balanceDataAccess.GetAction("getItemByKey", objEntity)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New FA_balanceEntity(ds.Tables(0).Rows(0))
         Else
@@ -81,26 +81,26 @@ Public Class FA_balanceBus
     ''' the same way.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As FA_balanceEntity) As Integer
-        eq = "addnew"
-        FA_balanceDataAccess.GetAction(eq, obj)
+        strAction = "addnew"
+        FA_balanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As FA_balanceEntity) As Integer
-        eq = "update"
-        FA_balanceDataAccess.GetAction(eq, obj)
+        strAction = "update"
+        FA_balanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As FA_balanceEntity) As Integer
-        eq = "save"
-        FA_balanceDataAccess.GetAction(eq, obj)
+        strAction = "save"
+        FA_balanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As FA_balanceEntity) As Integer
-        eq = "deleteEntity"
-        FA_balanceDataAccess.GetAction(eq, obj)
+        strAction = "deleteEntity"
+        FA_balanceDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
@@ -118,12 +118,12 @@ Public Class FA_balanceBus
     ''' and an empty first table gives 0.
     ''' </summary>
     Public Shared Function GetApportionValueByMonth_Year(ByVal FAID As String, ByVal month As Integer, ByVal year As Integer) As Double
-        eq = "getApportionValueByMonth_Year"
+        strAction = "getApportionValueByMonth_Year"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@FAID", FAID))
         arr.Add(New SqlParamValueEntity("@month", month))
         arr.Add(New SqlParamValueEntity("@year", year))
-        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(eq, arr)
+        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(strAction, arr)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return CType(ds.Tables(0).Rows(0)(0), Double)
         Else
@@ -135,12 +135,12 @@ Public Class FA_balanceBus
     ''' getProgressiveAppValueByMonth_Year action.
     ''' </summary>
     Public Shared Function GetProgressiveAppValueByMonth_Year(ByVal FAID As String, ByVal month As Integer, ByVal year As Integer) As Double
-        eq = "getProgressiveAppValueByMonth_Year"
+        strAction = "getProgressiveAppValueByMonth_Year"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@FAID", FAID))
         arr.Add(New SqlParamValueEntity("@month", month))
         arr.Add(New SqlParamValueEntity("@year", year))
-        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(eq, arr)
+        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(strAction, arr)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return CType(ds.Tables(0).Rows(0)(0), Double)
         Else
@@ -152,11 +152,11 @@ Public Class FA_balanceBus
     ''' gives 0.
     ''' </summary>
     Public Shared Function GetTotalAppValueByMonth_Year(ByVal month As Integer, ByVal year As Integer) As Double
-        eq = "getTotalAppValueByMonth_Year"
+        strAction = "getTotalAppValueByMonth_Year"
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@month", month))
         arr.Add(New SqlParamValueEntity("@year", year))
-        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(eq, arr)
+        Dim ds As DataSet = FA_balanceDataAccess.GetActionByAr(strAction, arr)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return CType(ds.Tables(0).Rows(0)(0), Double)
         Else

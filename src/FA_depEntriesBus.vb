@@ -7,14 +7,14 @@ Imports DataAccessTier
 ''' Depreciation entries. In the hash they are keyed by ID, month and year together.
 ''' </summary>
 Public Class FA_depEntriesBus
-    <ThreadStatic()> Private Shared et As FA_depEntriesEntity
-    <ThreadStatic()> Private Shared es As String = String.Empty
+    <ThreadStatic()> Private Shared objEntity As FA_depEntriesEntity
+    <ThreadStatic()> Private Shared strAction As String = String.Empty
 
     Public Shared Function GetListArr() As ArrayList
         Dim arr As ArrayList = New ArrayList
-        es = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        ds = FA_depEntriesDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             Dim rw As DataRow
             Dim it As FA_depEntriesEntity
@@ -28,9 +28,9 @@ Public Class FA_depEntriesBus
 
     Public Shared Function GetListTable() As DataTable
         Dim d As New DataTable
-        es = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
-        ds = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        ds = FA_depEntriesDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             d = ds.Tables(0)
             d.TableName = "FA_depEntries"
@@ -42,7 +42,7 @@ Public Class FA_depEntriesBus
 
     Public Shared Function GetListHash() As Hashtable
         Dim h As New Hashtable
-        es = "getAll"
+        strAction = "getAll"
         Dim ds As DataSet
         ds = FA_depEntriesDataAccess.GetAction("getAll", Nothing)
         If Not ds Is Nothing Then
@@ -60,11 +60,11 @@ Public Class FA_depEntriesBus
     End Function
 
     Public Shared Function GetItemByKey(ByVal ID As Integer, ByVal month As Integer, ByVal year As Integer) As FA_depEntriesEntity
-        et = New FA_depEntriesEntity
+        objEntity = New FA_depEntriesEntity
 
-        et.ID = CStr(ID)
+        objEntity.ID = CStr(ID)
         Dim ds As DataSet
-        ds = FA_depEntriesDataAccess.GetAction("getItemByKey", et)
+        ds = FA_depEntriesDataAccess.GetAction("getItemByKey", objEntity)
         If Not ds Is Nothing AndAlso ds.Tables(0).Rows.Count > 0 Then
             Return New FA_depEntriesEntity(ds.Tables(0).Rows(0))
         Else
@@ -77,26 +77,26 @@ Public Class FA_depEntriesBus
     ''' the same way.
     ''' </summary>
     Public Shared Function AddNew(ByVal obj As FA_depEntriesEntity) As Integer
-        es = "addnew"
-        FA_depEntriesDataAccess.GetAction(es, obj)
+        strAction = "addnew"
+        FA_depEntriesDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Update(ByVal obj As FA_depEntriesEntity) As Integer
-        es = "update"
-        FA_depEntriesDataAccess.GetAction(es, obj)
+        strAction = "update"
+        FA_depEntriesDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Save(ByVal obj As FA_depEntriesEntity) As Integer
-        es = "save"
-        FA_depEntriesDataAccess.GetAction(es, obj)
+        strAction = "save"
+        FA_depEntriesDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
     Public Shared Function Delete(ByVal obj As FA_depEntriesEntity) As Integer
-        es = "deleteEntity"
-        FA_depEntriesDataAccess.GetAction(es, obj)
+        strAction = "deleteEntity"
+        FA_depEntriesDataAccess.GetAction(strAction, obj)
         Return 1
     End Function
 
@@ -113,8 +113,8 @@ Public Class FA_depEntriesBus
     ''' first row, converted to Integer.
     ''' </summary>
     Public Shared Function GetMaxID() As Integer
-        es = "getMaxID"
-        Dim ds As DataSet = FA_depEntriesDataAccess.GetAction(es, Nothing)
+        strAction = "getMaxID"
+        Dim ds As DataSet = FA_depEntriesDataAccess.GetAction(strAction, Nothing)
         If Not ds Is Nothing Then
             Return CType(ds.Tables(0).Rows(0)(0), Integer)
         Else
@@ -126,12 +126,12 @@ Public Class FA_depEntriesBus
     ''' Returns an empty table, not Nothing, when no data set or no table comes back.
     ''' </summary>
     Public Shared Function ListByMonth_Year(ByVal month As Integer, ByVal year As Integer) As DataTable
-        es = "listByMonth_Year"
+        strAction = "listByMonth_Year"
         Dim d As New DataTable
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@month", month))
         arr.Add(New SqlParamValueEntity("@year", year))
-        Dim ds = FA_depEntriesDataAccess.GetActionByAr(es, arr)
+        Dim ds = FA_depEntriesDataAccess.GetActionByAr(strAction, arr)
         If Not ds Is Nothing AndAlso ds.Tables.Count > 0 Then
             Return ds.Tables(0)
         End If
@@ -142,12 +142,12 @@ Public Class FA_depEntriesBus
     ''' returns 1, and the result is not read.
     ''' </summary>
     Public Shared Function DeleteByMonth_Year(ByVal month As Integer, ByVal year As Integer) As Integer
-        es = "deleteByMonth_Year"
+        strAction = "deleteByMonth_Year"
         Dim d As New DataTable
         Dim arr As New ArrayList
         arr.Add(New SqlParamValueEntity("@month", month))
         arr.Add(New SqlParamValueEntity("@year", year))
-        Dim ds = FA_depEntriesDataAccess.GetActionByAr(es, arr)
+        Dim ds = FA_depEntriesDataAccess.GetActionByAr(strAction, arr)
         Return 1
     End Function
 End Class
