@@ -5,7 +5,7 @@ Imports EntityTier
 
 Public Class Detail2Bus
     <ThreadStatic()> Private Shared Sqr As String = String.Empty
-    <ThreadStatic()> Private Shared t As Detail2Entity
+    <ThreadStatic()> Private Shared objEntity As Detail2Entity
     ''' <summary>
     ''' Get list
     ''' </summary>
@@ -74,11 +74,11 @@ Public Class Detail2Bus
     ''' <returns>item</returns>
     Public Shared Function GetItemByID(ByVal ID As String) As Detail2Entity
         ' Only ID is filled in here, because this entity just carries the key into the ByID query.
-        t = New Detail2Entity
+        objEntity = New Detail2Entity
 
-        t.ID = ID
+        objEntity.ID = ID
 
-        Dim ds As DataSet = Detail2DataAccess.GetAction(SQ.ByID, t)
+        Dim ds As DataSet = Detail2DataAccess.GetAction(SQ.ByID, objEntity)
         If Not ds Is Nothing Then
             ' Only the first matching row is used, and Nothing is returned when there is none.
             If ds.Tables(0).Rows.Count > 0 Then
@@ -163,11 +163,11 @@ Public Class Detail2Bus
         Dim lst As New ArrayList
 
         Sqr = SQ.SearchByID
-        t = New Detail2Entity
-        t.ID = ID
+        objEntity = New Detail2Entity
+        objEntity.ID = ID
 
         'run sqr 
-        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, t)
+        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, objEntity)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim t As New Detail2Entity(dr)
@@ -186,11 +186,11 @@ Public Class Detail2Bus
         Dim dt As New DataTable
 
         Sqr = SQ.SearchByID
-        t = New Detail2Entity
-        t.ID = ID
+        objEntity = New Detail2Entity
+        objEntity.ID = ID
 
         'run sqr 
-        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, t)
+        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, objEntity)
         If Not ds Is Nothing Then
             If ds.Tables.Count > 0 Then
                 dt = ds.Tables(0)
@@ -204,11 +204,11 @@ Public Class Detail2Bus
         Dim lst As New ArrayList
 
         Sqr = SQ.SearchByName
-        t = New Detail2Entity
-        t.Name = name
+        objEntity = New Detail2Entity
+        objEntity.Name = name
 
         'run sqr 
-        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, t)
+        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, objEntity)
         If Not ds Is Nothing Then
             For Each dr As DataRow In ds.Tables(0).Rows
                 Dim t As New Detail2Entity(dr)
@@ -222,11 +222,11 @@ Public Class Detail2Bus
         Dim dt As New DataTable
 
         Sqr = SQ.SearchByName
-        t = New Detail2Entity
-        t.Name = name
+        objEntity = New Detail2Entity
+        objEntity.Name = name
 
         'run sqr 
-        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, t)
+        Dim ds As DataSet = Detail2DataAccess.GetAction(Sqr, objEntity)
         If Not ds Is Nothing Then
             If ds.Tables.Count > 0 Then
                 dt = ds.Tables(0)
